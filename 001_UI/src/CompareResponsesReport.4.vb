@@ -1,0 +1,4 @@
+Partial Public Class CompareResponsesReport
+    Inherits ReportClass
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class Main
+    Inherits Microsoft.Office.Tools.Ribbon.RibbonBase
+
+End Class

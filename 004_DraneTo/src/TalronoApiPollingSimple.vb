@@ -1,0 +1,6 @@
+''' <summary>
+''' Declares no members, so an instance carries no state and holds no data.
+''' </summary>
+Public Class TalronoApiPollingSimple
+
+End Class
