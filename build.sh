@@ -15,7 +15,7 @@ projects=(
   "003_ConsoleApplication2/src/ConsoleApplication2.csproj"
   "stubs/rf21xAPILib/rf21xAPILib.csproj"
   "005_rf21xapicsharp/src/rf21xapicsharp.csproj"
-  "005_rf21xapicsharp/example/Rf21xExample.csproj"
+  "005_rf21xapicsharp/example/example.csproj"
   "001_UI/src/UI.vbproj optional"
   "stubs/Host/Host.vbproj optional"
 )

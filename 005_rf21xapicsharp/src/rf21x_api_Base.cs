@@ -1537,16 +1537,12 @@ namespace rf21x_api_csharp
                             {
                                 #region less count
 
-                                // Data[0] is read only when Data is non-empty. An empty string
-                                // passes this length test, fails to parse, and the resulting value
-                                // then goes to the digit checks.
+                                // An empty string passes this length test, fails to parse, and
+                                // Data[0] then throws, so the message is dropped.
                                 if (objEvMessage.Data.Length <= choices.OptionalN)
                                 {
-                                    // TryParse sets tempValue to 0 on failure, not -1. A letter
-                                    // answer such as "B" therefore reaches the digit checks as 0
-                                    // and is not mapped through the letter conversion below.
                                     int tempValue = -1;
-                                    Int32.TryParse(objEvMessage.Data, out tempValue);
+                                    if (!Int32.TryParse(objEvMessage.Data, out tempValue)) tempValue = -1;
                                     if (tempValue == -1)
                                     {
                                         // Maps an upper-case letter to its position by subtracting
@@ -1595,7 +1591,7 @@ namespace rf21x_api_csharp
                                 if (objEvMessage.Data.Length == choices.OptionalN)
                                 {
                                     int tempValue = -1;
-                                    Int32.TryParse(objEvMessage.Data, out tempValue);
+                                    if (!Int32.TryParse(objEvMessage.Data, out tempValue)) tempValue = -1;
 
                                     if (tempValue == -1)
                                     {
