@@ -129,7 +129,7 @@ Public Class AddCloseEndedData
                 CustomFieldCaptionDialog.DefInstance.cmbDescriptorData.Items.Clear()
                 CustomFieldCaptionDialog.DefInstance.cmbDescriptorData.Items.Add("")
                 For Each DescriptorValueFromList As Object In lstDescriptorData.Items
-                    If CustomFieldCaptionDialog.DefInstance.cmbDescriptorData.FindStringExact(DescriptorValueFromList) = ComboBox.NoMatches Then
+                    If CustomFieldCaptionDialog.DefInstance.cmbDescriptorData.FindStringExact(DescriptorValueFromList) = ListBox.NoMatches Then
                         CustomFieldCaptionDialog.DefInstance.cmbDescriptorData.Items.Add(DescriptorValueFromList)
                     End If
                 Next
@@ -150,7 +150,7 @@ Public Class AddCloseEndedData
                         lstDescriptorValues.Add(DescriptorValueFromList.ToString)
                         ' FindStringExact is case-insensitive, so values that differ only in case
                         ' are added to the combo once.
-                        If ModifyDescriptorDialog.DefInstance.cmbDescriptorData.FindStringExact(DescriptorValueFromList.ToString.ToLower) = ComboBox.NoMatches Then
+                        If ModifyDescriptorDialog.DefInstance.cmbDescriptorData.FindStringExact(DescriptorValueFromList.ToString.ToLower) = ListBox.NoMatches Then
                             ModifyDescriptorDialog.DefInstance.cmbDescriptorData.Items.Add(DescriptorValueFromList.ToString)
                         End If
                     Next

@@ -46,7 +46,7 @@ Partial Public Class BaseManager
         ' events are hooked.
         Try
 
-            Log.WriteMessage(" BaseManager.Constructor -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.Constructor -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
 
             'This call is required by the designer.
             InitializeComponent()
@@ -56,13 +56,13 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
 
-            Log.WriteMessage(" BaseManager.Constructor - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.Constructor - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
 
         End Try
 
         ' This sits after the Try rather than in a Finally, but it is still reached after a caught
         ' exception because the Catch does not rethrow.
-        Log.WriteMessage(" BaseManager.Constructor -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+        Log.WriteMessage(" BaseManager.Constructor -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
 
     End Sub
 
@@ -77,7 +77,7 @@ Partial Public Class BaseManager
         ' the handlers after it stay unbound.
         Try
 
-            Log.WriteMessage(" BaseManager.BindMeridiaAPIEvents -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.BindMeridiaAPIEvents -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
 
             'When the base control looks for base, this event will be called whenever a base control is detected
             AddHandler BaseControllerObject.OnBaseProperties, AddressOf Port_OnBaseProperties
@@ -95,9 +95,9 @@ Partial Public Class BaseManager
         Catch ex As Exception
             ' The exception is logged and swallowed, so the caller cannot tell that some handlers
             ' may be missing.
-            Log.WriteMessage(" BaseManager.BindMeridiaAPIEvents - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.BindMeridiaAPIEvents - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
         Finally
-            Log.WriteMessage(" BaseManager.BindMeridiaAPIEvents -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.BindMeridiaAPIEvents -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
         End Try
 
     End Sub
@@ -120,7 +120,7 @@ Partial Public Class BaseManager
 
         Try
 
-            Log.WriteMessage(" BaseManager.btnEnjoy_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.btnEnjoy_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
 
             ' The keypad grid, the icon and the licence check are only touched when EnjoyUsb
             ' returns True. On False only the Finally block runs.
@@ -135,13 +135,13 @@ Partial Public Class BaseManager
             End If
 
         Catch ex As Exception
-            Log.WriteMessage(" In BaseManager.btnEnjoy_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" In BaseManager.btnEnjoy_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
         Finally
             ' This runs whether EnjoyUsb returned True, returned False or threw. So every click of
             ' this button ends by handing EnjoyBaseSettingsDataTable to
             ' CheckAndSetDetectedBasesDataSource.
             CheckAndSetDetectedBasesDataSource(EnjoyBaseSettingsDataTable)
-            Log.WriteMessage(" BaseManager.btnEnjoy_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.[Text].ToString, eventLogging)
+            Log.WriteMessage(" BaseManager.btnEnjoy_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.[Text].ToString, eventLogging)
         End Try
 
     End Sub

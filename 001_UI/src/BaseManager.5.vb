@@ -9,12 +9,12 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub GreyOutMyVoteIcon()
         Try
-            Log.WriteMessage(" BaseManager.GreyOutMyVoteIcon -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.GreyOutMyVoteIcon -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnMyVote.Image = My.Resources.MyVOTE___MyVOTE_LCD.Clone()
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.GreyOutMyVoteIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.GreyOutMyVoteIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.GreyOutMyVoteIcon -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.GreyOutMyVoteIcon -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
 #Region "Highlight \ grey out buttons"
@@ -22,44 +22,44 @@ Partial Public Class BaseManager
 
     Private Sub HighLightEnjoyIcon()
         Try
-            Log.WriteMessage(" BaseManager.HighLightEnjoyIcon -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.HighLightEnjoyIcon -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnEnjoy.Image = My.Resources.EnjoyVOTE_selected
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.HighLightEnjoyIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.HighLightEnjoyIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.HighLightEnjoyIcon -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.HighLightEnjoyIcon -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Private Sub GreyOutEnjoyIcon()
         Try
-            Log.WriteMessage(" BaseManager.GreyOutEnjoyIcon -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.GreyOutEnjoyIcon -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' Greying out the Enjoy button means swapping to this resource. HighLightEnjoyIcon is
             ' the only way back to the selected image.
             Me.btnEnjoy.Image = My.Resources.ProVOTE___ProVOTE_TXT
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.GreyOutEnjoyIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.GreyOutEnjoyIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.GreyOutEnjoyIcon -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.GreyOutEnjoyIcon -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
     Private Sub HighLightProVoteIcon()
         Try
-            Log.WriteMessage(" BaseManager.HighLightProVoteIcon -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.HighLightProVoteIcon -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnProVote.Image = My.Resources.ProVote_Classic_selected.Clone()
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.HighLightProVoteIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.HighLightProVoteIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.HighLightProVoteIcon -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.HighLightProVoteIcon -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Private Sub GreyOutProVoteIcon()
         Try
-            Log.WriteMessage(" BaseManager.GreyOutProVoteIcon -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.GreyOutProVoteIcon -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnProVote.Image = My.Resources.ProVOTE_Classic_faded.Clone()
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.GreyOutProVoteIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.GreyOutProVoteIcon - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
-        Log.WriteMessage(" BaseManager.GreyOutProVoteIcon -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.GreyOutProVoteIcon -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 #End Region
 
@@ -70,39 +70,39 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub ProVoteIconSelected()
         Try
-            Log.WriteMessage(" BaseManager.ProVoteIconSelected -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.ProVoteIconSelected -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnProVote.ForeColor = Color.Black
 
             Me.btnEnjoy.ForeColor = Color.Gray
             Me.btnMyVote.ForeColor = Color.Gray
 
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.ProVoteIconSelected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.ProVoteIconSelected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.ProVoteIconSelected -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.ProVoteIconSelected -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
     Private Sub EnjoyIconSelected()
         Try
-            Log.WriteMessage(" BaseManager.EnjoyIconSelected -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.EnjoyIconSelected -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnEnjoy.ForeColor = Color.Black
             Me.btnMyVote.ForeColor = Color.Gray
             Me.btnProVote.ForeColor = Color.Gray
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.EnjoyIconSelected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.EnjoyIconSelected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.EnjoyIconSelected -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.EnjoyIconSelected -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Private Sub MyVoteIconSelected()
         Try
-            Log.WriteMessage(" BaseManager.MyVoteIconSelected -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.MyVoteIconSelected -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.btnMyVote.ForeColor = Color.Black
             Me.btnProVote.ForeColor = Color.Gray
             Me.btnEnjoy.ForeColor = Color.Gray
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.MyVoteIconSelected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.MyVoteIconSelected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.MyVoteIconSelected -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.MyVoteIconSelected -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
 
@@ -125,7 +125,7 @@ Partial Public Class BaseManager
         Dim status As New DataColumn()
         Dim autoEnable As New DataColumn()
         Try
-            Log.WriteMessage(" BaseManager.CreateCOMBaseSettingsDataTable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateCOMBaseSettingsDataTable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' COM and Enjoy tables have the same six columns in the same order. The Ethernet table
             ' starts with IPAddress instead of BaseName and adds AutoEnable and Description at the
             ' end.
@@ -148,7 +148,7 @@ Partial Public Class BaseManager
                 COMBaseSettingsDataTable.Columns.Add(status)
             End If
         Catch ex As Exception
-            Log.WriteMessage("BaseManager.CreateCOMBaseSettingsDataTable - Exception: " + ex.Message + "         Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage("BaseManager.CreateCOMBaseSettingsDataTable - Exception: " + ex.Message + "         Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
 
             ReleaseObject(basename)
@@ -157,7 +157,7 @@ Partial Public Class BaseManager
             ReleaseObject(status)
             ReleaseObject(autoEnable)
 
-            Log.WriteMessage(" BaseManager.CreateCOMBaseSettingsDataTable -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateCOMBaseSettingsDataTable -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Partial Public Class BaseManager
         Dim status As New DataColumn()
         Dim autoEnable As New DataColumn()
         Try
-            Log.WriteMessage(" BaseManager.CreateEnjoyBaseSettingsDataTable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateEnjoyBaseSettingsDataTable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             If EnjoyBaseSettingsDataTable Is Nothing Then
                 EnjoyBaseSettingsDataTable = New DataTable()
                 EnjoyBaseSettingsDataTable.TableName = "EnjoyBaseSettingsDataTable"
@@ -194,7 +194,7 @@ Partial Public Class BaseManager
                 EnjoyBaseSettingsDataTable.Columns.Add(status)
             End If
         Catch ex As Exception
-            Log.WriteMessage("BaseManager.CreateEnjoyBaseSettingsDataTable - Exception: " + ex.Message + "         Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage("BaseManager.CreateEnjoyBaseSettingsDataTable - Exception: " + ex.Message + "         Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
 
             ReleaseObject(basename)
@@ -203,7 +203,7 @@ Partial Public Class BaseManager
             ReleaseObject(status)
             ReleaseObject(autoEnable)
 
-            Log.WriteMessage(" BaseManager.CreateEnjoyBaseSettingsDataTable -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateEnjoyBaseSettingsDataTable -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Sub
 
@@ -215,7 +215,7 @@ Partial Public Class BaseManager
     Private Function IsBaseEnabled(portAddress As String) As Boolean
         Dim enabled As Boolean = False
         Try
-            Log.WriteMessage(" BaseManager.IsBaseEnabled -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.IsBaseEnabled -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Dim theBases As List(Of BaseSimple) = BaseControllerObject.GetBases(False)
             For Each theBase As BaseSimple In theBases
                 If theBase.BaseID.ToLower = portAddress.ToLower Then
@@ -223,9 +223,9 @@ Partial Public Class BaseManager
                 End If
             Next
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.IsBaseEnabled - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.IsBaseEnabled - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.IsBaseEnabled -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.IsBaseEnabled -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Return enabled
     End Function
 
@@ -237,7 +237,7 @@ Partial Public Class BaseManager
         Dim enabled As Boolean = False
 
         Try
-            Log.WriteMessage(" BaseManager.IsEnjoyBaseEnabled -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.IsEnjoyBaseEnabled -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             Dim theBases As List(Of BaseSimple) = BaseControllerObject.GetBases(False)
             For Each theBase As BaseSimple In theBases
@@ -246,9 +246,9 @@ Partial Public Class BaseManager
                 End If
             Next
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.IsEnjoyBaseEnabled - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.IsEnjoyBaseEnabled - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.IsEnjoyBaseEnabled -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.IsEnjoyBaseEnabled -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Return enabled
     End Function
 
@@ -257,11 +257,11 @@ Partial Public Class BaseManager
     ''' and index 4 is 401–500. If pollingGroups is Nothing, or any call fails, the error is logged
     ''' and the text built so far is returned. That can be an empty string.
     ''' </summary>
-    Private Function PollingGroupString(pollingGroups As PollingGroupsSimple) As String
+    Friend Shared Function PollingGroupString(pollingGroups As PollingGroupsSimple) As String
         Dim returnString As String = String.Empty
 
         Try
-            Log.WriteMessage(" BaseManager.PollingGroupString -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.PollingGroupString -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             returnString = PollingGroupRange(0, pollingGroups.OneToHundred)
             returnString = returnString + PollingGroupRange(1, pollingGroups.HundredOneToTwoHundred)
             returnString = returnString + PollingGroupRange(2, pollingGroups.TwoHundredOneToThreeHundred)
@@ -277,9 +277,9 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
 
-            Log.WriteMessage(" BaseManager.PollingGroupString - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.PollingGroupString - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.PollingGroupString -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.PollingGroupString -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Return returnString
 
     End Function
@@ -298,7 +298,7 @@ Partial Public Class BaseManager
         ' if the rest of the method fails.
         CheckForIllegalCrossThreadCalls = False
         Try
-            Log.WriteMessage(" BaseManager.BaseDetected -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.BaseDetected -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             If Me.Visible Then
                 Dim updateComplete As Boolean = False
                 Dim baseToDisplay As String = String.Empty
@@ -348,9 +348,9 @@ Partial Public Class BaseManager
             End If
 
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.BaseDetected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.BaseDetected - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" BaseManager.BaseDetected -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseManager.BaseDetected -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
 #End Region
@@ -373,7 +373,7 @@ Partial Public Class BaseManager
         Dim autoEnable As New DataColumn()
         Dim description As New DataColumn()
         Try
-            Log.WriteMessage(" BaseManager.CreateEthernetBaseSettingsDataTable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateEthernetBaseSettingsDataTable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             If EthernetBaseSettingsDataTable Is Nothing Then
                 EthernetBaseSettingsDataTable = New DataTable()
                 EthernetBaseSettingsDataTable.TableName = "EthernetBaseSettingsDataTable"
@@ -401,7 +401,7 @@ Partial Public Class BaseManager
             Me.tdgvDetectedBases.AutoResizeColumns()
 
         Catch ex As Exception
-            Log.WriteMessage(" BaseManager.CreateEthernetBaseSettingsDataTable - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateEthernetBaseSettingsDataTable - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' Shown only after the failure has been logged. The method still returns normally.
             MessageBox.Show("Create Ethernet DataTable", "Base Manager", MessageBoxButtons.OK)
         Finally
@@ -413,7 +413,7 @@ Partial Public Class BaseManager
             status = Nothing
             autoEnable = Nothing
             description = Nothing
-            Log.WriteMessage(" BaseManager.CreateEthernetBaseSettingsDataTable -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseManager.CreateEthernetBaseSettingsDataTable -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
     End Sub

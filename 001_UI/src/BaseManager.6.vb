@@ -158,7 +158,7 @@ Partial Public Class BaseManager
     ''' For example, Polling Group 1 offers the range of all polling steps from '1 to 100'.
     ''' </summary>
     ''' <param name="IndexInteger">Index of the Polling Group being checked, since it's a property</param>
-    Private Function PollingGroupRange(ByVal IndexInteger As Integer, ByVal BitValue As String) As String
+    Private Shared Function PollingGroupRange(ByVal IndexInteger As Integer, ByVal BitValue As String) As String
         Dim rangeValue As String = String.Empty
         Try
             Log.WriteMessage(" BaseManager.PollingGroupRange -  Start ", LogType.Information.ToString(), Target.Text.ToString(), CommonVariableDeclaration.eventLogging)

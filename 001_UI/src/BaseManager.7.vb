@@ -20,7 +20,7 @@ Partial Public Class BaseManager
     ''' </summary>
     Public Sub AutoConnect()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             ' All bases are connected on every call, but the settings file is read only on the
             ' first call.
@@ -33,15 +33,15 @@ Partial Public Class BaseManager
             ' When a base was processed, the "End" log entry is replaced by "Exit in Middle". No
             ' other step is skipped.
             If ethernetBaseConnected Then
-                CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect -  Exit in Middle ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect -  Exit in Middle ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 Exit Sub
             End If
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnect -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -65,7 +65,7 @@ Partial Public Class BaseManager
 
         Try
             'Log initial reading of configuration file
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ReadXMLForEthernet - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ReadXMLForEthernet - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             _publicFunctionsObject = New PublicFunctions()
             ' Set before the file check, so the file is read at most once per form instance. This
@@ -148,10 +148,10 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.ReadXMLForEthernet - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.ReadXMLForEthernet - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
             'Log final reading of configuration file
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ReadXMLForEthernet - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ReadXMLForEthernet - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
 
     End Sub
@@ -166,7 +166,7 @@ Partial Public Class BaseManager
         Try
 
             'Log initial adding Row to chart
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AddRow - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AddRow - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             ' If the table lacks any of these columns, the exception is only logged and no row is
             ' added.
@@ -185,10 +185,10 @@ Partial Public Class BaseManager
             CommonVariableDeclaration.EthernetBaseSettingsDataTable.Rows.Add(row)
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AddRow - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AddRow - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
         'Log final adding Row to chart
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AddRow - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AddRow - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -214,7 +214,7 @@ Partial Public Class BaseManager
 
         Try
 
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.WriteXMLForEthernet - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.WriteXMLForEthernet - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             _publicFunctionsObject = New PublicFunctions()
 
@@ -264,7 +264,7 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.WriteXMLForEthernet" & " - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.WriteXMLForEthernet" & " - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
             Common_Functions.ReleaseObject(tableEthernetXMLDoc)
             Common_Functions.ReleaseObject(xmlPI)
@@ -274,7 +274,7 @@ Partial Public Class BaseManager
             Common_Functions.ReleaseObject(row)
             Common_Functions.ReleaseObject(column)
             Common_Functions.ReleaseObject(_publicFunctionsObject)
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.WriteXMLForEthernet" & " - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.WriteXMLForEthernet" & " - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
 
     End Sub
@@ -285,7 +285,7 @@ Partial Public Class BaseManager
     Private Sub BaseManager_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
 
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Activated - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Activated - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             ' This runs every time the form gains focus. Grid column 1 is rewritten from the table
             ' each time, so any value shown there that is not in the table is replaced.
@@ -300,12 +300,12 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Activated - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Activated - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             MessageBox.Show("Base Setting Dialog Activated", "New Base Settings Dialog", MessageBoxButtons.OK)
 
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Activated - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Activated - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -318,7 +318,7 @@ Partial Public Class BaseManager
 
         Try
 
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateAutoEnable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateAutoEnable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             For Each row In CommonVariableDeclaration.EthernetBaseSettingsDataTable.Rows
                 'Check if the base is available or not
@@ -337,11 +337,11 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateAutoEnable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateAutoEnable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
             Common_Functions.ReleaseObject(row)
 
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateAutoEnable - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateAutoEnable - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -355,7 +355,7 @@ Partial Public Class BaseManager
 
         Try
             'Log initial PopulateMyVoteAutoEnable of Base
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateMyVoteAutoEnable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateMyVoteAutoEnable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             For Each row In CommonVariableDeclaration.MyVoteBaseSettingsDataTable.Rows
                 'Check if the base is available or not
@@ -374,10 +374,10 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateMyVoteAutoEnable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateMyVoteAutoEnable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
             Common_Functions.ReleaseObject(row)
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateMyVoteAutoEnable -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateMyVoteAutoEnable -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -386,7 +386,7 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub PopulateEthernetBasePanel()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateEthernetBasePanel -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateEthernetBasePanel -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             ' Recorded before UpdateControls, which receives the same value.
             lastProVoteSelection = "ProVoteEthernet"
@@ -394,9 +394,9 @@ Partial Public Class BaseManager
             UpdateControls(lastProVoteSelection)
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.PopulateEthernetBasePanel - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.PopulateEthernetBasePanel - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateEthernetBasePanel -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.PopulateEthernetBasePanel -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -406,7 +406,7 @@ Partial Public Class BaseManager
     Private Sub CheckAndSetDetectedBasesDataSource(ByRef dataTableObj As DataTable)
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.CheckAndSetDetectedBasesDataSource -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.CheckAndSetDetectedBasesDataSource -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ' The grid is rebound only when it holds a different table instance. This avoids
             ' resetting the bound grid on every activation.
             If tdgvDetectedBases.DataSource Is Nothing OrElse Not tdgvDetectedBases.DataSource.Equals(dataTableObj) Then
@@ -415,9 +415,9 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.CheckAndSetDetectedBasesDataSource - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.CheckAndSetDetectedBasesDataSource - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.CheckAndSetDetectedBasesDataSource -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.CheckAndSetDetectedBasesDataSource -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -434,7 +434,7 @@ Partial Public Class BaseManager
     Private Sub btnTestKeypads_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTestKeypads.Click
         Try
             'Log initial testing keypad base
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnTestKeypads_Click - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnTestKeypads_Click - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             tblDetectedBaseContainer.BackgroundImage = Nothing
             testAreaVisible = tblTestArea.Visible
 
@@ -464,9 +464,9 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnTestKeypads_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnTestKeypads_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnTestKeypads_Click - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnTestKeypads_Click - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -478,7 +478,7 @@ Partial Public Class BaseManager
     Public Sub TestKepads_OnKeypadResponse(ByVal pollID As String, ByVal COMPortName As String, ByVal baseID As Long, ByVal baseAddress As Long, ByVal KeypadAddress As Long, ByVal KeypadSerialNumber As Long, ByVal TimeStamp As Long, ByVal batteryLevel As Long, ByVal firmwareVersionMajor As Long, ByVal firmwareVersionMinor As Long, ByVal UserData0 As String)
         Try
             'Log initial KeyPad Response
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.TestKepads_OnKeypadResponse - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.TestKepads_OnKeypadResponse - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             ' Labels are looked up by name, e.g. keypad address 17 gives "lbl17". The pollID
             ' argument is not compared with the field, so any keypad response matching a label is
@@ -491,10 +491,10 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.TestKepads_OnKeypadResponse - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.TestKepads_OnKeypadResponse - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.TestKepads_OnKeypadResponse" & " - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.TestKepads_OnKeypadResponse" & " - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -506,7 +506,7 @@ Partial Public Class BaseManager
         Dim lblKeypad As Label = Nothing
         Try
             'Log initial FindLabelControlInGrid
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.FindLabelControlInGrid - " & " Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.FindLabelControlInGrid - " & " Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ' The string indexer returns Nothing when no control has that name, so addresses
             ' outside the populated range are ignored. A control with that name that is not a
             ' Label makes CType throw, and Nothing is returned.
@@ -514,10 +514,10 @@ Partial Public Class BaseManager
 
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.TestKepads_OnKeypadResponse - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.TestKepads_OnKeypadResponse - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.FindLabelControlInGrid" & " - " & " End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.FindLabelControlInGrid" & " - " & " End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         Return lblKeypad
 
@@ -530,7 +530,7 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub DetectingBase()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.DetectingBase -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.DetectingBase -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             Control.CheckForIllegalCrossThreadCalls = False
             ' Order matters: a still-running detection thread is stopped before the grid is
             ' cleared, and only then is a new thread started. This keeps a single detection thread
@@ -540,9 +540,9 @@ Partial Public Class BaseManager
             threadDetectBase = New Thread(AddressOf DetectingBaseThread)
             threadDetectBase.Start()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.DetectingBase - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.DetectingBase - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.DetectingBase -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.DetectingBase -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -552,14 +552,14 @@ Partial Public Class BaseManager
 
         Try
             'Log Initial AutoConnectMyVote
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnectMyVote -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnectMyVote -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             Common_Functions.BaseControllerObject.ConnectAllMyVoteBases()
         Catch ex As Exception
             'Log exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnectMyVote - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnectMyVote - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
         ' Log Final AutoConnectMyVote
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnectMyVote -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.AutoConnectMyVote -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 

@@ -7,7 +7,7 @@ Partial Public Class BaseManager
 
     Private Sub btnDeviceMgr_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDeviceMgr.Click
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDeviceMgr_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDeviceMgr_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' A bare file name goes through the shell, which finds devmgmt.msc through its file
             ' association.
@@ -19,11 +19,11 @@ Partial Public Class BaseManager
                 ' C:\Windows\System32\devmgmt.msc. Both log writes record the first exception.
                 Process.Start(Environment.GetFolderPath(Environment.SpecialFolder.System) + "\devmgmt.msc")
             Catch ex As Exception
-                CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnDeviceMgr_Click - inner Exception: " & exp.Message & "   -    Details: " & exp.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnDeviceMgr_Click - inner Exception: " & exp.Message & "   -    Details: " & exp.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             End Try
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnDeviceMgr_Click - Exception: " & exp.Message & "   -    Details: " & exp.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnDeviceMgr_Click - Exception: " & exp.Message & "   -    Details: " & exp.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDeviceMgr_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDeviceMgr_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -32,7 +32,7 @@ Partial Public Class BaseManager
     ''' </summary>
     Public Sub RefreshAllBases()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.RefreshAllBases -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.RefreshAllBases -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' All four settings tables are emptied before disconnecting and reconnecting. Rows
             ' from an earlier detection therefore do not remain in them.
@@ -66,9 +66,9 @@ Partial Public Class BaseManager
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.RefreshAllBases - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.RefreshAllBases - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.RefreshAllBases -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.RefreshAllBases -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -77,7 +77,7 @@ Partial Public Class BaseManager
     Private Sub btnAdvOption_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdvOption.Click
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnAdvOption_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnAdvOption_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             If tdgvDetectedBases.RowCount > 0 Then
                 If selectedBaseType = BaseType.MyVote Then
@@ -105,9 +105,9 @@ Partial Public Class BaseManager
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnAdvOption_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.btnAdvOption_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnAdvOption_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnAdvOption_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -117,16 +117,16 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub BaseManager_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Paint -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Paint -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' This runs on every repaint of the form, so each paint resizes all grid columns and
             ' rows and writes four log lines.
             ResizeSelectedDGVCols()
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.BaseManager_Paint - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.BaseManager_Paint - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Paint -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_Paint -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -135,7 +135,7 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub BaseManager_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_KeyPress -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_KeyPress -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' Esc arrives as KeyChar 27, which equals Keys.Escape (27), so the character code can
             ' be compared with the key value.
@@ -144,9 +144,9 @@ Partial Public Class BaseManager
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_KeyPress - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_KeyPress - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_KeyPress -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.BaseManager_KeyPress -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -154,7 +154,7 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub EnableDisableAdvanceAndTestBtns()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.EnableDisableAdvanceAndTestBtns -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.EnableDisableAdvanceAndTestBtns -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             If tdgvDetectedBases.RowCount > 0 Then
                 ' Any Enjoy settings row disables advanced options, even when bases of other types
@@ -171,9 +171,9 @@ Partial Public Class BaseManager
                 btnTestKeypads.Enabled = False
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.EnableDisableAdvanceAndTestBtns - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.EnableDisableAdvanceAndTestBtns - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.EnableDisableAdvanceAndTestBtns -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.EnableDisableAdvanceAndTestBtns -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -181,20 +181,20 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub ResizeSelectedDGVCols()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ResizeSelectedDGVCols -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ResizeSelectedDGVCols -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             tdgvDetectedBases.AutoResizeColumns()
             tdgvDetectedBases.AutoResizeRows()
             tdgvDetectedBases.Refresh()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.ResizeSelectedDGVCols - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.ResizeSelectedDGVCols - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ResizeSelectedDGVCols -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.ResizeSelectedDGVCols -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     Private Sub tdgvDetectedBases_RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles tdgvDetectedBases.RowsAdded
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.tdgvDetectedBases_RowsAdded -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.tdgvDetectedBases_RowsAdded -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' Every row is recoloured, not only the added ones, so each add walks the whole grid.
             ' A Nothing status value throws here and is caught below, which leaves the later rows
@@ -214,9 +214,9 @@ Partial Public Class BaseManager
             Next
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.tdgvDetectedBases_RowsAdded - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In BaseManager.tdgvDetectedBases_RowsAdded - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.tdgvDetectedBases_RowsAdded -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.tdgvDetectedBases_RowsAdded -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -224,19 +224,19 @@ Partial Public Class BaseManager
     ''' </summary>
     Private Sub timerRefreshEnable_Tick(sender As Object, e As EventArgs)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.timerRefreshEnable_Tick -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.timerRefreshEnable_Tick -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             btnRefreshList.Enabled = True
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.timerRefreshEnable_Tick - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.timerRefreshEnable_Tick - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.timerRefreshEnable_Tick -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.timerRefreshEnable_Tick -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     Private Sub btnDisablePVC_Click(sender As Object, e As EventArgs) Handles btnDisablePVC.Click
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDisablePVC_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDisablePVC_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             Dim folder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\Meridia"
             If Not Directory.Exists(folder) Then
@@ -261,15 +261,15 @@ Partial Public Class BaseManager
             ' This stays disabled until something outside this method enables it again.
             btnDisablePVC.Enabled = False
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In Basemanager.btnDisablePVC_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In Basemanager.btnDisablePVC_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDisablePVC_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnDisablePVC_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     Private Sub btnRecoverAPI_Click(sender As Object, e As EventArgs) Handles btnRecoverAPI.Click
         Try
             Dim thisAddInObj As ThisAddIn = Globals.ThisAddIn
-            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnRecoverAPI_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnRecoverAPI_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             'base controler object needs to set to new obj
             Common_Functions.BaseControllerObject = Common_Functions.APIRecoveryAgentObj.RecoverMeridiaAPI()
 
@@ -280,12 +280,12 @@ Partial Public Class BaseManager
             btnRecoverAPI.Enabled = False
 
             'bind event newly created object
-            RemoveHandler Common_Functions.APIRecoveryAgentObj.OnMeridiaAPICrashed, AddressOf thisAddInObj.OnAPICrashedHandler
-            AddHandler Common_Functions.APIRecoveryAgentObj.OnMeridiaAPICrashed, AddressOf thisAddInObj.OnAPICrashedHandler
+            RemoveHandler Common_Functions.APIRecoveryAgentObj.OnTalronoAPICrashed, AddressOf thisAddInObj.OnAPICrashedHandler
+            AddHandler Common_Functions.APIRecoveryAgentObj.OnTalronoAPICrashed, AddressOf thisAddInObj.OnAPICrashedHandler
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" In Basemanager.btnRecoverAPI_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" In Basemanager.btnRecoverAPI_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnRecoverAPI_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseManager.btnRecoverAPI_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>

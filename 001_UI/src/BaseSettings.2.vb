@@ -153,6 +153,52 @@ Partial Public Class BaseSettings
         Log.WriteMessage(" BaseSettings.UpdateControls -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
+    ' The panel of each base type is shown through UpdateControls, as in BaseManager. The serial
+    ' and ethernet panels also record themselves as the last ProVote selection.
+    Private Sub PopulateMyVotePanel()
+        Log.WriteMessage(" BaseSettings.PopulateMyVotePanel -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+        UpdateControls("MyVoteUsb")
+        Log.WriteMessage(" BaseSettings.PopulateMyVotePanel -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+    End Sub
+
+    Private Sub PopulateEnjoyPanel()
+        Log.WriteMessage(" BaseSettings.PopulateEnjoyPanel -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+        UpdateControls("EnjoyUsb")
+        Log.WriteMessage(" BaseSettings.PopulateEnjoyPanel -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+    End Sub
+
+    Private Sub PopulateSerialBasePanel()
+        Log.WriteMessage(" BaseSettings.PopulateSerialBasePanel -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+        lastProVoteSelection = "ProVoteUsb"
+        UpdateControls(lastProVoteSelection)
+        Log.WriteMessage(" BaseSettings.PopulateSerialBasePanel -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+    End Sub
+
+    Private Sub PopulateEthernetBasePanel()
+        Log.WriteMessage(" BaseSettings.PopulateEthernetBasePanel -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+        lastProVoteSelection = "ProVoteEthernet"
+        UpdateControls(lastProVoteSelection)
+        Log.WriteMessage(" BaseSettings.PopulateEthernetBasePanel -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+    End Sub
+
+    ' Shows each ethernet base's AutoEnable value in the combo column (cell 1) of its grid row.
+    Private Sub PopulateAutoEnable()
+        Dim count As Integer = 0
+        Try
+            Log.WriteMessage(" BaseSettings.PopulateAutoEnable -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+            For Each row As DataRow In EthernetBaseSettingsDataTable.Rows
+                If count < EthernetDataGridView.Rows.Count Then
+                    EthernetDataGridView.Rows(count).Cells(1).Value = row("AutoEnable")
+                    count = count + 1
+                End If
+            Next
+            EthernetDataGridView.Refresh()
+        Catch ex As Exception
+            Log.WriteMessage(" BaseSettings.PopulateAutoEnable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+        End Try
+        Log.WriteMessage(" BaseSettings.PopulateAutoEnable -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
+    End Sub
+
     'Used to Change highlight for MyVote Button
     Private Sub HighLightMyVoteButton()
         Try

@@ -14,15 +14,15 @@ Partial Public Class BaseSettings
 
     Private Sub DisableEthernetButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DisableEthernetButton.Click
         Try
-            Log.WriteMessage(" BaseSettings.DisableEthernetButton_Click -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.DisableEthernetButton_Click -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' The action name must match one of the names RemoveOrDisableOrEnableEthernet compares
             ' against.
             Me.RemoveOrDisableOrEnableEthernet("DisableEthernet")
         Catch ex As Exception
-            Log.WriteMessage(" BaseSettings.DisableEthernetButton_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.DisableEthernetButton_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             MessageBox.Show("Disable Ethernet Button Click", "New Base Settings Dialog", MessageBoxButtons.OK)
         End Try
-        Log.WriteMessage(" BaseSettings.DisableEthernetButton_Click -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" BaseSettings.DisableEthernetButton_Click -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
 #End Region
@@ -35,7 +35,7 @@ Partial Public Class BaseSettings
         TopLevelControl.Cursor = Cursors.WaitCursor
         Dim actionCompleted As Boolean = False
         Try
-            Log.WriteMessage(" BaseSettings.MyVoteUsb -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.MyVoteUsb -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' action is only compared when isComboEnabled is True, and that only happens after one
             ' of the prompts has set it.
             Dim action As DialogResult
@@ -66,7 +66,7 @@ Partial Public Class BaseSettings
                         row("Status") = "Disabled"
                     Next
                 Else
-                    Log.WriteMessage(" BaseSettings.MyVoteUsb -  Return ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                    Log.WriteMessage(" BaseSettings.MyVoteUsb -  Return ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                     Return False
                 End If
             End If
@@ -95,11 +95,11 @@ Partial Public Class BaseSettings
             ' The cursor is reset before the modal error box so the box does not show over a wait
             ' cursor. Finally resets it again on every path.
             TopLevelControl.Cursor = Cursors.Default
-            Log.WriteMessage(" BaseSettings.MyVoteUsb - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.MyVoteUsb - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             MessageBox.Show("MyVotePictureBox Click", "Base Settings Dialog", MessageBoxButtons.OK)
         Finally
             TopLevelControl.Cursor = Cursors.Default
-            Log.WriteMessage(" BaseSettings.MyVoteUsb -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.MyVoteUsb -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
         ' True only when the panel was populated. A declined prompt or an exception gives False.
         Return actionCompleted
@@ -111,7 +111,7 @@ Partial Public Class BaseSettings
         TopLevelControl.Cursor = Cursors.WaitCursor
         Dim actionCompleted As Boolean = False
         Try
-            Log.WriteMessage(" BaseSettings.EnjoyUsb -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.EnjoyUsb -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Dim action As DialogResult
             'ProVote com ports connected
             If (CheckIfCOMPortConnected()) Then
@@ -137,7 +137,7 @@ Partial Public Class BaseSettings
                         row("Status") = "Disabled"
                     Next
                 Else
-                    Log.WriteMessage(" BaseSettings.EnjoyUsb -  Return ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                    Log.WriteMessage(" BaseSettings.EnjoyUsb -  Return ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                     Return False
                 End If
             End If
@@ -157,11 +157,11 @@ Partial Public Class BaseSettings
             actionCompleted = True
         Catch ex As Exception
             TopLevelControl.Cursor = Cursors.Default
-            Log.WriteMessage(" BaseSettings.EnjoyUsb - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.EnjoyUsb - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             MessageBox.Show("EnjoyPictureBox Click", "Base Settings Dialog", MessageBoxButtons.OK)
         Finally
             TopLevelControl.Cursor = Cursors.Default
-            Log.WriteMessage(" BaseSettings.EnjoyUsb -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.EnjoyUsb -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
         Return actionCompleted
     End Function
@@ -178,7 +178,7 @@ Partial Public Class BaseSettings
     Private Function ProVoteUsb() As Boolean
 
         Try
-            Log.WriteMessage(" BaseSettings.ProVoteUsb -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteUsb -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             ' Each other kind gets its own prompt, in the order Ethernet, MyVote, Enjoy. Declining
             ' a later prompt returns False, but rows already marked Disabled by earlier answers
@@ -190,7 +190,7 @@ Partial Public Class BaseSettings
                             row("Status") = "Disabled"
                         Next
                     Else
-                        Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 1 ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                        Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 1 ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                         Return False
                     End If
 
@@ -202,7 +202,7 @@ Partial Public Class BaseSettings
                             row("Status") = "Disabled"
                         Next
                     Else
-                        Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 2 ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                        Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 2 ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                         Return False
                     End If
                 End If
@@ -213,7 +213,7 @@ Partial Public Class BaseSettings
                             row("Status") = "Disabled"
                         Next
                     Else
-                        Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 3 ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                        Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 3 ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                         Return False
                     End If
 
@@ -247,11 +247,11 @@ Partial Public Class BaseSettings
                 PopulateSerialBasePanel()
 
             End If
-            Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 4 End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 4 End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Return True
         Catch ex As Exception
-            Log.WriteMessage(" BaseSettings.ProVoteUsb - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
-            Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 5 from Exception ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteUsb - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteUsb -  Return 5 from Exception ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Return False
         End Try
     End Function
@@ -264,7 +264,7 @@ Partial Public Class BaseSettings
     Private Function ProVoteEthernet() As Boolean
         TopLevelControl.Cursor = Cursors.WaitCursor
         Try
-            Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             If selectedBaseType <> BaseType.ProVoteEthernet Then
 
@@ -276,7 +276,7 @@ Partial Public Class BaseSettings
                         Next
 
                     Else
-                        Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Return 1 ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                        Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Return 1 ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                         Return False
                     End If
                 End If
@@ -287,7 +287,7 @@ Partial Public Class BaseSettings
                             row("Status") = "Disabled"
                         Next
                     Else
-                        Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Return 2 ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                        Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Return 2 ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
                         Return False
                     End If
                 End If
@@ -313,14 +313,14 @@ Partial Public Class BaseSettings
             End If
             lastProVoteSelection = "ProVoteEthernet"
             UpdateControls(lastProVoteSelection)
-            Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Return 3 ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteEthernet -  Return 3 ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Return True
         Catch ex As Exception
-            Log.WriteMessage(" BaseSettings.ProVoteEthernet - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteEthernet - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             MessageBox.Show("Ethernet Click", "Base Settings Dialog", MessageBoxButtons.OK)
         Finally
             TopLevelControl.Cursor = Cursors.Arrow
-            Log.WriteMessage(" BaseSettings.ProVoteEthernet -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.ProVoteEthernet -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Function
 
@@ -342,7 +342,7 @@ Partial Public Class BaseSettings
         Dim row As DataRow = Nothing
         Try
 
-            Log.WriteMessage(" BaseSettings.RefreshBaseSettings -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.RefreshBaseSettings -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' This runs backwards so removing a row does not shift the indexes still to be
             ' visited. Each base is disconnected before its row is removed.
             For i = COMBaseSettingsDataTable.Rows.Count - 1 To 0 Step -1
@@ -360,10 +360,10 @@ Partial Public Class BaseSettings
             BaseControllerObject.ConnectAllProVoteBases()
 
         Catch ex As Exception
-            Log.WriteMessage("RefreshBaseSettings - Exception: " & ex.Message & "        Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage("RefreshBaseSettings - Exception: " & ex.Message & "        Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             Me.Cursor = Cursors.Default
-            Log.WriteMessage(" BaseSettings.RefreshBaseSettings -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.RefreshBaseSettings -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
 
 
@@ -388,7 +388,7 @@ Partial Public Class BaseSettings
 
         Try
 
-            Log.WriteMessage(" BaseSettings.RemoveOrDisableOrEnableEthernet -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.RemoveOrDisableOrEnableEthernet -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' This runs backwards because removing a data row shrinks the bound grid while the
             ' loop is running.
             For i = EthernetDataGridView.Rows.Count - 1 To 0 Step -1
@@ -447,14 +447,14 @@ Partial Public Class BaseSettings
             Next
 
         Catch ex As Exception
-            Log.WriteMessage(" BaseSettings.RemoveOrDisableOrEnableEthernet - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.RemoveOrDisableOrEnableEthernet - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             MessageBox.Show("Remove OrElse Disable OrElse Enable Ethernet", "New Base Settings Dialog", MessageBoxButtons.OK)
         Finally
             ReleaseObject(row)
             ReleaseObject(dtBaseRow)
             ' This runs on every path, including when the wait window was never shown.
             progressStatus.EndWaitMessage()
-            Log.WriteMessage(" BaseSettings.RemoveOrDisableOrEnableEthernet -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" BaseSettings.RemoveOrDisableOrEnableEthernet -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
 
     End Sub

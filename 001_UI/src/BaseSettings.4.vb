@@ -292,7 +292,7 @@ Partial Public Class BaseSettings
                         For Each row In EthernetDataGridView.Rows
                             'After PowerPoint is open for a long time, EthernetDataGridView.Rows.Count can be 0 when moving to Last Slide
                             If EthernetDataGridView.Rows.Count <> 0 AndAlso row.Cells("IPAddress").Value.ToString = ConnectedIPAddress Then
-                                row.Cells("PollingGroups").Value = PollingGroupString(PollingGroups)
+                                row.Cells("PollingGroups").Value = BaseManager.PollingGroupString(PollingGroups)
                                 Exit For
                             End If
                         Next
@@ -302,7 +302,7 @@ Partial Public Class BaseSettings
                         drBaseSettings("BaseID") = BaseID.ToString()
                         drBaseSettings("BaseAddress") = BaseAddress.ToString()
                         drBaseSettings("BaseSerial") = baseSerialNumber
-                        drBaseSettings("PollingGroups") = PollingGroupString(PollingGroups)
+                        drBaseSettings("PollingGroups") = BaseManager.PollingGroupString(PollingGroups)
                         drBaseSettings("Status") = "Enabled"
 
                         ' Only bases connected while reading the saved list get their stored

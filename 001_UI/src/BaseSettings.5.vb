@@ -458,7 +458,7 @@ Partial Public Class BaseSettings
             ' A COM port already listed only gets its PollingGroups and Status refreshed. BaseID,
             ' BaseAddress and BaseSerial keep the values from the first report.
             If oROws.Length > 0 Then
-                oROws(0).Item("PollingGroups") = PollingGroupString(PollingGroups)
+                oROws(0).Item("PollingGroups") = BaseManager.PollingGroupString(PollingGroups)
                 bDuplicate = True
                 If IsBaseActive Then
                     oROws(0).Item("Status") = "Enabled"
@@ -474,7 +474,7 @@ Partial Public Class BaseSettings
                     oRow.Item("BaseName") = COMPortName
                     oRow.Item("BaseID") = BaseID.ToString
                     oRow.Item("BaseAddress") = BaseAddress.ToString
-                    oRow.Item("PollingGroups") = PollingGroupString(PollingGroups)
+                    oRow.Item("PollingGroups") = BaseManager.PollingGroupString(PollingGroups)
                     oRow.Item("BaseSerial") = BaseSerialNumber
                     If IsBaseActive Then
                         oRow.Item("Status") = "Enabled"

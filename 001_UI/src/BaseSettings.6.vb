@@ -20,7 +20,7 @@ Partial Public Class BaseSettings
         Dim slideShowRunning As Boolean = False
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.Enjoy_OnBaseProperties_Base -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.Enjoy_OnBaseProperties_Base -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ppApplication = PowerPointWrapper.GetPowerPointApplicationObject()
             Try
                 ' Reading ActivePresentation or SlideShowWindow throws when no presentation or no
@@ -58,7 +58,7 @@ Partial Public Class BaseSettings
                     newBaseRow.Item("BaseName") = portAddress
                     newBaseRow.Item("BaseID") = BaseID.ToString()
                     newBaseRow.Item("BaseAddress") = BaseAddress.ToString()
-                    newBaseRow.Item("PollingGroups") = PollingGroupString(PollingGroups)
+                    newBaseRow.Item("PollingGroups") = BaseManager.PollingGroupString(PollingGroups)
                     newBaseRow.Item("BaseSerial") = baseSerialNumber
                     If monitoringState Then
                         newBaseRow.Item("Status") = "Enabled"
@@ -84,10 +84,10 @@ Partial Public Class BaseSettings
 
             CommonVariableDeclaration.Log.WriteMessage("Enjoy_OnBaseProperties_Base - " & _
                             "Exception: " & ex.Message & "        Details: " & ex.StackTrace, _
-                            MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                            TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.Enjoy_OnBaseProperties_Base -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.Enjoy_OnBaseProperties_Base -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     ''' <summary>
@@ -96,7 +96,7 @@ Partial Public Class BaseSettings
     ''' </summary>
     Private Sub BaseSettings_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.BaseSettings_Activated -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.BaseSettings_Activated -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             PopulateAutoEnable()
 
             ' In advanced mode nothing is repopulated on activation.
@@ -138,13 +138,13 @@ Partial Public Class BaseSettings
             End If
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.BaseSettings_Activated - " & _
-                "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             MessageBox.Show("Base Setting Dialog Activated", "New Base Settings Dialog", MessageBoxButtons.OK)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.BaseSettings_Activated -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.BaseSettings_Activated -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     ''' <summary>
@@ -155,7 +155,7 @@ Partial Public Class BaseSettings
     Private Sub NewBaseSettingsDialog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
 
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.NewBaseSettingsDialog_FormClosing -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.NewBaseSettingsDialog_FormClosing -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             EthernetDataGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
             EthernetDataGridView.EndEdit()
 
@@ -165,10 +165,10 @@ Partial Public Class BaseSettings
 
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.NewBaseSettingsDialog_FormClosing - " & _
-                "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.NewBaseSettingsDialog_FormClosing -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.NewBaseSettingsDialog_FormClosing -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     ''' <summary>
@@ -176,7 +176,7 @@ Partial Public Class BaseSettings
     ''' </summary>
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.OnKeyDown -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.OnKeyDown -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             MyBase.OnKeyDown(e)
             If e.KeyCode = Keys.Escape Then
                 EthernetDataGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
@@ -186,10 +186,10 @@ Partial Public Class BaseSettings
             End If
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.OnKeyDown - " & _
-                "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.OnKeyDown -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.OnKeyDown -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     ''' <summary>
@@ -221,7 +221,7 @@ Partial Public Class BaseSettings
 
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.AutoConnectMyVote - " & _
-                "Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
 
@@ -236,7 +236,7 @@ Partial Public Class BaseSettings
 
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.AutoConnectEnjoy - " & _
-                "Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
 
@@ -335,7 +335,7 @@ Partial Public Class BaseSettings
         Catch ex As Exception
 
             CommonVariableDeclaration.Log.WriteMessage(" NewBaseSettingsDialog.WriteXMLForEthernet - " & _
-                "Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ReleaseObject(document)
             ReleaseObject(declaration)
@@ -420,7 +420,7 @@ Partial Public Class BaseSettings
         Catch ex As Exception
 
             CommonVariableDeclaration.Log.WriteMessage(" In NewBaseSettingsDialog.ReadXMLForEthernet - " & _
-                    "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                    "Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
 
     End Sub
@@ -446,7 +446,7 @@ Partial Public Class BaseSettings
     Private Sub MyVote_BaseConfig(ByVal BaseID As Long, ByVal BaseChannel As Long, ByVal KeyIDMin As Long, ByVal KeyIDMax As Long, ByVal RFPower As Long)
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.MyVote_BaseConfig -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.MyVote_BaseConfig -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             Dim rowQuery As String = String.Format("BaseID='{0}'", BaseID.ToString())
             Dim selectedRows() As DataRow = MyVoteBaseSettingsDataTable.Select(rowQuery)
@@ -501,10 +501,10 @@ Partial Public Class BaseSettings
 
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.MyVote_BaseConfig - " & _
-                "Exception: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.MyVote_BaseConfig -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.MyVote_BaseConfig -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
     End Sub
 
@@ -512,7 +512,7 @@ Partial Public Class BaseSettings
         Try
 
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click - " & _
-                "Start ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Start ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.TopLevelControl.Cursor = Cursors.WaitCursor
             lblBaseDetectingStatus.Text = BASE_DETECTING
 
@@ -548,11 +548,11 @@ Partial Public Class BaseSettings
 
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click - " & _
-                "Exception: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ' The cursor is restored even when detection throws.
             Me.TopLevelControl.Cursor = Cursors.Default
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Sub
 
@@ -560,7 +560,7 @@ Partial Public Class BaseSettings
         Try
 
             CommonVariableDeclaration.Log.WriteMessage(" BaseSeetings.btnEnjoyConnect_Click - " & _
-                "Start ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Start ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.TopLevelControl.Cursor = Cursors.WaitCursor
             lblBaseDetectingStatus.Text = BASE_DETECTING
             btnRefreshAll.Enabled = False
@@ -593,27 +593,27 @@ Partial Public Class BaseSettings
 
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click - " & _
-                "Exception: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+                "Exception: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ' The cursor is restored even when detection throws.
             Me.TopLevelControl.Cursor = Cursors.Default
-            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteConnect_Click -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Sub
 
     Private Sub btnMyVoteEnable_Click(sender As Object, e As EventArgs) Handles btnMyVoteEnable.Click
 
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteEnable_Click -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteEnable_Click -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         EnableOrDisableMyVote("Enable")
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteEnable_Click -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteEnable_Click -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
     End Sub
 
     Private Sub btnMyVoteDisable_Click(sender As Object, e As EventArgs) Handles btnMyVoteDisable.Click
 
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteDisable_Click -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteDisable_Click -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         EnableOrDisableMyVote("Disable")
-        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteDisable_Click -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" BaseSettings.btnMyVoteDisable_Click -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
     End Sub
 

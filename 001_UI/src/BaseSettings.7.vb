@@ -1,7 +1,7 @@
 Imports System.Net.NetworkInformation
 Imports System.Threading
 Imports DraneTo
-Imports MeridiaEnum
+Imports TalronoEnum
 Imports System.Timers
 
 Partial Public Class BaseSettings

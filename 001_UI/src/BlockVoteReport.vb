@@ -113,7 +113,7 @@ Public Class BlockVoteReport
                         key = PowerPointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").value & "_" & "TeamMembersDataTable"
                         TeamMembersDt = CommonVariableDeclaration.GlobalDataSet.Tables(key)
                         Common_Functions.FetchDataTableFromGlobalDataSet(TeamMemberTable, TeamMembersDt)
-                        Dim ElectionQuestion As ESOL.Question = Common_Functions.GetQuestion(TagString, PresentationID)
+                        Dim ElectionQuestion As Question = Common_Functions.GetQuestion(TagString, PresentationID)
                         If ElectionQuestion IsNot Nothing Then
                             'Get the Question
                             Dim QuestionHeading As String = ""
@@ -191,9 +191,9 @@ Public Class BlockVoteReport
 
                             Dim DivisorValue As String = CommonVariableDeclaration.publicFunctionObject.GetSettingValue(ElectionQuestion.slideID, "multipleResponseDivisor")
 
-                            Dim AnswerList As List(Of ESOL.Answer) = Common_Functions.GetAnswerList(ElectionQuestion.slideID, PresentationID)
+                            Dim AnswerList As List(Of Answer) = Common_Functions.GetAnswerList(ElectionQuestion.slideID, PresentationID)
 
-                            Dim KeypadResponseList As List(Of ESOL.ResponseSlide) = Common_Functions.GetSlideResponses(ElectionQuestion.slideID, PresentationID)
+                            Dim KeypadResponseList As List(Of ResponseSlide) = Common_Functions.GetSlideResponses(ElectionQuestion.slideID, PresentationID)
 
                             ' Counts every response for the slide, including any that match no
                             ' answer option. The Total in column C can therefore exceed the sum of

@@ -16,7 +16,7 @@ Public Class ChartFactory
             graph = Activator.CreateInstance(System.Reflection.Assembly.GetExecutingAssembly().GetType("UI." & graphType & "Chart"))
 
         Catch ex As Exception
-            Log.WriteMessage(" GraphFactory.GetChartObject - Exception1: " & ex.Message & "       Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" GraphFactory.GetChartObject - Exception1: " & ex.Message & "       Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             Log.DoLogging(" ChartFactory.GetChartObject- End: ")
         End Try

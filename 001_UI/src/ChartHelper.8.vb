@@ -7,7 +7,6 @@ Imports Microsoft.Office.Interop
 Imports Talrono
 Imports mshtml
 Imports System.Data
-Imports System.Drawing.SolidBrush
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Graphics
 Imports System.Linq

@@ -42,6 +42,7 @@ Module CommonVariableDeclaration
     ' Common Global Variables
 
     Public APPLICATION_NAME As String = "EZ-VOTE"
+    Public Const BLANK_STR As String = ""
     ''' <summary>
     ''' Non-generic ArrayList: items are stored as Object, so value types are boxed and readers must
     ''' cast.

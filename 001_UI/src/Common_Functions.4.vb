@@ -17,7 +17,7 @@ Partial Module Common_Functions
         Dim Answer As Answer = Nothing
         Try
             Log.WriteMessage(" Common Functions.GetAnswer - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
-            Answer = (From sld As Answer In lstAnswers Where sld.QuestionSlideIndex = slideId And sld.AnswerIndex = answerId Select sld).FirstOrDefault
+            Answer = (From sld As Answer In lstAnswers Where sld.slideID = slideId And sld.answerID = answerId Select sld).FirstOrDefault
         Catch ex As Exception
             Log.WriteMessage(" Common Functions.GetAnswer - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
         End Try

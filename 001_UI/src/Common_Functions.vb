@@ -291,18 +291,18 @@ Partial Module Common_Functions
             For Each removedPPSlide As PPSlide In lstRemovedSlides
                 ' All per-question data is keyed by PresentationID followed by PPSlideID, e.g.
                 ' "abc" + "260" gives "abc260". Removals here must build the key the same way.
-                lstAnswers.RemoveAll(Function(s) s.QuestionID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
-                lstResponseSlide.RemoveAll(Function(s) s.PPSlideID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
+                lstAnswers.RemoveAll(Function(s) s.PresentationID + s.slideID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
+                lstResponseSlide.RemoveAll(Function(s) s.PresentationID + s.slideID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
 
                 ' The question is read before lstQuestions.RemoveAll below, so removedQuestionList
                 ' still receives it. With no match, Nothing is added. With more than one match,
                 ' SingleOrDefault throws and the remaining slides are left untouched, while
                 ' earlier ones stay removed.
                 existingQue = (From q As Question In lstQuestions
-                               Where q.PowerpointID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID).SingleOrDefault
+                               Where q.PresentationID + q.slideID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID).SingleOrDefault
                 removedQuestionList.Add(existingQue)
-                lstQuestions.RemoveAll(Function(s) s.PowerpointID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
-                lstTeamScores.RemoveAll(Function(s) s.QuestionID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
+                lstQuestions.RemoveAll(Function(s) s.PresentationID + s.slideID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
+                lstTeamScores.RemoveAll(Function(s) s.PresentationID + s.SlideID = removedPPSlide.PresentationID + removedPPSlide.PPSlideID)
                 ' lstPPSlides is changed inside the loop. The list passed in must therefore be a
                 ' separate list, such as the one from GetListOfSlidesRemoved, and not lstPPSlides
                 ' itself.

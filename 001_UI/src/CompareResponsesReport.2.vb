@@ -154,17 +154,17 @@ Partial Public Class CompareResponsesReport
                     Dim _responseList As List(Of ResponseSlide) = GetSlideResponses(QuestionBO.slideID, PresentationID)
                     ' By default percentages are taken over every response to this slide.
                     Dim responseDivisor As Integer = _responseList.Count
-                    ' This removes from this question's responses every team member whose
-                    ' ensembleName also appears in the other question's responses. rowCount > 1
+                    ' This removes from this question's responses every keypad that also
+                    ' appears in the other question's responses. rowCount > 1
                     ' means the second question is being processed, so it is compared with the
                     ' first; otherwise it is compared with the second.
                     If ob.IgnoreSingleVoters = True Then
                         Dim _firstQuestionResponseList As List(Of ResponseSlide) = GetSlideResponses(GetSlideIDByQuestionText(ob._firstQuestionString), PresentationID)
                         Dim _secondQuestionResponseList As List(Of ResponseSlide) = GetSlideResponses(GetSlideIDByQuestionText(ob._secondQuestionString), PresentationID)
                         If (rowCount > 1) Then
-                            Dim _sameResponses = _responseList.RemoveAll(Function(_responseSlide As ResponseSlide) _firstQuestionResponseList.Exists(Function(_response As ResponseSlide) _response.teamMember.ensembleName.Equals(_responseSlide.teamMember.ensembleName)))
+                            Dim _sameResponses = _responseList.RemoveAll(Function(_responseSlide As ResponseSlide) _firstQuestionResponseList.Exists(Function(_response As ResponseSlide) _response.keyPadSerialNumber.Equals(_responseSlide.keyPadSerialNumber)))
                         Else
-                            Dim _sameResponses = _responseList.RemoveAll(Function(_responseSlide As ResponseSlide) _secondQuestionResponseList.Exists(Function(_response As ResponseSlide) _response.teamMember.ensembleName.Equals(_responseSlide.teamMember.ensembleName)))
+                            Dim _sameResponses = _responseList.RemoveAll(Function(_responseSlide As ResponseSlide) _secondQuestionResponseList.Exists(Function(_response As ResponseSlide) _response.keyPadSerialNumber.Equals(_responseSlide.keyPadSerialNumber)))
                         End If
                         responseDivisor = _responseList.Count
                         ' Keeps the divisor at least 1 when filtering removes every response, so
@@ -177,7 +177,7 @@ Partial Public Class CompareResponsesReport
                     Dim _questionPercentages As New List(Of Integer)
                     For Each answer As Answer In _answerList
                         Dim answerResponses As List(Of ResponseSlide) = (From _response As ResponseSlide In _responseList
-                                                           Where _response.answerId = answer.answerID
+                                                           Where (Val(_response.responseAnswer) - 1).ToString() = answer.answerID
                                                            Select _response).ToList()
                         ' In keypad mode the shown percent is taken over the number of team
                         ' members rather than the number of responses.

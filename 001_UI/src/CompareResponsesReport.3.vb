@@ -63,7 +63,7 @@ Partial Public Class CompareResponsesReport
                     .LineStyle = XlLineStyle.xlContinuous
                     .Weight = XlBorderWeight.xlMedium
                 End With
-                ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                 ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Font.Bold = True
                 ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Value = "Responses"
                 ExcelSheet.Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
@@ -77,7 +77,7 @@ Partial Public Class CompareResponsesReport
                     .LineStyle = XlLineStyle.xlContinuous
                     .Weight = XlBorderWeight.xlMedium
                 End With
-                ExcelSheet.Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                ExcelSheet.Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                 ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Font.Bold = True
                 ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Value = "Answer Options"
                 ExcelSheet.Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
@@ -86,13 +86,13 @@ Partial Public Class CompareResponsesReport
                 ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Font.Bold = True
                 ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Value = "(Percent)"
                 ExcelSheet.Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
-                ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
 
                 ExcelSheet.Range(String.Concat("C", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                 ExcelSheet.Range(String.Concat("C", RowIndexInteger)).Font.Bold = True
                 ExcelSheet.Range(String.Concat("C", RowIndexInteger)).Value = "(Count)"
                 ExcelSheet.Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
-                ExcelSheet.Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                ExcelSheet.Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                 RowIndexInteger = RowIndexInteger + 1
 
                 publicFunctionObject = Common_Functions.GetPublicFunctionObject()
@@ -206,7 +206,7 @@ Partial Public Class CompareResponsesReport
 
                     Next
                     ExcelSheet.Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
-                    ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlRight
+                    ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlRight
                     ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                     ' A 0/0 division can come out as the text NaN%. It is replaced with 0% so the
                     ' column sum below still adds numbers.
@@ -220,7 +220,7 @@ Partial Public Class CompareResponsesReport
 
                     ExcelSheet.Range(String.Concat("C", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                     ExcelSheet.Range(String.Concat("C", RowIndexInteger)).Value = currentAnswerResponses.Count.ToString
-                    ExcelSheet.Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                    ExcelSheet.Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                     ExcelSheet.Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
                     SecondSlideAnswerList.Add(currentAnswerResponses.Count.ToString)
                     tempColumnIndexString = "A"
@@ -235,7 +235,7 @@ Partial Public Class CompareResponsesReport
                     ExcelSheet.Range(String.Concat(tempColumnIndexString, RowIndexInteger)).ColumnWidth = 45
                     ExcelSheet.Range(String.Concat(tempColumnIndexString, RowIndexInteger)).EntireColumn.WrapText = True
                     ExcelSheet.Range(String.Concat(tempColumnIndexString, RowIndexInteger)).Value = _Answer.answerText
-                    ExcelSheet.Range(String.Concat(tempColumnIndexString, RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                    ExcelSheet.Range(String.Concat(tempColumnIndexString, RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                     ExcelSheet.Range(String.Concat(tempColumnIndexString, RowIndexInteger)).Font.Bold = True
                     FirstSlideAnswerList.Add(_Answer.answerText)
                     rowcounter = rowcounter + 1
@@ -261,7 +261,7 @@ Partial Public Class CompareResponsesReport
                 ' Resets the running sum (Nothing is 0 for Double) so the next question's total
                 ' does not include this one.
                 PercentageSpendingTimeSum = Nothing
-                ExcelSheet.Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                ExcelSheet.Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                 ' Count of responses used for this question after any filtering. This is not the
                 ' sum of the per-answer counts when some responses match no answer.
                 ExcelSheet.Range(String.Concat("C", RowIndexInteger)).Value = slideResponses.Count.ToString
@@ -311,7 +311,7 @@ Partial Public Class CompareResponsesReport
 
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Font.Color = XlRgbColor.rgbRed
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Value = "Perspective Change"
-            ExcelSheet.Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+            ExcelSheet.Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Font.Bold = True
             RowIndexInteger = RowIndexInteger + 1
@@ -331,7 +331,7 @@ Partial Public Class CompareResponsesReport
                 .LineStyle = XlLineStyle.xlContinuous
                 .Weight = XlBorderWeight.xlMedium
             End With
-            ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+            ExcelSheet.Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
             ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Font.Bold = True
             ExcelSheet.Range(String.Concat("B", RowIndexInteger)).Value = "Responses"
             ExcelSheet.Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
@@ -344,7 +344,7 @@ Partial Public Class CompareResponsesReport
                 .LineStyle = XlLineStyle.xlContinuous
                 .Weight = XlBorderWeight.xlMedium
             End With
-            ExcelSheet.Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+            ExcelSheet.Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Font.Bold = True
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).Value = "Answer Options"
             ExcelSheet.Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
@@ -368,7 +368,7 @@ Partial Public Class CompareResponsesReport
                 With ExcelSheet
                     .Range(String.Concat("B", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                     .Range(String.Concat("B", RowIndexInteger)).Value = String.Concat(tempInt, "%")
-                    .Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlRight
+                    .Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlRight
                     .Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
                     .Range(String.Concat("C", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                     ' SecondSlideAnswerList and FirstSlideAnswerList collect entries for both
@@ -376,13 +376,13 @@ Partial Public Class CompareResponsesReport
                     ' question's entries, so this reads the second question's count and text. With
                     ' 4 answers per question, counter 0 reads index 4.
                     .Range(String.Concat("C", RowIndexInteger)).Value = SecondSlideAnswerList(tempTotalNumberOfAnswers + counter)
-                    .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                    .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                     .Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
 
 
                     .Range(String.Concat("A", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                     .Range(String.Concat("A", RowIndexInteger)).Value = FirstSlideAnswerList(tempTotalNumberOfAnswers + counter)
-                    .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                    .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                     .Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
                     .Range(String.Concat("A", RowIndexInteger)).Font.Bold = True
                 End With
@@ -392,16 +392,16 @@ Partial Public Class CompareResponsesReport
             Next
             With ExcelSheet
                 .Range(String.Concat("A", RowIndexInteger)).Font.Bold = True
-                .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                 .Range(String.Concat("A", RowIndexInteger)).Value = "TOTAL"
                 .Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
                 ' The totals are live SUM formulas over the rows just written, so they update if a
                 ' cell is edited in Excel.
                 .Range(String.Concat("B", RowIndexInteger)).Value = String.Concat("=Sum(B", firstRowIndexOfGraph, ":B", RowIndexInteger - 1, ")")
-                .Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlRight
+                .Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlRight
                 .Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
                 .Range(String.Concat("C", RowIndexInteger)).Value = String.Concat("=Sum(C", firstRowIndexOfGraph, ":C", RowIndexInteger - 1, ")")
-                .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                 .Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
                 .Range(String.Concat("A", RowIndexInteger, ":C", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                 .Range(String.Concat("A", RowIndexInteger, ":C", RowIndexInteger)).Interior.Color = RGB(217, 217, 217)
@@ -498,11 +498,11 @@ Partial Public Class CompareResponsesReport
                         ' "2x" marks voters who chose this same answer on both questions.
                         .Range(String.Concat("A", RowIndexInteger)).Value = String.Concat(PresentationAnswerTextList(_keyValue.Key), " 2x")
                         .Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
-                        .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlRight
+                        .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlRight
                         .Range(String.Concat("C", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                         .Range(String.Concat("C", RowIndexInteger)).Value = _keyValue.Value
                         .Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
-                        .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                        .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                         ' Running total of voters who kept their answer, written in the "Voted
                         ' Same 2x" total row.
                         personWhoDidntChange += _keyValue.Value
@@ -511,7 +511,7 @@ Partial Public Class CompareResponsesReport
                         ' Share of compared voters who chose this answer on both questions.
                         .Range(String.Concat("B", RowIndexInteger)).Value = FormatPercent(_keyValue.Value / totatRowsInt32, percentageDecimalPlaces)
                         .Range(String.Concat("B", RowIndexInteger)).EntireColumn.AutoFit()
-                        .Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Constants.xlRight
+                        .Range(String.Concat("B", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlRight
                     End With
                     RowIndexInteger += 1
 
@@ -566,7 +566,7 @@ Partial Public Class CompareResponsesReport
                     End With
                     .Range(String.Concat("C", RowIndexInteger)).Value = personWhoDidntChange
                     .Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
-                    .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                    .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
                     .Range(String.Concat("A", RowIndexInteger, ":C", RowIndexInteger + 1)).Interior.Color = RGB(217, 217, 217)
                     RowIndexInteger = RowIndexInteger + 3
 
@@ -607,11 +607,11 @@ Partial Public Class CompareResponsesReport
                                     .Range(String.Concat("A", RowIndexInteger)).Font.Bold = True
                                     .Range(String.Concat("A", RowIndexInteger)).Value = String.Concat(tempString, " to ", tempanswerString)
                                     .Range(String.Concat("A", RowIndexInteger)).EntireColumn.AutoFit()
-                                    .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Constants.xlRight
+                                    .Range(String.Concat("A", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlRight
                                     .Range(String.Concat("C", RowIndexInteger)).Borders.Weight = XlBorderWeight.xlMedium
                                     .Range(String.Concat("C", RowIndexInteger)).Value = tempCount
                                     .Range(String.Concat("C", RowIndexInteger)).EntireColumn.AutoFit()
-                                    .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                                    .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
 
                                     total1 += tempCount
 
@@ -712,7 +712,7 @@ Partial Public Class CompareResponsesReport
                                 .Weight = XlBorderWeight.xlMedium
                             End With
                             .Range(String.Concat("C", RowIndexInteger)).Value = tempCounter
-                            .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Constants.xlLeft
+                            .Range(String.Concat("C", RowIndexInteger)).HorizontalAlignment = Excel.Constants.xlLeft
 
 
                             With .Range(String.Concat("D", RowIndexInteger, ":D", RowIndexInteger + 1)).Borders(XlBordersIndex.xlEdgeTop)

@@ -38,7 +38,7 @@ Public Class DataFilteringPieChart
         responseArrayLength = responseArray.Length
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' Needs the PresentationID document property. If it is missing, the throw goes to
             ' the outer Catch, and the Finally block still closes and releases the workbook.
@@ -131,7 +131,7 @@ Public Class DataFilteringPieChart
                     .TickLabels.Font.Background = Microsoft.Office.Interop.Excel.XlBackground.xlBackgroundTransparent
                 End With
             Catch ex As Exception
-                CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Exception: " & ex.Message & "         " & "Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Exception: " & ex.Message & "         " & "Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             End Try
 
             ' Net change is nil. The box is deleted at once, and the chart below ends where it
@@ -146,7 +146,7 @@ Public Class DataFilteringPieChart
                 powerpointSlideObject.Shapes("DataFilteringChart").IncrementTop(1)
                 powerpointSlideObject.Shapes("DataFilteringChart").IncrementTop(-1)
             Catch ex As Exception
-                CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Exception1: " & ex.Message & "         " & "Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Exception1: " & ex.Message & "         " & "Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             End Try
 
             If isPolled Then
@@ -157,14 +157,14 @@ Public Class DataFilteringPieChart
             Common_Functions.HideShowSlideResults(chartShapeObject)
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Exception2: " & ex.Message & "         " & "Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Exception2: " & ex.Message & "         " & "Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             ' The workbook is closed before the COM references are released.
             If excelWorkbook IsNot Nothing Then
                 Try
                     excelWorkbook.Close()
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Finally Exception3: " & ex.Message & "         " & "Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - Finally Exception3: " & ex.Message & "         " & "Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
                 End Try
             End If
             Common_Functions.ReleaseObject(chartObject)
@@ -172,7 +172,7 @@ Public Class DataFilteringPieChart
             Common_Functions.ReleaseObject(excelWorksheet)
             Common_Functions.ReleaseObject(excelWorkbook)
             Common_Functions.ReleaseObject(colorCodeArray)
-            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.UpdateChart - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -190,7 +190,7 @@ Public Class DataFilteringPieChart
         Dim answerText As Shape = Nothing
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' Unlike UpdateChart, the chart shape is looked up through ChartHelper, not by the
             ' name "DataFilteringChart".
@@ -217,7 +217,7 @@ Public Class DataFilteringPieChart
             chartObject.Refresh()
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - Exception1: " & ex.Message & "         " & "Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - Exception1: " & ex.Message & "         " & "Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
 
             Common_Functions.ReleaseObject(chartObject)
@@ -225,14 +225,14 @@ Public Class DataFilteringPieChart
                 Try
                     excelWorkbook.Close()
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - Finally - Exception2: " & ex.Message & "         " & "Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - Finally - Exception2: " & ex.Message & "         " & "Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
                 End Try
             End If
             Common_Functions.ReleaseObject(excelWorksheet)
             Common_Functions.ReleaseObject(excelWorkbook)
             Common_Functions.ReleaseObject(chartShapeObject)
             Common_Functions.ReleaseObject(answerText)
-            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" DataFilteringPieChart.ResetChartData - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 

@@ -9,8 +9,8 @@ Public Class DataFilteringReport
     Public Overrides Sub CreateReport(ByVal PresentationID As String, ByVal PresentationNameString As String)
         Try
             CommonVariableDeclaration.Log.WriteMessage(" DataFilteringReport.CreateReport -  Start ",
-                                                MeridiaEnum.LogType.Information.ToString(),
-                                                MeridiaEnum.Target.Text.ToString(),
+                                                TalronoEnum.LogType.Information.ToString(),
+                                                TalronoEnum.Target.Text.ToString(),
                                                 CommonVariableDeclaration.eventLogging)
 
 
@@ -313,8 +313,8 @@ Public Class DataFilteringReport
             ' Exceptions are logged and not rethrown, so the caller gets no error and ShowReport
             ' is skipped.
             CommonVariableDeclaration.Log.WriteMessage(" DataFilteringReport.CreateReport" & " - Exception: " & ex.Message() & "   -    Details: " & ex.StackTrace,
-                                                  MeridiaEnum.LogType.Errors.ToString(),
-                                                  MeridiaEnum.Target.Text.ToString(),
+                                                  TalronoEnum.LogType.Errors.ToString(),
+                                                  TalronoEnum.Target.Text.ToString(),
                                                   CommonVariableDeclaration.eventLogging)
         Finally
             ' This restores screen updating and ends the wait message even after an exception or
@@ -323,8 +323,8 @@ Public Class DataFilteringReport
             Me.EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" DataFilteringReport.CreateReport -  End ",
-                                        MeridiaEnum.LogType.Information.ToString(),
-                                        MeridiaEnum.Target.Text.ToString(),
+                                        TalronoEnum.LogType.Information.ToString(),
+                                        TalronoEnum.Target.Text.ToString(),
                                         CommonVariableDeclaration.eventLogging)
         End Try
     End Sub

@@ -20,7 +20,7 @@ Partial Public Class ElectionSlideManager
         Dim tempDatatable As DataTable = Nothing
         Try
 
-            Log.WriteMessage(" ElectionSlideManager.DiscardInvalidVotes -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.DiscardInvalidVotes -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' An empty team members table leaves scoreTable untouched. Only votes from keypads
             ' listed in the team members table are checked, and all other rows are kept as they
             ' are.
@@ -124,10 +124,10 @@ Partial Public Class ElectionSlideManager
         Catch ex As Exception
             ' Rows removed before an exception stay removed, so the caller gets a partly filtered
             ' table and no error.
-            Log.WriteMessage(" ElectionSlideManager.DiscardInvalidVotes - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.DiscardInvalidVotes - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ReleaseObject(tempDatatable)
-            Log.WriteMessage(" ElectionSlideManager.DiscardInvalidVotes -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.DiscardInvalidVotes -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Sub
 
@@ -158,7 +158,7 @@ Partial Public Class ElectionSlideManager
         Dim groupWeightDataTableName As String = String.Empty
         Try
 
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             'Get presentation id
             localPowerPointApplication = PowerPointWrapper.GetPowerPointApplicationObject()
             ' The PresentationID document property keys the tables, so each presentation keeps its
@@ -228,10 +228,10 @@ Partial Public Class ElectionSlideManager
             Next
 
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ReleaseObject(groupWeightDataTable)
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Function
 
@@ -260,7 +260,7 @@ Partial Public Class ElectionSlideManager
         Dim groupWeightDataTable As DataTable = Nothing
         Dim groupWeightDataTableName As String = String.Empty
         Try
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             'Form group weight data table name to get actual data table object
             groupWeightDataTableName = presentationID + "_GroupWeightDataTable"
             'Check if data table object is empty, then create data table schema
@@ -315,10 +315,10 @@ Partial Public Class ElectionSlideManager
             Next
 
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ReleaseObject(groupWeightDataTable)
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Function
 
@@ -333,7 +333,7 @@ Partial Public Class ElectionSlideManager
         Dim groupWeightDataTable As DataTable = Nothing
         Dim groupWeightDataTableName As String = String.Empty
         Try
-            Log.WriteMessage(" ElectionSlideManager.ClearGroupWeightEntries -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.ClearGroupWeightEntries -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             localPowerPointApplication = PowerPointWrapper.GetPowerPointApplicationObject()
 
             groupWeightDataTableName = localPowerPointApplication.ActivePresentation.CustomDocumentProperties("PresentationID").Value.ToString() + "_GroupWeightDataTable"
@@ -353,10 +353,10 @@ Partial Public Class ElectionSlideManager
 
             End If
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.PopulateGroupWeightDataTable - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             ReleaseObject(groupWeightDataTable)
-            Log.WriteMessage(" ElectionSlideManager.ClearGroupWeightEntries -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.ClearGroupWeightEntries -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
     End Sub
 
@@ -375,7 +375,7 @@ Partial Public Class ElectionSlideManager
         Dim GroupWeight As Decimal = 1
         Try
 
-            Log.WriteMessage(" ElectionSlideManager.GetGroupWeight -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetGroupWeight -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             localPowerPointApplication = PowerPointWrapper.GetPowerPointApplicationObject()
 
             groupWeightDataTableName = localPowerPointApplication.ActivePresentation.CustomDocumentProperties("PresentationID").Value.ToString() + "_GroupWeightDataTable"
@@ -388,9 +388,9 @@ Partial Public Class ElectionSlideManager
             End If
 
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.GetGroupWeight - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetGroupWeight - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
-            Log.WriteMessage(" ElectionSlideManager.GetGroupWeight -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetGroupWeight -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
         Return GroupWeight
     End Function
@@ -408,7 +408,7 @@ Partial Public Class ElectionSlideManager
         Dim groupNameDescriptor As String = String.Empty
         Dim descriptorGroupName As String = String.Empty
         Try
-            Log.WriteMessage(" ElectionSlideManager.GetParticipantGroupName -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetParticipantGroupName -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             localPowerPointApplication = PowerPointWrapper.GetPowerPointApplicationObject()
 
             teamMembersDatatableName = localPowerPointApplication.ActivePresentation.CustomDocumentProperties("PresentationID").Value.ToString() + "_TeamMembersDataTable"
@@ -421,9 +421,9 @@ Partial Public Class ElectionSlideManager
             End If
 
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.GetParticipantGroupName - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetParticipantGroupName - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
-            Log.WriteMessage(" ElectionSlideManager.GetParticipantGroupName -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetParticipantGroupName -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
         Return descriptorGroupName
     End Function
@@ -436,13 +436,13 @@ Partial Public Class ElectionSlideManager
     Public Shared Sub WriteShowElectionFieldFlag(ByRef streamWriter As IO.StreamWriter)
         Try
             'Write 'Show election fields' flag data to text file
-            Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' The key=value form is what SetShowElectionFieldFlag splits on '='.
             streamWriter.WriteLine("ShowElectionFields=" & showElectionFieldsPLFlag)
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     ''' <summary>
@@ -453,7 +453,7 @@ Partial Public Class ElectionSlideManager
     Public Shared Sub SetShowElectionFieldFlag(tempString As String)
         Try
             'Set 'Show election fields' flag from text file
-            Log.WriteMessage(" ElectionSlideManager.SetShowElectionFieldFlag -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.SetShowElectionFieldFlag -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             If Not String.IsNullOrEmpty(tempString) Then
                 ' Any line containing the key is accepted. The part after the first '=' must read
                 ' as True or False, otherwise the catch leaves the flag unchanged.
@@ -462,9 +462,9 @@ Partial Public Class ElectionSlideManager
                 End If
             End If
         Catch ex As Exception
-            Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.WriteShowElectionFieldFlag - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" ElectionSlideManager.SetShowElectionFieldFlag -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" ElectionSlideManager.SetShowElectionFieldFlag -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     ''' <summary>
@@ -480,7 +480,7 @@ Partial Public Class ElectionSlideManager
         Dim keypadSerialResponse As Integer
         Dim keypadSelectedValueQuery As String = String.Empty
         Try
-            Log.WriteMessage(" ElectionSlideManager.GetTeamMembersResponseAnsDictionary -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetTeamMembersResponseAnsDictionary -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             'Frame the query to get the current slide response
             keypadSelectedValueQuery = "SlideID='" + slideId + "'"
 
@@ -499,10 +499,10 @@ Partial Public Class ElectionSlideManager
         Catch ex As Exception
             Log.WriteMessage(" ElectionSlideManager.GetTeamMembersResponseAnsDictionary - Exception: " + ex.Message + "       " +
                              "Details: " + ex.StackTrace,
-                             MeridiaEnum.LogType.Errors.ToString(),
-                             MeridiaEnum.Target.Text.ToString(), eventLogging)
+                             TalronoEnum.LogType.Errors.ToString(),
+                             TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" ElectionSlideManager.GetTeamMembersResponseAnsDictionary -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" ElectionSlideManager.GetTeamMembersResponseAnsDictionary -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Return teamResponseDictionary
     End Function
 
@@ -521,7 +521,7 @@ Partial Public Class ElectionSlideManager
 
         Try
 
-            Log.WriteMessage(" ElectionSlideManager.GetSelectedDescriptorValues -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" ElectionSlideManager.GetSelectedDescriptorValues -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             'Get PowerPoint application object
             localPowerPointApplication = PowerPointWrapper.GetPowerPointApplicationObject()
@@ -541,11 +541,11 @@ Partial Public Class ElectionSlideManager
         Catch ex As Exception
             Log.WriteMessage(" ElectionSlideManager.GetSelectedDescriptorValues - Exception: " + ex.Message + "       " +
                                  "Details: " + ex.StackTrace,
-                                 MeridiaEnum.LogType.Errors.ToString(),
-                                 MeridiaEnum.Target.Text.ToString(),
+                                 TalronoEnum.LogType.Errors.ToString(),
+                                 TalronoEnum.Target.Text.ToString(),
                                  eventLogging)
         End Try
-        Log.WriteMessage(" ElectionSlideManager.GetSelectedDescriptorValues -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" ElectionSlideManager.GetSelectedDescriptorValues -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Return finalGroupWeightData
     End Function
 

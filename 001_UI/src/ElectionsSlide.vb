@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Microsoft.Office.Interop
 
 Public Class ElectionsSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Private _ChartType As String
     Private _CapRuleValue As String

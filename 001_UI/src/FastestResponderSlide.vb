@@ -1,7 +1,7 @@
 Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 
 Public Class FastestResponderSlide
-    Inherits Slide
+    Inherits SlideObject
     Private PowerPointShapeObject As PowerPoint.Shape = Nothing
     Private _powerpointApplicationObject As PowerPoint.Application
     ''' <summary>

@@ -10,13 +10,13 @@ Imports UI.Constants
 ''' is left. The PollingCount tag is the round number, starting at 1.
 ''' </summary>
 Public Class FocusSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Private _reOrderingOption As String = String.Empty
 #Region "Constructor"
     Public Sub New()
         Try
-            Log.WriteMessage(" FocusSlide.Constructor - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.Constructor - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             _tagAutoAlignment = "True"
 
             _tagSlideName = "FocusSlide"
@@ -28,9 +28,9 @@ Public Class FocusSlide
             _answerShapeName = "Q&A_answers"
             _answerText = "Enter your answer options....."
             _reOrderingOption = "Pick Best"
-            Log.WriteMessage(" FocusSlide.Constructor - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.Constructor - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.Constructor - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.Constructor - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
     End Sub
 #End Region
@@ -44,16 +44,16 @@ Public Class FocusSlide
     ''' 
     Protected Overrides Sub AddDefaultTags()
         Try
-            Log.WriteMessage(" FocusSlide.AddDefaultTags - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.AddDefaultTags - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             MyBase.AddDefaultTags()
             _SlideObject.Tags.Add("PollingCount", "1")
             _SlideObject.Tags.Add("ShowGraph", "Yes")
             ' The option is copied into the tag only here. Setting ReOrderingOption later does not
             ' change slides that already exist.
             _SlideObject.Tags.Add("ReOrderingOption", _reOrderingOption)
-            Log.WriteMessage(" FocusSlide.AddDefaultTags - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.AddDefaultTags - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.AddDefaultTags - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.AddDefaultTags - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
     End Sub
 
@@ -65,7 +65,7 @@ Public Class FocusSlide
         SetPowerPointApplication()
         Dim gProgress = Common_Functions.GetProgressObject
         Try
-            Log.WriteMessage(" FocusSlide.CreateSlide - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.CreateSlide - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             gProgress.ShowWaitMessage1()
             ' The slide object must exist and its old data be cleared before tags and shapes are
             ' added, and the chart is drawn last, once the shapes it aligns to are in place.
@@ -83,15 +83,15 @@ Public Class FocusSlide
             _publicFunctionObject.CheckForAutoInsertObjects(_SlideObject)
 
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.CreateSlide - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.CreateSlide - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Finally
             Try
                 gProgress.EndWaitMessage1()
                 ' _SlideObject is released here, so it cannot be used after CreateSlide returns.
                 Common_Functions.ReleaseObject(_PowerPointChartShapeObject) : Common_Functions.ReleaseObject(_SlideObject)
-                Log.WriteMessage(" FocusSlide.CreateSlide - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+                Log.WriteMessage(" FocusSlide.CreateSlide - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             Catch ex As Exception
-                Log.WriteMessage(" FocusSlide.CreateSlide - Finally - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+                Log.WriteMessage(" FocusSlide.CreateSlide - Finally - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             End Try
         End Try
     End Sub
@@ -99,7 +99,7 @@ Public Class FocusSlide
     Public Sub ProcessOpenPolling(ByRef TempSlideObject As Microsoft.Office.Interop.PowerPoint.Slide)
 
         Try
-            Log.WriteMessage(" FocusSlide.ProcessOpenPolling - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.ProcessOpenPolling - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             'The below coe is to resolve the bug the class shaows zero response when ans is open and search is yes.
             'When click on Search Yes it saves response earlier but eztherefore real answers text is trimmed by the number of responses.
             If (CInt(TempSlideObject.Tags("PollingCount")) = 1) Then
@@ -107,9 +107,9 @@ Public Class FocusSlide
                 tempAnswerShape.AlternativeText = tempAnswerShape.TextFrame.TextRange.Text
             End If
             'Code ends here
-            Log.WriteMessage(" FocusSlide.ProcessOpenPolling - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.ProcessOpenPolling - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.ProcessOpenPolling - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.ProcessOpenPolling - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
     End Sub
 
@@ -134,7 +134,7 @@ Public Class FocusSlide
         Dim ExcelWorkSheet As Excel.Worksheet = Nothing
 
         Try
-            Log.WriteMessage(" FocusSlide.DrawFocusGraph- Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.DrawFocusGraph- Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             powerPointApp = PowerPointWrapper.GetPowerPointApplicationObject()
             gCurrentSlideObject = SlideObj
             'Turn the isShapeResizing flag to true for not to call Draw chart properties causing overlapping chart creation
@@ -146,8 +146,8 @@ Public Class FocusSlide
             ChartHelper.ChangeChartColors(gCurrentSlideObject.Tags("SlideID"), chartObject, chartObject.ChartType)
             ChartHelper.SetWorkSheetObject(chartObject, ExcelWorkBook, ExcelWorkSheet, False)
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.DrawFocusGraph - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
-            Log.WriteMessage(" FocusSlide.DrawFocusGraph- End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.DrawFocusGraph - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.DrawFocusGraph- End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             isChartDrawing = False
             Return False
         End Try
@@ -369,7 +369,7 @@ Public Class FocusSlide
                 powerPointApp.ActivePresentation.SlideShowWindow.View.Exit()
             End If
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.DrawFocusGraph - Exception1: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.DrawFocusGraph - Exception1: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             IsDrawGraphcalledBoolean = False : isChartDrawing = False
             Return False
         Finally
@@ -394,9 +394,9 @@ Public Class FocusSlide
                 Common_Functions.ReleaseObject(ExcelWorkBook)
 
                 Common_Functions.ReleaseObject(gCurrentSlideObject) 'gCurrentSlideObject filled by calling code thus not gcurrentSlideObject.close()
-                Log.WriteMessage(" FocusSlide.DrawFocusGraph - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+                Log.WriteMessage(" FocusSlide.DrawFocusGraph - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             Catch ex As Exception
-                Log.WriteMessage(" FocusSlide.DrawFocusGraph - Finally - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+                Log.WriteMessage(" FocusSlide.DrawFocusGraph - Finally - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             End Try
         End Try
         Return True
@@ -404,7 +404,7 @@ Public Class FocusSlide
 
     Public Sub SetChartLablelsText(ByRef gWorkSheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal slideName As String, ByRef answerTextString() As String, ByVal optionCountInteger As Integer)
         Try
-            Log.WriteMessage(" FocusSlide.SetChartLablelsText- Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.SetChartLablelsText- Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             ' Full answer text is used whenever the setting asks for it or the slide is not the
             ' Q&A_QSlide slide. Otherwise short labels are used. Row 1 is left free, and labels
             ' fill rows 2 to optionCount+1.
@@ -429,9 +429,9 @@ Public Class FocusSlide
                 End If
             End If
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.SetChartLablelsText - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.SetChartLablelsText - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
-        Log.WriteMessage(" FocusSlide.SetChartLablelsText- End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+        Log.WriteMessage(" FocusSlide.SetChartLablelsText- End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
     End Sub
 
 
@@ -453,13 +453,13 @@ Public Class FocusSlide
         Dim tempSlideObj As Microsoft.Office.Interop.PowerPoint.Slide
         Dim powerPointApp As PowerPoint.Application
         Try
-            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             powerPointApp = PowerPointWrapper.GetPowerPointApplicationObject
             tempSlideObj = powerPointApp.ActivePresentation.Slides.FindBySlideID(SlideID)
             tempAnswerShape = tempSlideObj.Shapes("Q&A_answers")
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
-            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             ' A slide or answer shape that cannot be found is reported as True, the same as "more
             ' rounds remain".
             Return True
@@ -566,9 +566,9 @@ Public Class FocusSlide
                     Return False
                 End If
             End If
-            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Catch ex As Exception
-            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - Exception1: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" FocusSlide.EliminateFocusSlideSelection - Exception1: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             IsDrawGraphcalledBoolean = False
         Finally
             Common_Functions.ReleaseObject(chartsManagerObject)
@@ -581,6 +581,35 @@ Public Class FocusSlide
     End Function
 
 #End Region
+
+    ''' <summary>
+    ''' Runs on its own thread when a focus round's poll closes (ResponseManager.ProcessFocusSlideClosePolling):
+    ''' the control bar shows which round ended and offers Resume for the next round, or shows that
+    ''' the selection is complete once a single answer is left (IsPolled = Yes).
+    ''' </summary>
+    Public Sub ChangeButtonEnabledCaption(ByVal slideObj As Object)
+        Try
+            Log.WriteMessage(" FocusSlide.ChangeButtonEnabledCaption - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
+            Dim focusSlideObject As Microsoft.Office.Interop.PowerPoint.Slide = CType(slideObj, Microsoft.Office.Interop.PowerPoint.Slide)
+            Dim isComplete As Boolean = focusSlideObject.Tags("IsPolled").Equals("Yes")
+            Dim statusText As String = If(isComplete, "Focus Complete", "Round " & focusSlideObject.Tags("PollingCount") & " Closed")
+            Dim updateControlBar As MethodInvoker = Sub()
+                                                         ResponseManagerFormObject.lblSlideStatusShow.Text = statusText
+                                                         ResponseManagerFormObject.lblSlideStatusShow.Visible = True
+                                                         ResponseManagerFormObject.ResumeCurrentPolledSlideToolStripMenuItem.Enabled = Not isComplete
+                                                     End Sub
+            If ResponseManagerFormObject IsNot Nothing Then
+                If ResponseManagerFormObject.InvokeRequired Then
+                    ResponseManagerFormObject.Invoke(updateControlBar)
+                Else
+                    updateControlBar()
+                End If
+            End If
+        Catch ex As Exception
+            Log.WriteMessage(" FocusSlide.ChangeButtonEnabledCaption - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
+        End Try
+        Log.WriteMessage(" FocusSlide.ChangeButtonEnabledCaption - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
+    End Sub
 
 #Region "Properties"
     Public Property ReOrderingOption() As String

@@ -5,7 +5,7 @@ Imports System.Threading.Thread
 ''' row count comes from the "ParticipantsLeaderBoard" setting.
 ''' </summary>
 Public Class LeadingParticipantSlide
-Inherits Slide
+Inherits SlideObject
 
     ''' <summary>
     ''' The sort below swaps each field one by one. A field added here must also be swapped there,

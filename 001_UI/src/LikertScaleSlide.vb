@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop
 ''' question and answer text.
 ''' </summary>
 Public Class LikertScaleSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Public Sub New()
         Try

@@ -5,6 +5,13 @@ Imports microsoft.office.interop.powerpoint
 Partial Public Class Main
     Inherits RibbonBase
 
+    ' Labels of the last object and chart-type buttons clicked; the split-button faces repeat them.
+    Private lastBtnObjects As String = String.Empty
+    Private lastBtnChart As String = String.Empty
+    ' The wait form shown while bases are detected from the base-status button.
+    Private progressBarObj As Progress
+
+
 #Region "Graph Related Section"
     ''' <summary>
     ''' Every handler in this class has one shape. It writes a Start entry, runs the add-in call
@@ -12,7 +19,7 @@ Partial Public Class Main
     ''' throws, then writes an End entry. The exception is swallowed here, so a failed action never
     ''' reaches the ribbon host, and the log is the only record of it.
     ''' </summary>
-    Private Sub btnTeamScoreSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnTeamScoreSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnTeamScoreSlide.Click
         Try
             ' The text before " - Start" is the exact handler name, so the Start, Exception and
             ' End entries of one click can be matched in the log. Keep all three strings in step
@@ -33,7 +40,7 @@ Partial Public Class Main
     ''' This handler has the same shape as the one above. Like it, it leaves lastBtnObjects and the
     ''' menu image untouched, unlike the object buttons further down.
     ''' </summary>
-    Private Sub btnLeadingPartSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnLeadingPartSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnLeadingPartSlide.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnLeadingPartSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -54,7 +61,7 @@ Partial Public Class Main
     ''' the call, the menu already shows the chosen object even when the insert throws and is only
     ''' logged.
     ''' </summary>
-    Private Sub btnCountDownClock_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnCountDownClock_Click(sender As Object, e As RibbonControlEventArgs) Handles btnCountDownClock.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnCountDownClock_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             lastBtnObjects = btnCountDownClock.Label
@@ -65,7 +72,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnCountDownClock_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnResponceCounter_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnResponceCounter_Click(sender As Object, e As RibbonControlEventArgs) Handles btnResponceCount.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnResponceCounter_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             ' The label and the image are both read from btnResponceCount, not from a control
@@ -79,7 +86,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnResponceCounter_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnAnswerNow_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnAnswerNow_Click(sender As Object, e As RibbonControlEventArgs) Handles btnAnswerNow.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnAnswerNow_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             lastBtnObjects = btnAnswerNow.Label
@@ -90,7 +97,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnAnswerNow_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnResponceGrid_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnResponceGrid_Click(sender As Object, e As RibbonControlEventArgs) Handles btnResponceGrid.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnResponceGrid_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             lastBtnObjects = btnResponceGrid.Label
@@ -101,7 +108,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnResponceGrid_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnCorrectAnswer_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnCorrectAnswer_Click(sender As Object, e As RibbonControlEventArgs) Handles btnCorrectAnswerInd.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnCorrectAnswer_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             ' As above, both values come from the same control, btnCorrectAnswerInd. Keep the
@@ -114,7 +121,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnCorrectAnswer_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnAssociateImages_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnAssociateImages_Click(sender As Object, e As RibbonControlEventArgs) Handles btnAssociateImages.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnAssociateImages_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             lastBtnObjects = btnAssociateImages.Label
@@ -125,7 +132,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnAssociateImages_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnAssignCorrctPoints_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnAssignCorrctPoints_Click(sender As Object, e As RibbonControlEventArgs) Handles btnAssignCorrctPoints.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnAssignCorrctPoints_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             lastBtnObjects = btnAssignCorrctPoints.Label
@@ -185,7 +192,7 @@ Partial Public Class Main
     ''' The report handlers below neither check the current slide nor touch the menu state. Each one
     ''' only logs its Start and End and passes the click to its own add-in report call.
     ''' </summary>
-    Private Sub btnResultByQues_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnResultByQues_Click(sender As Object, e As RibbonControlEventArgs) Handles btnResultByQues.Click
         Try
 
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnResultByQues_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
@@ -196,7 +203,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnResultByQues_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnQuestionList_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnQuestionList_Click(sender As Object, e As RibbonControlEventArgs) Handles btnQuestionList.Click
         Try
 
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnQuestionList_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
@@ -207,7 +214,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnQuestionList_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnDataFiltering_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnDataFiltering_Click(sender As Object, e As RibbonControlEventArgs) Handles btnDataFiltering.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnDataFiltering_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -219,7 +226,7 @@ Partial Public Class Main
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnDataFiltering_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
-    Private Sub btnParticipantList_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnParticipantList_Click(sender As Object, e As RibbonControlEventArgs) Handles btnParticipantList.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnParticipantList_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -231,7 +238,7 @@ Partial Public Class Main
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnParticipantList_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
-    Private Sub btnAllDataResults_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnAllDataResults_Click(sender As Object, e As RibbonControlEventArgs) Handles btnAllDataResults.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnAllDataResults_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             thisAddin.AllDataResultRpt()
@@ -241,7 +248,7 @@ Partial Public Class Main
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnAllDataResults_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
-    Private Sub btnGradedResults_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnGradedResults_Click(sender As Object, e As RibbonControlEventArgs) Handles btnGradedResults.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnGradedResults_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -253,7 +260,7 @@ Partial Public Class Main
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnGradedResults_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
-    Private Sub btnStudentScore_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnStudentScore_Click(sender As Object, e As RibbonControlEventArgs) Handles btnStudentScore.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnStudentScore_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -265,7 +272,7 @@ Partial Public Class Main
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnStudentScore_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
-    Private Sub btnGameScores_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnGameScores_Click(sender As Object, e As RibbonControlEventArgs) Handles btnGameScores.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnGameScores_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -281,7 +288,7 @@ Partial Public Class Main
     ''' This handler name starts with "btm", not "btn", and its log strings use the same spelling. A
     ''' search of the log for this report must use that spelling too.
     ''' </summary>
-    Private Sub btmCompareResp_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btmCompareResp_Click(sender As Object, e As RibbonControlEventArgs) Handles btnCompareResp.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btmCompareResp_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 

@@ -14,7 +14,7 @@ Partial Public Class Main
     ''' lastBtnObjects with each button's current Label, so a label must stay the same between the
     ''' pick and the repeat.
     ''' </summary>
-    Private Sub menuOtherSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub menuOtherSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles menuObjects.Click
 
         ' Exceptions are logged and not rethrown, so a failing tool never leaves the ribbon event.
         ' The End line below is still written after a catch.
@@ -68,7 +68,7 @@ Partial Public Class Main
     ''' Repeats the last chart type picked, matched by Label text against lastBtnChart in the same
     ''' way as the 'Other' menu.
     ''' </summary>
-    Private Sub menuGraphType_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub menuGraphType_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles menuGraphType.Click
 
         Try
             Log.WriteMessage(" Main.menuGraphType_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -103,7 +103,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Switches the chart to horizontal bars and makes it the type the menu repeats.
     ''' </summary>
-    Private Sub btnHBarGtype_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnHBarGtype_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnHBarGtype.Click
 
         Try
             Log.WriteMessage(" Main.btnHBarGtype_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -127,7 +127,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Same steps as the horizontal bar handler, for vertical bars.
     ''' </summary>
-    Private Sub btnVBarGtype_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnVBarGtype_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnVBarGtype.Click
 
         Try
             Log.WriteMessage(" Main.btnVBarGtype_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -145,7 +145,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Thin wrapper: any failure inside RankingSlide is logged here and goes no further.
     ''' </summary>
-    Private Sub btnRankingSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnRankingSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnRankingSlide.Click
 
         Try
             Log.WriteMessage(" Main.btnRankingSlide_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -161,7 +161,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Thin wrapper around RatingSlide. Errors are logged only.
     ''' </summary>
-    Private Sub btnRatingSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnRatingSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnRatingSlide.Click
 
         Try
             Log.WriteMessage(" Main.btnRatingSlide_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -177,7 +177,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Thin wrapper around InsertFocusSlide. Errors are logged only.
     ''' </summary>
-    Private Sub btnFocusSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnFocusSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnFocusSlide.Click
 
         Try
             Log.WriteMessage(" Main.btnFocusSlide_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -193,7 +193,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Stores, shows and applies the horizontal stack type in the same order as the bar handlers.
     ''' </summary>
-    Private Sub btnHorizontalStack_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnHorizontalStack_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnHorizontalStack.Click
 
         Try
             Log.WriteMessage(" Main.btnHorizontalStack_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -211,7 +211,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Stores, shows and applies the vertical stack type in the same order as the bar handlers.
     ''' </summary>
-    Private Sub btnVerticalStack_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnVerticalStack_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnVerticalStack.Click
 
         Try
             Log.WriteMessage(" Main.btnVerticalStack_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -269,7 +269,7 @@ Partial Public Class Main
     ''' Shows the election slide popup as a modal dialog and runs ReleaseObject on it after every
     ''' click.
     ''' </summary>
-    Private Sub btnElectionsSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnElectionsSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnElectionsSlide.Click
 
         Try
             Log.WriteMessage(" Main.btnElectionsSlide_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -299,7 +299,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Thin wrapper around InsertMultiVoteSlide. Errors are logged only.
     ''' </summary>
-    Private Sub btnMultiVoteSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnMultiVoteSlide_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnMultiVoteSlide.Click
 
         Try
             Log.WriteMessage(" Main.btnMultiVoteSlide_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -360,7 +360,7 @@ Partial Public Class Main
     ''' Thin wrapper around WeightedReportSummaryRpt. A failing report is logged and not shown to
     ''' the caller.
     ''' </summary>
-    Private Sub btnWeightedReportSummary_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnWeightedReportSummary_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnWeightedReportSummary.Click
 
         Try
             Log.WriteMessage(" Main.btnWeightedReportSummary_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -380,7 +380,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Thin wrapper around InsertTextingSlide. Errors are logged only.
     ''' </summary>
-    Private Sub btnTextingSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnTextingSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnTextingSlide.Click
         Try
             Log.WriteMessage(" Main.btnTextingSlide_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
             thisAddin.InsertTextingSlide()
@@ -393,7 +393,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Thin wrapper around TextingRpt. Errors are logged only.
     ''' </summary>
-    Private Sub btnTextingReport_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnTextingReport_Click(sender As Object, e As RibbonControlEventArgs) Handles btnTextingReport.Click
         Try
             Log.WriteMessage(" Main.btnTextingReport_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
             thisAddin.TextingRpt()

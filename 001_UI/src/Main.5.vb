@@ -15,7 +15,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Initiate Multivote Result
     ''' </summary>
-    Private Sub btnMultiVote_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+    Private Sub btnMultiVote_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMultiVote.Click
         ' Any exception from the add-in call is logged and swallowed here, so the ribbon click
         ' never fails outward.
         Try
@@ -49,7 +49,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Initiate Sign in Result
     ''' </summary>
-    Private Sub btnSignIn_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+    Private Sub btnSignIn_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnSignIn.Click
         Try
             Log.WriteMessage(" Main.btnSignIn_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' "SignInSlide" is also one of the names for which GrayOutChartTypesHandler disables
@@ -65,7 +65,7 @@ Partial Public Class Main
     ''' <summary>
     ''' This code will invoke after click on the Sign In Result ribbon button.
     ''' </summary>
-    Private Sub btnSignInResult_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+    Private Sub btnSignInResult_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnSignInResult.Click
         Try
             Log.WriteMessage(" Main.btnSignInResult_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Call thisAddin.GenerateSignInReport()
@@ -79,7 +79,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Initiate Result By Blocks
     ''' </summary>
-    Private Sub btnBlockVoteResults_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+    Private Sub btnBlockVoteResults_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnBlockVoteResults.Click
         Try
             Log.WriteMessage(" Main.btnBlockVoteResults_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Call thisAddin.BlockVoteRpt()

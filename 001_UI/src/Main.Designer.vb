@@ -1,6 +1,11 @@
 Partial Class Main
     Inherits Microsoft.Office.Tools.Ribbon.RibbonBase
 
+    Public Sub New()
+        MyBase.New(Globals.Factory.GetRibbonFactory())
+        InitializeComponent()
+    End Sub
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim btnNewSlideSplit As Microsoft.Office.Tools.Ribbon.RibbonSplitButton

@@ -24,7 +24,7 @@ Partial Public Class Main
     ''' Added on 28-Apr-2014 
     ''' Added method for handling unhandled exception raised by framework
     ''' </summary>
-    Private Sub Main_Load(ByVal sender As Object, ByVal e As RibbonUIEventArgs)
+    Private Sub Main_Load(ByVal sender As Object, ByVal e As RibbonUIEventArgs) Handles MyBase.Load
 
         Try
 

@@ -1,19 +1,19 @@
 ''' <summary>
-''' Polls the controller every 5000 ms and raises OnMeridiaAPICrashed when it stops answering. The
+''' Polls the controller every 5000 ms and raises OnTalronoAPICrashed when it stops answering. The
 ''' timer is never stopped here, so the event repeats on every tick until the controller answers
 ''' again.
 ''' </summary>
-Public Class MeridiaAPI_RecoveryAgent
+Public Class TalronoAPI_RecoveryAgent
 
 
     Dim _BaseControllerObj As DraneTo.BaseControllerSimple = Nothing
     Dim _TimerObj As Timer = Nothing
 
-    Public Event OnMeridiaAPICrashed()
+    Public Event OnTalronoAPICrashed()
 
     Public Sub New(ByRef baseControllerObj As DraneTo.BaseControllerSimple)
         Try
-            Log.WriteMessage(" MeridiaAPI_RecoveryAgent.New - Start ", LogType.Enhanced.ToString, Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" TalronoAPI_RecoveryAgent.New - Start ", LogType.Enhanced.ToString, Target.Text.ToString, eventLogging)
             _BaseControllerObj = baseControllerObj
             _TimerObj = New Timer
             _TimerObj.Interval = 5000
@@ -22,21 +22,21 @@ Public Class MeridiaAPI_RecoveryAgent
             ' polls.
             _TimerObj.Start()
         Catch ex As Exception
-            Log.WriteMessage(" MeridiaAPI_RecoveryAgent.New - Exception: " + ex.Message + "     Details: " + ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" TalronoAPI_RecoveryAgent.New - Exception: " + ex.Message + "     Details: " + ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
         Finally
-            Log.WriteMessage(" MeridiaAPI_RecoveryAgent.New - End ", LogType.Enhanced.ToString, Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" TalronoAPI_RecoveryAgent.New - End ", LogType.Enhanced.ToString, Target.Text.ToString, eventLogging)
         End Try
     End Sub
     Public Sub IsMeridiaAPIAccessible(ByVal sender As Object, ByVal e As EventArgs)
         Try
             If Not _BaseControllerObj.IsAccessible Then
-                RaiseEvent OnMeridiaAPICrashed()
+                RaiseEvent OnTalronoAPICrashed()
             End If
 
         Catch ex As Exception
             ' An exception, such as a controller passed in as Nothing, is treated as a crash too.
-            Log.WriteMessage(" MeridiaAPI_RecoveryAgent.IsMeridiaAPIAccessible - Exception: " + ex.Message + "     Details: " + ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
-            RaiseEvent OnMeridiaAPICrashed()
+            Log.WriteMessage(" TalronoAPI_RecoveryAgent.IsMeridiaAPIAccessible - Exception: " + ex.Message + "     Details: " + ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
+            RaiseEvent OnTalronoAPICrashed()
         End Try
 
     End Sub
@@ -58,8 +58,8 @@ Public Class MeridiaAPI_RecoveryAgent
             DraneTo.ConfigSimple.LogDirectoryPath = logFolderPath
             Common_Functions.BaseControllerObject.SetAppID(New Integer() {EZVOTE_ELECTIONS_APPID, EZVOTE_PRO_APPID, EZVOTE_ESSENTIAL_APPID})
         Catch ex As Exception
-            Log.WriteMessage(" MeridiaAPI_RecoveryAgent.RecoveryMeridiaAPI - Exception: " + ex.Message + "     Details: " + ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
-            RaiseEvent OnMeridiaAPICrashed()
+            Log.WriteMessage(" TalronoAPI_RecoveryAgent.RecoveryMeridiaAPI - Exception: " + ex.Message + "     Details: " + ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
+            RaiseEvent OnTalronoAPICrashed()
         Finally
             Log.WriteMessage(" IsMeridiaAPIAccessible.RecoveryMeridiaAPI - End ", LogType.Enhanced.ToString, Target.Text.ToString, eventLogging)
         End Try

@@ -5,7 +5,7 @@ Imports System.Management
 Imports System.Xml
 
 
-Public Class MeridiaEnum
+Public Class TalronoEnum
 
     ''' <summary>
     ''' These numbers differ from EventLogEntryType, where Error is 1. Map by name, not by casting.

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Adds no members beyond the message passed to ApplicationException.
 ''' </summary>
-Public Class MeridiaExceptions
+Public Class TalronoExceptions
     Inherits System.ApplicationException
 
 

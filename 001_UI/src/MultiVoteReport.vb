@@ -115,7 +115,7 @@ Public Class MultiVoteReport
 
                     'fetching current slide ID from slide Tag
                     Dim slideId As String = PowerPointApplicationObject.ActivePresentation.Slides.Item(slideNo).Tags("SlideID").ToString
-                    Dim questionObject As TalronoLibrary.Question
+                    Dim questionObject As Question
                     If Not slideId = "" Then
                         'fetching the question object for slide ID 
                         questionObject = Common_Functions.GetQuestion(slideId, PresentationID)
@@ -150,7 +150,7 @@ Public Class MultiVoteReport
                             Dim startRow As Integer = excelRow
 
                             'fetching the poll question answers ...
-                            Dim PollQuestionAnswerList As List(Of TalronoLibrary.Answer) = GetAnswerList(questionObject.slideID, PresentationID)
+                            Dim PollQuestionAnswerList As List(Of Answer) = GetAnswerList(questionObject.slideID, PresentationID)
 
                             If PollQuestionAnswerList.Count > 0 Then
 

@@ -1,5 +1,5 @@
 Public Class MultiVoteSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Public Sub New()
         Try

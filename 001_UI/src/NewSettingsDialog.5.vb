@@ -396,7 +396,7 @@ Partial Class NewSettingsDialog
                     For i As Integer = 0 To _changedSettingList.Count - 1
                         tempListOfString.Add(_changedSettingList(i).ToString())
                     Next
-                    ApplyPresentationLevelSetting(slide, tempListOfString)
+                    ApplyPresentationLevelSetting(tempListOfString)
 
                 End If
 

@@ -65,20 +65,20 @@ Public Class Progress
 
     Public Sub ShowWaitMessage()
         Try
-            Log.WriteMessage(" Progress.ShowWaitMessage -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ShowWaitMessage -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' ShowDialog blocks until the form closes, so it runs on its own thread and the caller
             ' keeps working.
             tWaitMsg = New Threading.Thread(AddressOf StartWaitMessage)
             tWaitMsg.Start()
         Catch ex As Exception
-            Log.WriteMessage(" Progress.ShowWaitMessage - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ShowWaitMessage - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.ShowWaitMessage -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.ShowWaitMessage -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Public Sub ShowWaitMessage1()
         Try
-            Log.WriteMessage(" Progress.ShowWaitMessage1 -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ShowWaitMessage1 -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' Versions 14.0, 15.0 and 16.0 share one frame class; 12.0 and 11.0 each have their
             ' own.
             If (officeVersion = "14.0" OrElse officeVersion = "15.0" OrElse officeVersion = "16.0") Then
@@ -91,49 +91,49 @@ Public Class Progress
             tWaitMsg = New Threading.Thread(AddressOf StartWaitMessage1)
             tWaitMsg.Start()
         Catch ex As Exception
-            Log.WriteMessage(" Progress.ShowWaitMessage1 - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ShowWaitMessage1 - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.ShowWaitMessage1 -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.ShowWaitMessage1 -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Public Sub EndWaitMessage()
         Try
-            Log.WriteMessage(" Progress.EndWaitMessage -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.EndWaitMessage -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             ' Cleared so a later show without a new message falls back to the default texts.
             _waitMessage = String.Empty
 
             Me.Close()
         Catch exT As Threading.ThreadAbortException
-            Log.WriteMessage(" Progress.EndWaitMessage - Thread AbortException1: " + exT.Message + "   -    Details: " + exT.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.EndWaitMessage - Thread AbortException1: " + exT.Message + "   -    Details: " + exT.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Catch ex As Exception
-            Log.WriteMessage(" Progress.EndWaitMessage - Exception2: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.EndWaitMessage - Exception2: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.EndWaitMessage -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.EndWaitMessage -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Public Sub EndWaitMessage1()
         Try
-            Log.WriteMessage(" Progress.EndWaitMessage1 -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.EndWaitMessage1 -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.Close()
         Catch exT As Threading.ThreadAbortException
 
         Catch ex As Exception
-            Log.WriteMessage(" Progress.EndWaitMessage1 - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.EndWaitMessage1 - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.EndWaitMessage1 -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.EndWaitMessage1 -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Private Sub StartWaitMessage()
         Try
-            Log.WriteMessage(" Progress.StartWaitMessage -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.StartWaitMessage -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             Me.ShowDialog()
             Me.TopMost = True
         Catch exT As Threading.ThreadAbortException
-            Log.WriteMessage(" Progress.StartWaitMessage - ThreadAbortException1: " + exT.Message + "   -    Details: " + exT.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.StartWaitMessage - ThreadAbortException1: " + exT.Message + "   -    Details: " + exT.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Catch ex As Exception
-            Log.WriteMessage(" Progress.StartWaitMessage - Exception2: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.StartWaitMessage - Exception2: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.StartWaitMessage -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.StartWaitMessage -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Private Sub StartWaitMessage1()
@@ -141,7 +141,7 @@ Public Class Progress
         Dim _window As IntPtr
 
         Try
-            Log.WriteMessage(" Progress.StartWaitMessage1 -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.StartWaitMessage1 -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             FromInsertSlide = True
             ' ShowDialog on a disposed form throws, so a closed instance is not reopened.
             If Not Me.IsDisposed Then
@@ -165,9 +165,9 @@ Public Class Progress
                 nw.ReleaseHandle()
             End If
         Catch ex As Exception
-            Log.WriteMessage(" Progress.StartWaitMessage1 - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.StartWaitMessage1 - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.StartWaitMessage1 -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.StartWaitMessage1 -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
 #End Region
@@ -176,7 +176,7 @@ Public Class Progress
 
     Private Sub ReportGenerator_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Log.WriteMessage(" Progress.ReportGenerator_Load -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ReportGenerator_Load -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
             CheckForIllegalCrossThreadCalls = False
             ' Text priority: the conversion text, then a caller-set message, then the insert-slide
             ' text, then the resource default.
@@ -195,14 +195,14 @@ Public Class Progress
             lblWaitMessage.ForeColor = Color.Blue
 
         Catch ex As Exception
-            Log.WriteMessage(" Progress.ReportGenerator_Load - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ReportGenerator_Load - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.ReportGenerator_Load -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.ReportGenerator_Load -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
     Private Sub ReportGenerator_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Try
-            Log.WriteMessage(" Progress.ReportGenerator_Paint -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ReportGenerator_Paint -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             Dim myPen As New Pen(Color.Gray)
             myPen.Width = 5
@@ -213,9 +213,9 @@ Public Class Progress
             e.Graphics.DrawRectangle(myPen, 0, 0, (Me.Width - 1), (Me.Height - 1))
             myPen = Nothing
         Catch ex As Exception
-            Log.WriteMessage(" Progress.ReportGenerator_Paint - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+            Log.WriteMessage(" Progress.ReportGenerator_Paint - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try
-        Log.WriteMessage(" Progress.ReportGenerator_Paint -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), eventLogging)
+        Log.WriteMessage(" Progress.ReportGenerator_Paint -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
     End Sub
 
 #End Region

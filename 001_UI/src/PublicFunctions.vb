@@ -77,7 +77,7 @@ Public Class PublicFunctions
         Dim selectionCriteria As String = String.Empty
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetSettingValue - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetSettingValue - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
 
             selectionCriteria = String.Format("slideID='{0}'", slideID)
@@ -101,11 +101,11 @@ Public Class PublicFunctions
             End If
         Catch ex As Exception
 
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetSettingValue - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetSettingValue - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetSettingValue - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetSettingValue - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Return value
 
@@ -125,7 +125,7 @@ Public Class PublicFunctions
 
         Dim decimalPlaceStr As String
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             Select Case decimalPlace.Trim
                 Case "", "0"
                     decimalPlaceStr = "0%"
@@ -140,9 +140,9 @@ Public Class PublicFunctions
 
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Return decimalPlaceStr
     End Function
 
@@ -157,7 +157,7 @@ Public Class PublicFunctions
         Dim settingValue As String
         Dim presentationSettingdatatablename As Object
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetPresentationSettingValue - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetPresentationSettingValue - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             ' The table name comes from the presentation's "PresentationID" custom document
             ' property. A presentation without that property throws here.
             presentationSettingdatatablename = PowerPointWrapper.GetPowerPointApplicationObject().ActivePresentation.CustomDocumentProperties("PresentationID").value & "_PresentationSettingsDataTable"
@@ -165,9 +165,9 @@ Public Class PublicFunctions
             settingValue = CommonVariableDeclaration.GlobalDataSet.Tables.Item(presentationSettingdatatablename).Rows(0).Item(settingName)
             Return settingValue
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetDecimalPlacesString - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetPresentationSettingValue - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.GetPresentationSettingValue - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Return settingValue
     End Function
 
@@ -179,7 +179,7 @@ Public Class PublicFunctions
     Public Sub DisplayAnswerImagesAndAnswerText(ByRef TempSlideObject As Microsoft.Office.Interop.PowerPoint.Slide)
         Dim shapeObject As Microsoft.Office.Interop.PowerPoint.Shape = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             'Show answer images and hide groups for slides having Answerimages
             For Each shapeObject In TempSlideObject.Shapes
                 If shapeObject.Name.Contains("AnswerImage") Then
@@ -190,10 +190,10 @@ Public Class PublicFunctions
             RemoveTextBoxToApplySetting(TempSlideObject)
             TempSlideObject.Shapes("Q&A_answers").Visible = MsoTriState.msoTrue
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             ReleaseObject(shapeObject)
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
     'this Function come from auto capture function
@@ -213,7 +213,7 @@ Public Class PublicFunctions
         Dim _powerpointApplicationObject As Microsoft.Office.Interop.PowerPoint.Application
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             presentationSettingsDatatablename = _powerpointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").value & "_PresentationSettingsDataTable"
@@ -278,10 +278,10 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText(3) - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText(3) - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             ReleaseObject(shapeObject)
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DisplayAnswerImagesAndAnswerText - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -312,7 +312,7 @@ Public Class PublicFunctions
         Dim rowCount As Integer
         Dim colCount As Integer
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeGridFillStyle - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeGridFillStyle - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             'get the RGB value of  gird color
             Dim rgbHexValue As String = GridFillColorString
             red = GetRed(rgbHexValue)
@@ -348,10 +348,10 @@ Public Class PublicFunctions
                 Next
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeGridFillStyle - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeGridFillStyle - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             responseGridObject = Nothing
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeGridFillStyle - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeGridFillStyle - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -369,7 +369,7 @@ Public Class PublicFunctions
 
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeTeamColors - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeTeamColors - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             Dim _powerpointApplicationObject As Microsoft.Office.Interop.PowerPoint.Application
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             publicFunctionObject = New PublicFunctions()
@@ -420,10 +420,10 @@ Public Class PublicFunctions
             chartObject.Refresh()
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeTeamColors - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeTeamColors - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             ReleaseObject(publicFunctionObject)
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeTeamColors - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ChangeTeamColors - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
 
 
@@ -453,7 +453,7 @@ Public Class PublicFunctions
         Dim ppDataTable As DataTable = Nothing
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
 
             strParticipantInfoDataTable = _powerpointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").value & "_ParticipantInfoDataTable"
@@ -541,7 +541,7 @@ Public Class PublicFunctions
                 End If
 
             Catch ex As Exception
-                CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - Exception1: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - Exception1: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             End Try
             ' The opacity setting must contain a percent sign. For "80%", IndexOf gives 2,
             ' Remove(2) leaves "80", and ColorOpacityValueInteger becomes 80. A value without
@@ -563,9 +563,9 @@ Public Class PublicFunctions
             CommonVariableDeclaration.BlueValueInteger = colorString.B
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - Exception2: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - Exception2: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ReadSettingOfResponseGrid - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -577,15 +577,15 @@ Public Class PublicFunctions
     Public Function CheckForMultipleResponseDevices(ByVal SlideID As String) As String 'Multiple Responses for Pressresult
         Dim multipleResponseDivisor As String = String.Empty
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForMultipleResponseDevices - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForMultipleResponseDevices - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             CommonVariableDeclaration.publicFunctionObject = Common_Functions.GetPublicFunctionObject()
             multipleResponseDivisor = CommonVariableDeclaration.publicFunctionObject.GetSettingValue(SlideID, "MultipleResponseDivisor")
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForMultipleResponseDevices - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForMultipleResponseDevices - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             MessageBox.Show(ex.Message & ControlChars.NewLine & ex.StackTrace)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForMultipleResponseDevices - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForMultipleResponseDevices - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Return multipleResponseDivisor
     End Function
@@ -596,7 +596,7 @@ Public Class PublicFunctions
     ''' </summary>
     Public Function CountNumberOFResponsesForSlideShowSlide(ByVal SlideID As String) As Object
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CountNumberOFResponsesForSlideShowSlide - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CountNumberOFResponsesForSlideShowSlide - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             Dim PPApplication As Microsoft.Office.Interop.PowerPoint.Application
             PPApplication = PowerPointWrapper.GetPowerPointApplicationObject()
             Dim CounterForResponseArray As Integer = 0
@@ -651,9 +651,9 @@ Public Class PublicFunctions
                 CommonVariableDeclaration.ResponseCountInteger = FindNumberOFResponsesFromKeypads(SlideID, multipleResponseDivisor)
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.CountNumberOFResponsesForSlideShowSlide - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.CountNumberOFResponsesForSlideShowSlide - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CountNumberOFResponsesForSlideShowSlide - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CountNumberOFResponsesForSlideShowSlide - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
 
     End Function
@@ -663,7 +663,7 @@ Public Class PublicFunctions
 
     Public Function FindNumberOFResponsesFromKeypads(ByVal SlideID As String, ByVal DefaultResponseDivisor As String) As Integer
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypads - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypads - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             Dim PPApplication As Microsoft.Office.Interop.PowerPoint.Application
             PPApplication = PowerPointWrapper.GetPowerPointApplicationObject()
             Dim CounterForResponseArray As Integer = 0
@@ -751,9 +751,9 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypads - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypads - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypads - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypads - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Function
 
@@ -768,7 +768,7 @@ Public Class PublicFunctions
     Public Function FindNumberOFResponsesFromKeypadsElectionNew(ByVal SlideID As String, ByVal DefaultResponseDivisor As String) As Integer
         Dim slideObj As Microsoft.Office.Interop.PowerPoint.Slide = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypadsElectionNew - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypadsElectionNew - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             Dim PPApplication As Microsoft.Office.Interop.PowerPoint.Application
             PPApplication = PowerPointWrapper.GetPowerPointApplicationObject()
             Dim Counter As Integer = 0
@@ -999,10 +999,10 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.FindNumberOFResponsesFromKeypadsElectionNew - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.FindNumberOFResponsesFromKeypadsElectionNew - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             ReleaseObject(slideObj)
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypadsElectionNew - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.FindNumberOFResponsesFromKeypadsElectionNew - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Function
 
@@ -1024,7 +1024,7 @@ Public Class PublicFunctions
         Dim memberDataTable As DataTable
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             For i As Integer = 0 To selectedDescValues.Count - 1
                 selectionCriteria = "DescriptorValues='" & selectedDescValues(i) & "'"
 
@@ -1077,15 +1077,15 @@ Public Class PublicFunctions
                     voteResult.Clear()
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - Exception 1: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - Exception 1: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
                 End Try
 
             Next
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - Exception 2: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - Exception 2: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteCalculation - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Return listMajorityOption
     End Function
@@ -1104,7 +1104,7 @@ Public Class PublicFunctions
         Dim totalResponseCount As Integer = 0
         Dim noOfDifferentGroup As Integer = 0
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteResult - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteResult - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
 
             For index As Integer = 0 To dictMajorityOption.Count - 1
@@ -1130,10 +1130,10 @@ Public Class PublicFunctions
             dictMajorityOption.Clear()
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteResult - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteResult - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteResult - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.BlockVoteResult - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Return totalResponseForGraph
 
@@ -1152,7 +1152,7 @@ Public Class PublicFunctions
         Dim strPresentationsettingDatatablename As String = String.Empty
         Dim PPDatatable As DataTable = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SimulateWeightedData - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SimulateWeightedData - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
 
@@ -1165,10 +1165,10 @@ Public Class PublicFunctions
                 Next
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.SimulateWeightedData - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.SimulateWeightedData - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SimulateWeightedData - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SimulateWeightedData - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''Created new method to check for AutoInsert objects in the same slide added before
@@ -1176,7 +1176,7 @@ Public Class PublicFunctions
         Dim strPresentationsettingDatatablename As String = String.Empty
         Dim presentationsSettingsDataTable As DataTable = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForAutoInsertObjects - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForAutoInsertObjects - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             strPresentationsettingDatatablename = PowerPointWrapper.GetActivePresentationID() & "_PresentationSettingsDataTable"
             FetchDataTableFromGlobalDataSet(presentationsSettingsDataTable, CommonVariableDeclaration.GlobalDataSet.Tables(strPresentationsettingDatatablename))
@@ -1198,10 +1198,10 @@ Public Class PublicFunctions
                 CommonVariableDeclaration.ResponseCounterObject.AutoInsert(TempSlideObject)
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForAutoInsertObjects - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForAutoInsertObjects - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForAutoInsertObjects - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.CheckForAutoInsertObjects - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -1225,7 +1225,7 @@ Public Class PublicFunctions
         Dim scoreDataTable As DataTable = Nothing
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ShowResponsesInGridForPolledSlide - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ShowResponsesInGridForPolledSlide - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             'get the RGB value of  gird color
             Dim rgbHexValue As String = GridFillColorString
             red = GetRed(rgbHexValue)
@@ -1274,9 +1274,9 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ShowResponsesInGridForPolledSlide - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ShowResponsesInGridForPolledSlide - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ShowResponsesInGridForPolledSlide - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ShowResponsesInGridForPolledSlide - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -1287,7 +1287,7 @@ Public Class PublicFunctions
     ''' </summary>
     Public Function EncryptDecryptString(ByVal strSourceText As String, ByVal strKey As String) As String
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EncryptDecryptString - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EncryptDecryptString - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             Dim i As Integer
             Dim k As Integer
             Dim strTemp As String = ""
@@ -1306,10 +1306,10 @@ Public Class PublicFunctions
             Next
             EncryptDecryptString = strTemp
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EncryptDecryptString - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EncryptDecryptString - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EncryptDecryptString - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EncryptDecryptString - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Function
 
     ''' <summary>
@@ -1329,7 +1329,7 @@ Public Class PublicFunctions
         Dim strTeamNameDatatablename As String = String.Empty
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ResetSettingsforChangedDescriptorsType - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ResetSettingsforChangedDescriptorsType - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             powerpointpresentationID = _powerpointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").Value
             strPresentationsettingDatatablename = String.Format("{0}_PresentationSettingsDataTable", powerpointpresentationID)
@@ -1344,9 +1344,9 @@ Public Class PublicFunctions
 
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ResetSettingsforChangedDescriptorsType - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ResetSettingsforChangedDescriptorsType - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ResetSettingsforChangedDescriptorsType - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ResetSettingsforChangedDescriptorsType - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -1366,7 +1366,7 @@ Public Class PublicFunctions
         Dim strTeamNameDatatablename As String = String.Empty
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EditTeamIdentificationItem - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EditTeamIdentificationItem - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             powerpointpresentationID = _powerpointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").Value
 
@@ -1381,9 +1381,9 @@ Public Class PublicFunctions
 
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EditTeamIdentificationItem - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EditTeamIdentificationItem - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EditTeamIdentificationItem - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.EditTeamIdentificationItem - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -1403,7 +1403,7 @@ Public Class PublicFunctions
         Dim strTeamNameDatatablename As String = String.Empty
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ModifyTeamsOnModifingValuesToDescriptor - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ModifyTeamsOnModifingValuesToDescriptor - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             powerpointpresentationID = _powerpointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").Value
@@ -1423,9 +1423,9 @@ Public Class PublicFunctions
                 End If
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamOnAddingValueToDescriptor - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamOnAddingValueToDescriptor - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ModifyTeamsOnModifingValuesToDescriptor - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ModifyTeamsOnModifingValuesToDescriptor - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
 
     End Sub
@@ -1444,7 +1444,7 @@ Public Class PublicFunctions
         Dim strTeamNameDatatablename As String = String.Empty
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeams - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeams - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             powerpointpresentationID = _powerpointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").Value
 
@@ -1461,9 +1461,9 @@ Public Class PublicFunctions
                 CommonVariableDeclaration.GlobalDataSet.Tables(strPresentationsettingDatatablename).Rows(0).Item("teamIdentificationType") = "None"
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeams - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeams - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeams - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeams - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -1479,7 +1479,7 @@ Public Class PublicFunctions
         Dim tableObject As DataTable = Nothing
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamNameToDataTable - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamNameToDataTable - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             FetchDataTableFromGlobalDataSet(tableObject, CommonVariableDeclaration.GlobalDataSet.Tables(TableNameString))
 
             If TableNameString.ToLower.Contains("presentationsetting") Then
@@ -1500,9 +1500,9 @@ Public Class PublicFunctions
                 Next
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamNameToDataTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamNameToDataTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamNameToDataTable - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTeamNameToDataTable - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -1516,7 +1516,7 @@ Public Class PublicFunctions
         Dim iColumn As Integer
         Dim tableObject As DataTable = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeamNamesFromDataTable - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeamNamesFromDataTable - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             FetchDataTableFromGlobalDataSet(tableObject, CommonVariableDeclaration.GlobalDataSet.Tables(TableNameString))
 
@@ -1532,9 +1532,9 @@ Public Class PublicFunctions
                 Next
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ClearTeamNamesFromDataTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.ClearTeamNamesFromDataTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeamNamesFromDataTable - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.DeleteTeamNamesFromDataTable - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -1550,7 +1550,7 @@ Public Class PublicFunctions
         Dim iColumn As Integer
         Dim tableObject As DataTable = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateTeamNamesFromDataTable - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateTeamNamesFromDataTable - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             FetchDataTableFromGlobalDataSet(tableObject, CommonVariableDeclaration.GlobalDataSet.Tables(TableNameString))
 
@@ -1570,9 +1570,9 @@ Public Class PublicFunctions
                 Next
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateTeamNamesFromDataTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateTeamNamesFromDataTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateTeamNamesFromDataTable - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateTeamNamesFromDataTable - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
 
@@ -1588,7 +1588,7 @@ Public Class PublicFunctions
         Dim autorecTime As String
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateAutoRecoveryTime - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateAutoRecoveryTime - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             CommonVariableDeclaration._AutoRecFlag = CommonVariableDeclaration.GlobalDataSet.Tables(PresentationSettingsTableName).Rows(0).Item("AutoRec").ToString
             If CommonVariableDeclaration._AutoRecFlag = "" Then  'bug 16115
                 CommonVariableDeclaration._AutoRecFlag = "Yes"
@@ -1614,16 +1614,16 @@ Public Class PublicFunctions
                     CommonVariableDeclaration._AutoRecoveryTimerPublicRef.Stop()
                     CommonVariableDeclaration._AutoRecoveryTimerPublicRef.Interval = CommonVariableDeclaration._AutoRecTimeIntrvl
                     CommonVariableDeclaration._AutoRecoveryTimerPublicRef.Start()
-                    CommonVariableDeclaration.Log.WriteMessage(" AutoRecovery Time updated.", MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" AutoRecovery Time updated.", TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
                 End If
 
 
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateAutoRecoveryTime - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateAutoRecoveryTime - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateAutoRecoveryTime - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.UpdateAutoRecoveryTime - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
     End Sub
     'bug id 2345
@@ -1631,7 +1631,7 @@ Public Class PublicFunctions
         Dim isAnyAnswer As Boolean = False
         Dim powerpointpresentationID As String = String.Empty
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.isAnyAnswerMarked - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.isAnyAnswerMarked - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             powerpointpresentationID = PowerPointWrapper.GetActivePresentationID()
 
@@ -1645,9 +1645,9 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.isAnyAnswerMarked - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.isAnyAnswerMarked - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.isAnyAnswerMarked - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.isAnyAnswerMarked - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
         Return isAnyAnswer
     End Function
@@ -1670,7 +1670,7 @@ Public Class PublicFunctions
         Dim publicFunctionObject As PublicFunctions
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SetSettingsDefaultVariablesValue - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SetSettingsDefaultVariablesValue - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             ' BugID:18246 Update
             ' Method to set default value for Constants.
@@ -1688,9 +1688,9 @@ Public Class PublicFunctions
             End Select
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SetSettingDefaultVariablesValue - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SetSettingDefaultVariablesValue - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SetSettingsDefaultVariablesValue - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.SetSettingsDefaultVariablesValue - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -1703,7 +1703,7 @@ Public Class PublicFunctions
         Dim invalidVoterDataTable As DataTable = Nothing
         Dim isInvalid As Boolean = False
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.IsInvalidVoter - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.IsInvalidVoter - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             invalidVoterDataTablename = PowerPointWrapper.GetPowerPointApplicationObject.ActivePresentation.CustomDocumentProperties("PresentationID").value & "_InvalidVotersDataTable"
 
@@ -1718,11 +1718,11 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.IsInvalidVoter - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" Public Functions.IsInvalidVoter - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Finally
             ReleaseObject(invalidVoterDataTable)
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.IsInvalidVoter - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.IsInvalidVoter - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
         Return isInvalid
     End Function
@@ -1737,7 +1737,7 @@ Public Class PublicFunctions
         Dim answerShape As Microsoft.Office.Interop.PowerPoint.Shape
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.RemoveTextBoxToApplySetting - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.RemoveTextBoxToApplySetting - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
             answerShape = Nothing
@@ -1751,9 +1751,9 @@ Public Class PublicFunctions
             Next
             ReleaseObject(answerShape)
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.RemoveTextBoxToApplySetting - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.RemoveTextBoxToApplySetting - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.RemoveTextBoxToApplySetting - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.RemoveTextBoxToApplySetting - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -1768,7 +1768,7 @@ Public Class PublicFunctions
         Dim copyString As String = String.Empty
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTextBoxToApplySetting - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTextBoxToApplySetting - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             For Each existingShape As Microsoft.Office.Interop.PowerPoint.Shape In SlideObject.Shapes
                 If existingShape.Name.Contains("AnswersTextboxForSettings") Then
@@ -1796,13 +1796,13 @@ Public Class PublicFunctions
                 tempAnswerShape.TextFrame.TextRange.Paragraphs(iEnumvar, -1).Text = copyString
             Next
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTextBoxToApplySetting - Exception: " & ex.Message & "         Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTextBoxToApplySetting - Exception: " & ex.Message & "         Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Finally
             ReleaseObject(searchPosition)
             ReleaseObject(tempAnswerShape)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTextBoxToApplySetting - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.AddTextBoxToApplySetting - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -1815,7 +1815,7 @@ Public Class PublicFunctions
         Dim responseListOfRecords As List(Of ResponseSlide)
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.KeypadIDsAsGridTextStyle - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.KeypadIDsAsGridTextStyle - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
             responseListOfRecords = GetResponseListBySlideID(TempSlideObject.Tags("SlideID"), PowerPointWrapper.GetActivePresentationID)
             Dim r As Integer = 1
@@ -1843,9 +1843,9 @@ Public Class PublicFunctions
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.KeypadIDsAsGridTextStyle - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.KeypadIDsAsGridTextStyle - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.KeypadIDsAsGridTextStyle - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" PublicFunctions.KeypadIDsAsGridTextStyle - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 

@@ -5,7 +5,7 @@ Imports System.Linq
 ''' question as final.
 ''' </summary>
 Public Class RankingSlide
-    Inherits Slide
+    Inherits SlideObject
     Private _reOrderingOption As String = String.Empty
     Private _progressObject As Progress
     Private _pollingMode As String

@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop
 ''' This Class is for creating the RatingSlide with correponding properties. This class encapsulates operations needed to Create Slide.
 ''' </summary>
 ''' <remarks>User will be able to do poll/vote/judge on Slide</remarks>
-Public Class RatingSlide : Inherits Slide
+Public Class RatingSlide : Inherits SlideObject
 
     ' flag for reordering option
     Private _reOrderingOption As String = String.Empty

@@ -3,6 +3,8 @@ Imports Microsoft.Office.Core
 Partial Public Class ResponseManager
     Inherits System.Windows.Forms.Form
 
+    Private Declare Function GetForegroundWindow Lib "user32" () As IntPtr
+
 
     Public Sub KeyboardDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim showResultsValue, SlideSetTableName As String

@@ -4,6 +4,7 @@ Imports System.Linq
 
 Imports System.Runtime.CompilerServices
 Imports Microsoft
+Imports UI.CountDownClockIndicator
 
 Partial Public Class ResponseManager
     Inherits System.Windows.Forms.Form

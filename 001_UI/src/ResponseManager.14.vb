@@ -16,12 +16,12 @@ Partial Public Class ResponseManager
     ''' </summary>
     Private Sub SendClosePollingMessageToBase()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendClosePollingMessageToBase - Start: ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendClosePollingMessageToBase - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             Common_Functions.BaseControllerObject.ClosePolling()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendClosePollingMessageToBase - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendClosePollingMessageToBase - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendClosePollingMessageToBase - End: ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendClosePollingMessageToBase - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -34,7 +34,7 @@ Partial Public Class ResponseManager
 
         Try
 
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendOpenPollingMessageToBase - Start: ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendOpenPollingMessageToBase - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             Dim sequenceSimpleType As New QuestionTypes.SequenceSimple
             ' SlideName is compared below with case-sensitive Equals, unlike PollingType and
             ' AllowVotesPerOption, which ignore case. A name that matches no branch gets a plain
@@ -48,14 +48,14 @@ Partial Public Class ResponseManager
                 sequenceSimpleType.lessEnabled = EnumsSimple.LessEnabled.Yes_No
                 sequenceSimpleType.OptionMode = EnumsSimple.OptionsMode.Numeric
                 sequenceSimpleType.OptionalN = 10 'max number of character to accept (not txt must wb digit)
-                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "ElectionSlide" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "ElectionSlide" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(sequenceSimpleType)
             ElseIf currentSlideName.Equals("RankingSlide") Then
                 If CommonVariableDeclaration.PowerPointCurrentSlideObject.Tags("PollingType").Equals("SingleMode", StringComparison.CurrentCultureIgnoreCase) Then
                     Dim choiceQuestionType As New QuestionTypes.ChoiceSimple
                     choiceQuestionType.Options = Common_Functions.GetOptionCountInteger(CommonVariableDeclaration.PowerPointCurrentSlideObject)
                     choiceQuestionType.OptionalN = 1
-                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Other" & " QuizType: " & "Choice", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Other" & " QuizType: " & "Choice", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                     CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(choiceQuestionType)
                 Else
                     ' Count and N are both the slide's option count, with lessEnabled NO. For
@@ -67,7 +67,7 @@ Partial Public Class ResponseManager
                     CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(sequenceSimpleType)
                     ' This is logged after OpenPolling, so if that call throws, this branch leaves
                     ' no slide-type line in the log.
-                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Ranking" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Ranking" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End If
 
             ElseIf currentSlideName.Equals("RatingSlide") Then
@@ -76,12 +76,12 @@ Partial Public Class ResponseManager
                 sequenceSimpleType.OptionalN = 10
                 sequenceSimpleType.lessEnabled = EnumsSimple.LessEnabled.Yes_No
                 sequenceSimpleType.OptionMode = EnumsSimple.OptionsMode.Numeric
-                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Rating" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Rating" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(sequenceSimpleType)
             ElseIf currentSlideName.Equals("TextingSlide") Then
                 Dim messageType As New QuestionTypes.MessageSimple
                 messageType.StartMode = EnumsSimple.StartMode.Texting
-                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Texting" & " QuizType: " & "Message", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Texting" & " QuizType: " & "Message", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(messageType)
             ElseIf currentSlideName.Equals("SignInSlide") Then
                 ' Sign-in uses the same numeric sequence settings as rating, but with
@@ -90,7 +90,7 @@ Partial Public Class ResponseManager
                 sequenceSimpleType.OptionalN = 10
                 sequenceSimpleType.lessEnabled = EnumsSimple.LessEnabled.Yes_No
                 sequenceSimpleType.OptionMode = EnumsSimple.OptionsMode.Numeric
-                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Sign-in" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Sign-in" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(sequenceSimpleType)
             ElseIf currentSlideName.Equals("MultiVoteSlide") Then
 
@@ -102,7 +102,7 @@ Partial Public Class ResponseManager
                     Dim choiceQuestionType As New QuestionTypes.ChoiceSimple
                     choiceQuestionType.Options = Common_Functions.GetOptionCountInteger(CommonVariableDeclaration.PowerPointCurrentSlideObject)
                     choiceQuestionType.OptionalN = 1
-                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "MultiVote" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "MultiVote" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                     CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(choiceQuestionType)
                 ElseIf CommonVariableDeclaration.PowerPointCurrentSlideObject.Tags("PollingType").Equals("MultiMode", StringComparison.CurrentCultureIgnoreCase) AndAlso Common_Functions.GetOptionCountInteger(CommonVariableDeclaration.PowerPointCurrentSlideObject) < 11 Then
                     sequenceSimpleType.OptionalN = Common_Functions.GetOptionCountInteger(CommonVariableDeclaration.PowerPointCurrentSlideObject)
@@ -117,7 +117,7 @@ Partial Public Class ResponseManager
                         sequenceSimpleType.lessEnabled = EnumsSimple.LessEnabled.NO
                     End If
                     sequenceSimpleType.OptionMode = EnumsSimple.OptionsMode.Numeric
-                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "MultiVote" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "MultiVote" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                     CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(sequenceSimpleType)
                 Else
                     ' This fallback uses the election settings rather than anything from the
@@ -126,7 +126,7 @@ Partial Public Class ResponseManager
                     sequenceSimpleType.lessEnabled = EnumsSimple.LessEnabled.Yes_No
                     sequenceSimpleType.OptionMode = EnumsSimple.OptionsMode.Numeric
                     sequenceSimpleType.OptionalN = 10
-                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "MultiVote" & " QuizType: " & "Sequence", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "MultiVote" & " QuizType: " & "Sequence", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                     CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(sequenceSimpleType)
                 End If
             Else
@@ -135,14 +135,14 @@ Partial Public Class ResponseManager
                 ' the option count from the slide instead.
                 choiceQuestionType.Options = MaxValidAnswerNumber
                 choiceQuestionType.OptionalN = 1
-                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Other" & " QuizType: " & "Choice", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" SlideType: " & "Other" & " QuizType: " & "Choice", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 CommonVariableDeclaration.currentPollID = Common_Functions.BaseControllerObject.OpenPolling(choiceQuestionType)
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("ResponseManager.SendOpenPollingMessageToBase - Exception: " & ex.Message & "      Details" & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("ResponseManager.SendOpenPollingMessageToBase - Exception: " & ex.Message & "      Details" & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendOpenPollingMessageToBase - End: ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SendOpenPollingMessageToBase - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -151,7 +151,7 @@ Partial Public Class ResponseManager
     ''' </summary>
     Private Sub HideOrShowControlBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - Start: ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ' Equals is case-sensitive: only exactly "Show" switches to "Hide", and any other
             ' value, including "show", becomes "Show". If the setting is Nothing this call throws,
             ' the catch logs it, and HideOrShowControlBar is not called.
@@ -164,9 +164,9 @@ Partial Public Class ResponseManager
             HideOrShowControlBar()
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - Exception: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - Exception: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - End: ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 

@@ -109,7 +109,7 @@ Partial Public Class ResponseManager
         Dim serial_number As String = String.Empty
         Dim ResponseInteger As Integer
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseElectionSlide - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseElectionSlide - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             Dim tempResponse As String = String.Empty
             For Each character As Char In Response
 
@@ -122,7 +122,7 @@ Partial Public Class ResponseManager
             ResponseInteger = tempResponse
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponse - Fail to log received info. Exception Mesasge2: " + ex.Message + "Details:" + ex.StackTrace.ToString(), Meridia.MeridiaEnum.LogType.Enhanced.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponse - Fail to log received info. Exception Mesasge2: " + ex.Message + "Details:" + ex.StackTrace.ToString(), TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
         Try
             If ResponseGridObject Is Nothing Then
@@ -229,14 +229,14 @@ Partial Public Class ResponseManager
                 ResponseCounterObject.StartResponseCounter(PowerPointCurrentSlideObject)
 
             Else
-                CommonVariableDeclaration.Log.WriteMessage(" Fail to satisfy the following condition:  ResponseInteger <= NumberOfValidAnswersInteger as  " & ResponseInteger & " <= " & NumberOfValidAnswersInteger & "so the following information will not save in respective datatables.", Meridia.MeridiaEnum.LogType.Enhanced.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" Fail to satisfy the following condition:  ResponseInteger <= NumberOfValidAnswersInteger as  " & ResponseInteger & " <= " & NumberOfValidAnswersInteger & "so the following information will not save in respective datatables.", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             End If
 
         Catch ex As Exception
             ' A busy rejection from PowerPoint is dropped without logging. The step that raised it
             ' and every later step are skipped for this response.
             If Not ex.Message.Contains("The message filter indicated that the application is busy.") Then
-                CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponse - Exception Mesasge3: " & ex.Message & "Details:" & ex.StackTrace.ToString(), Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponse - Exception Mesasge3: " & ex.Message & "Details:" & ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             End If
 
         Finally
@@ -246,7 +246,7 @@ Partial Public Class ResponseManager
             ReleaseObject(ResponseCounterObject)
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage("ResponseManager.ProcessResponse - End", Meridia.MeridiaEnum.LogType.Enhanced.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage("ResponseManager.ProcessResponse - End", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -256,7 +256,7 @@ Partial Public Class ResponseManager
     ''' </summary>
     Public Sub ProcessResponseTextingSlide(KeypadID As Long, Response As String, TimeStamp As Long, KeypadSerialNumber As Long)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             Dim boolFlag As Boolean
             boolFlag = CreateDataTableObject.SaveDatafromResponseManager(KeypadID, Response, TimeStamp, CurrentPollingPresentationID, KeypadSerialNumber)
@@ -286,13 +286,13 @@ Partial Public Class ResponseManager
             ResponseCounterObject.StartResponseCounter(PowerPointCurrentSlideObject)
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString(), Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString(), TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         Finally
             ReleaseObject(ResponseCounterObject)
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     Public Sub ProcessTextingSlideClosePolling()
@@ -300,7 +300,7 @@ Partial Public Class ResponseManager
 
         Try
 
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessTextingSlideClosePolling - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessTextingSlideClosePolling - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ' The "Alpha" tag gives alphabetical order. Any other value gives chronological order.
             If PowerPointCurrentSlideObject.Tags("Responseorder").Equals("Alpha") Then
                 lblSlideStatusShow.Text = "Alphabetical Order"
@@ -319,29 +319,29 @@ Partial Public Class ResponseManager
 
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessTextingSlideClosePolling List - Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessTextingSlideClosePolling List - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessTextingSlideClosePolling - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessTextingSlideClosePolling - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
 
     End Sub
 
     Public Sub New()
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Constructor - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Constructor - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             InitializeComponent()
             ' Each new form starts with no stacked answers from an earlier one.
             CommonVariableDeclaration.stackofAnswers = Nothing
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Constructor - Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Constructor - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Constructor - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Constructor - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -352,7 +352,7 @@ Partial Public Class ResponseManager
         Dim strResponseOrder As String
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseOrderToggleToolStripMenuItem_Click - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseOrderToggleToolStripMenuItem_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
 
             If PowerPointCurrentSlideObject.Tags("SlideName").Equals("TextingSlide") Then
@@ -381,18 +381,18 @@ Partial Public Class ResponseManager
                 End If
                 Exit Sub
             Else
-                If IsElectionSlide(PowerPointCurrentSlideObject) Then
+                If ElectionSlideManager.IsElectionSlide(PowerPointCurrentSlideObject) Then
                     WeightUnWeightToggle_Click(sender, e)
                 End If
 
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseOrderToggleToolStripMenuItem_Click- Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseOrderToggleToolStripMenuItem_Click- Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseOrderToggleToolStripMenuItem_Click - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseOrderToggleToolStripMenuItem_Click - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -403,7 +403,7 @@ Partial Public Class ResponseManager
         Dim strClearCurrentSlideInPoll() As String
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.tsmiClearResponse_Click - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.tsmiClearResponse_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             Dim ClearSlide = New ClearResponses
             ClearSlide.DoIt("Slide")
             If ClearSlide.hasClearedSlide = True Then
@@ -420,11 +420,11 @@ Partial Public Class ResponseManager
 
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.tsmiClearResponse_Click - Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.tsmiClearResponse_Click - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.tsmiClearResponse_Click - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.tsmiClearResponse_Click - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -432,7 +432,7 @@ Partial Public Class ResponseManager
     Public Sub ResponseManager_GetFocus(sender As Object, e As System.Timers.ElapsedEventArgs)
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseManager_GetFocus timer - start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseManager_GetFocus timer - start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             If Not timerForGetFocus Is Nothing Then
                 If timerForGetFocus.Enabled = True Then
@@ -452,11 +452,11 @@ Partial Public Class ResponseManager
 
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseManager_GetFocus timer - Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseManager_GetFocus timer - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseManager_GetFocus timer - end: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ResponseManager_GetFocus timer - end: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
     End Sub
 
@@ -469,9 +469,9 @@ Partial Public Class ResponseManager
         Dim sFlag As Boolean
 
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.WeightUnWeightToggle_Click- Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.WeightUnWeightToggle_Click- Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
-            If IsElectionSlide(PowerPointCurrentSlideObject) Then
+            If ElectionSlideManager.IsElectionSlide(PowerPointCurrentSlideObject) Then
 
                 ' A slide tagged BlockVote "True" leaves the label, tags and chart unchanged.
                 If Not PowerPointCurrentSlideObject.Tags("BlockVote").Equals("True") Then
@@ -553,26 +553,26 @@ Partial Public Class ResponseManager
 
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.WeightUnWeightToggle_Click - Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.WeightUnWeightToggle_Click - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.WeightUnWeightToggle_Click- End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.WeightUnWeightToggle_Click- End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     Private Sub SubscribeApplicationHooking()
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SubscribeApplicationHooking - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SubscribeApplicationHooking - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         ' Unsubscribing first keeps repeated calls from adding the handlers twice.
         UnsubscribeAppHook()
         ' AppEvents hooks input only within this process, so clicks in other applications are not
         ' seen.
         Subscribe(Gma.System.MouseKeyHook.Hook.AppEvents()) ' note: not global events
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SubscribeApplicationHooking - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.SubscribeApplicationHooking - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
     Private Sub Subscribe(events As Gma.System.MouseKeyHook.IKeyboardMouseEvents)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Subscribe - Start: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Subscribe - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             m_Events = events
 
@@ -583,10 +583,10 @@ Partial Public Class ResponseManager
 
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Subscribe - Exception: " & ex.Message & "      Details: " & ex.StackTrace, Meridia.MeridiaEnum.LogType.Errors.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Subscribe - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
         End Try
-        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Subscribe - End: ", Meridia.MeridiaEnum.LogType.Information.ToString(), Meridia.MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+        CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.Subscribe - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
     End Sub
 
 End Class

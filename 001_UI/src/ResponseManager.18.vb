@@ -17,11 +17,11 @@ Partial Public Class ResponseManager
     ''' <remarks></remarks>
     Private Sub UnsubscribeAppHook()
         Try
-            Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             ' Nothing means the hook was already released or never created, so a second call does
             ' nothing. This early exit skips the End log line.
             If m_Events Is Nothing Then
-                Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - Returned: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+                Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - Returned: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
                 Return
             End If
             RemoveHandler m_Events.MouseMove, Sub() Call MouseMoveEvent()
@@ -35,9 +35,9 @@ Partial Public Class ResponseManager
         Catch ex As Exception
             ' Failures are logged and swallowed; if Dispose throws, the field keeps its old
             ' reference.
-            Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" ResponseManager.UnsubscribeAppHook - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
 

@@ -1,5 +1,5 @@
 Imports System.Threading
-Imports MeridiaLib.MeridiaEnum
+Imports MeridiaLib.TalronoEnum
 Imports MeridiaLib
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Runtime.ExceptionServices

@@ -172,17 +172,17 @@ Partial Public Class ResponseManager
     ''' </summary>
     Public Sub SetValidAnswers(ByVal ValidAnswersInteger As Integer, ByVal SelectedSourceString As String)
         Try
-            Log.WriteMessage(" ResponseManager.SetValidAnswers - Start: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" ResponseManager.SetValidAnswers - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             InputDeviceSelectedString = SelectedSourceString
             NumberOfValidAnswersInteger = ValidAnswersInteger
         Catch ex As Exception
             ' The exception is logged and swallowed, so callers never see a failure from this
             ' method.
-            Log.WriteMessage(" ResponseManager.SetValidAnswers - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" ResponseManager.SetValidAnswers - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
         ' This runs after the Try block, so the End entry is written even when the Catch has just
         ' logged an exception. The End line alone does not show that the call succeeded.
-        Log.WriteMessage(" ResponseManager.SetValidAnswers - End: ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+        Log.WriteMessage(" ResponseManager.SetValidAnswers - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
     End Sub
 
 #End Region

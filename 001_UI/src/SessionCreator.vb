@@ -19,28 +19,28 @@ Public Class SessionCreator
     Public Sub SaveSession(ByVal PresentationID As String, ByVal pressFullName As String)
         Dim MyDataSaving As New DataSavingManger
         Try
-            Log.WriteMessage(" SessionCreator.SaveSession - Start ", MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.SaveSession - Start ", TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             ' Any failure is logged and swallowed, so the caller cannot tell whether the save
             ' happened.
             MyDataSaving.Save(PresentationID, pressFullName)
         Catch ex As Exception
             ReleaseObject(MyDataSaving)
-            Log.WriteMessage(" SessionCreator.SaveSession - Exception: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.SaveSession - Exception: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        Log.WriteMessage(" SessionCreator.SaveSession - End ", MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" SessionCreator.SaveSession - End ", TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     Private Sub FetchDataFromPresentation(ByRef Pres As Microsoft.Office.Interop.PowerPoint.Presentation)
         Dim MyDataSaving As New DataSavingManger
         Try
-            Log.WriteMessage(" SessionCreator.FetchDataFromPresentation - Start ", MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.FetchDataFromPresentation - Start ", TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             MyDataSaving.FetchData(Pres)
         Catch ex As Exception
-            Log.WriteMessage(" SessionCreator.FetchDataFromPresentation - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.FetchDataFromPresentation - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
             ' Released in Finally so the manager is freed whether or not the fetch throws.
             ReleaseObject(MyDataSaving)
-            Log.WriteMessage(" SessionCreator.FetchDataFromPresentation - End ", MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.FetchDataFromPresentation - End ", TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -51,7 +51,7 @@ Public Class SessionCreator
     ''' <param name="Pres"></param>
     ''' <remarks></remarks>
     Public Sub OpenSession(ByRef Pres As Microsoft.Office.Interop.PowerPoint.Presentation)
-        Log.WriteMessage(" SessionCreator.OpenSession - Start ", MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" SessionCreator.OpenSession - Start ", TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Try
             ' If reading the PresentationID property fails, the rest of the open is skipped and
             ' the error is only logged.
@@ -69,9 +69,9 @@ Public Class SessionCreator
                 CommonVariableDeclaration.IsOldVerPresentation = False
             End If
         Catch ex As Exception
-            Log.WriteMessage(" SessionCreator.OpenSession - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.OpenSession - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        Log.WriteMessage(" SessionCreator.OpenSession - End ", MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" SessionCreator.OpenSession - End ", TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
 
@@ -95,11 +95,11 @@ Public Class SessionCreator
 				End If
 			Next
 		Catch ex As Exception
-			Log.WriteMessage(" SessionCreator.UpdateInvaildSlideIDs - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+			Log.WriteMessage(" SessionCreator.UpdateInvaildSlideIDs - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 		End Try
 	End Sub
     Public Sub OpenSession(ByVal PresentationID As String)
-        Log.WriteMessage(" SessionCreator.OpenSession - Start ", MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" SessionCreator.OpenSession - Start ", TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Try
             _presentationIDString = PresentationID
             _powerPointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject
@@ -113,9 +113,9 @@ Public Class SessionCreator
                 RemoveExtraSettingsFromSlideSettingsTable(PresentationID)
             End If
         Catch ex As Exception
-            Log.WriteMessage(" SessionCreator.OpenSession - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.OpenSession - Exception2: " & ex.Message & "     Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        Log.WriteMessage(" SessionCreator.OpenSession - End ", MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" SessionCreator.OpenSession - End ", TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
     ''' <summary>
@@ -133,7 +133,7 @@ Public Class SessionCreator
         Dim temSlideSettingTable As DataTable
         Dim temPresentationSettingTable As DataTable
         Try
-            Log.WriteMessage(" SessionCreator.RemoveExtraSettingsFromSlideSettingsTable - Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.RemoveExtraSettingsFromSlideSettingsTable - Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             ' Table names are keyed by presentation ID, e.g. ID "42" gives
             ' "42_SlideSettingsDataTable". A missing table comes back as Nothing, and its first
             ' use below throws into the catch.
@@ -217,9 +217,9 @@ Public Class SessionCreator
                 End If
             Next
         Catch ex As Exception
-            Log.WriteMessage(" SessionCreator.RemoveExtraSettingsFromSlideSettingsTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+            Log.WriteMessage(" SessionCreator.RemoveExtraSettingsFromSlideSettingsTable - Exception: " & ex.Message & "      Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         End Try
-        Log.WriteMessage(" SessionCreator.RemoveExtraSettingsFromSlideSettingsTable - End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
+        Log.WriteMessage(" SessionCreator.RemoveExtraSettingsFromSlideSettingsTable - End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
 
 End Class

@@ -359,7 +359,7 @@ Public Class SetAnswerDialog
         ArePointsAllowed = True
         Try
             CommonVariableDeclaration.Log.WriteMessage(" SetAnswerDialog.ArePointsAllowed -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
-            If CommonVariableDeclaration.appVersion = CommonVariableDeclaration.VersionType.EssentialLicense OrElse CommonVariableDeclaration.appVersion = CommonVariableDeclaration.VersionType.UnRegister Then
+            If CommonVariableDeclaration.appVersion = CommonVariableDeclaration.VersionType.EssentialLicense OrElse CommonVariableDeclaration.appVersion = CommonVariableDeclaration.VersionType.NoLicense Then
                 SetPointTextbox.Enabled = False
                 ArePointsAllowed = False
             End If

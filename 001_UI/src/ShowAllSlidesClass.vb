@@ -7,7 +7,7 @@ Public Class ShowAllSlidesClass
     Private Sub ShowAllSlidesClass_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             ' Log declaration
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
 
             ' Log declaration end
             CmbAllSlides.SelectedIndex = 0
@@ -42,13 +42,13 @@ Public Class ShowAllSlidesClass
                                               _powerpointApplicationObject.ActivePresentation.SlideShowWindow.View.LastSlideViewed.Name
                 End If
             Catch ex As Exception
-                CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load - Exception 1: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+                CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load - Exception 1: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             End Try
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load - Exception 2: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load - Exception 2: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
         Finally
             ' Log declaration
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_Load -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             ' Log declaration end
         End Try
     End Sub
@@ -59,41 +59,41 @@ Public Class ShowAllSlidesClass
     Private Sub ShowAllSlidesClass_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         Try
             ' Log declaration
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_KeyDown -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_KeyDown -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             ' Log declaration end
             If e.KeyCode = Keys.Escape Then Me.Close()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_KeyDown - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_KeyDown - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
         End Try
         ' Log declaration
-        CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_KeyDown -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+        CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_KeyDown -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
         ' Log declaration end
     End Sub
 
     Private Sub CancelButton_Click(sender As System.Object, e As System.EventArgs) Handles BtnCancel.Click
         Try
             ' Log declaration
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.CancelButton_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.CancelButton_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             ' Log declaration end
             Me.Close()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.CancelButton_Click - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.CancelButton_Click - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
         End Try
         ' Log declaration
-        CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.CancelButton_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+        CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.CancelButton_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
         ' Log declaration end
     End Sub
 
     Private Sub GoToButton_Click(sender As System.Object, e As System.EventArgs) Handles GoToButton.Click
         Try
             ' Log declaration
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.GoToButton_Click -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.GoToButton_Click -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             ' Log declaration end
 
             '-----!!!!!!!!!These lines are added to check week slide!!!!!!!!-----    Start
-            CommonVariableDeclaration.Log.WriteMessage("@@@@@@@@@ %%%%%%%% - PowerPointCurrentSlideObject.Tags(SlideName) -oooooooooooppppppppppppppppppppppp ", MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage("@@@@@@@@@ %%%%%%%% - PowerPointCurrentSlideObject.Tags(SlideName) -oooooooooooppppppppppppppppppppppp ", TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             ' If the current slide object is Nothing, this throws, and no jump is made.
-            CommonVariableDeclaration.Log.WriteMessage("@@@@@@@@@ %%%%%%%% - PowerPointCurrentSlideObject.Tags(SlideName) " + CommonVariableDeclaration.PowerPointCurrentSlideObject.Tags("SlideName").ToString, MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage("@@@@@@@@@ %%%%%%%% - PowerPointCurrentSlideObject.Tags(SlideName) " + CommonVariableDeclaration.PowerPointCurrentSlideObject.Tags("SlideName").ToString, TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
 
             _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()
 
@@ -113,23 +113,23 @@ Public Class ShowAllSlidesClass
             ' Any exception above skips this line, so the dialog stays open after a failed jump.
             Me.Close()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("@@@@@@@@@ %%%%%%%% - GoToButton_Click - Exception: " + ex.Message + "         Details: " + ex.StackTrace, MeridiaEnum.LogType.Enhanced.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage("@@@@@@@@@ %%%%%%%% - GoToButton_Click - Exception: " + ex.Message + "         Details: " + ex.StackTrace, TalronoEnum.LogType.Enhanced.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             '-----!!!!!!!!!These lines are added to check week slide!!!!!!!!-----     End
         Finally
             ' Log declaration
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.GoToButton_Click -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.GoToButton_Click -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             ' Log declaration end
         End Try
     End Sub
 
     Private Sub ShowAllSlidesClass_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_FormClosing -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_FormClosing -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
             Me.Close()
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_FormClosing - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+            CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_FormClosing - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
         End Try
 
-        CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_FormClosing -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
+        CommonVariableDeclaration.Log.WriteMessage(" ShowAllSlidesClass.ShowAllSlidesClass_FormClosing -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging) '"Text"
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports Microsoft.Office.Interop
 ''' override CreateSlideObject, AddDefaultTags and PopulateShapes. The question and answer texts and
 ''' shape names must be set before CreateSlide runs.
 ''' </summary>
-Public MustInherit Class Slide
+Public MustInherit Class SlideObject
 
 #Region "Protected Members"
 

@@ -8,7 +8,7 @@ Imports System.Threading.Thread
 ''' base class applies; it adds no behaviour of its own.
 ''' </summary>
 Public Class DefaultSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Public Sub New()
         Try

@@ -33,12 +33,12 @@ Public Class StatisticalObjects
 
     Public Sub InsertMean(ByRef TempSlideObject As Slide)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMean -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMean -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ' A missing slide, or one not tagged as a question slide, gets a message and no boxes.
             If TempSlideObject Is Nothing OrElse Not TempSlideObject.Tags("SlideName").Equals("Q&A_QSlide") Then
                 MessageBox.Show(My.Resources.Resources.MeanInsertOnQAMessage, CommonVariableDeclaration.APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Common_Functions.ReleaseObject(TempSlideObject)
-                CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMean -  Exit in Middle ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMean -  Exit in Middle ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 Exit Sub
             End If
 
@@ -68,7 +68,7 @@ Public Class StatisticalObjects
 
                     _meanObjTop = tempShapeObj.Top - 80.0F
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 ' Each later lookup that finds its shape overwrites the top. The box sits 80 above
@@ -80,7 +80,7 @@ Public Class StatisticalObjects
                     _meanObjTop = tempShapeObj.Top - 80.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception1 ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception1 ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 Try
@@ -89,7 +89,7 @@ Public Class StatisticalObjects
                     _meanObjTop = tempShapeObj.Top - 80.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception2 ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception2 ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 ' These chart types ignore the shape-based top and pin the Mean box at the top of
@@ -107,15 +107,15 @@ Public Class StatisticalObjects
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception3 ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMean - Exception3 ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMean -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMean -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
     Public Sub InsertMode(ByRef TempSlideObject As Slide)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMode -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMode -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             If TempSlideObject Is Nothing OrElse Not TempSlideObject.Tags("SlideName").Equals("Q&A_QSlide") Then
                 MessageBox.Show(My.Resources.Resources.ModeInsertOnQAMessage, CommonVariableDeclaration.APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Common_Functions.ReleaseObject(TempSlideObject)
@@ -144,7 +144,7 @@ Public Class StatisticalObjects
 
                     _modeObjTop = tempShapeObj.Top - 100.0F
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception1 :", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception1 :", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 ' The Mode box sits 100 above the last shape found. MedianObjectText outranks
@@ -155,7 +155,7 @@ Public Class StatisticalObjects
                     _modeObjTop = tempShapeObj.Top - 100.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception2 :", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception2 :", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 Try
@@ -164,7 +164,7 @@ Public Class StatisticalObjects
                     _modeObjTop = tempShapeObj.Top - 100.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception3 :", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception3 :", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 ' For these chart types, Mode goes to top 5, left 570, whatever the
@@ -183,15 +183,15 @@ Public Class StatisticalObjects
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception4 :", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMode - Exception4 :", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMode -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMode -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
     Public Sub InsertMedian(ByRef TempSlideObject As Slide)
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMedian -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMedian -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             If TempSlideObject Is Nothing OrElse Not TempSlideObject.Tags("SlideName").Equals("Q&A_QSlide") Then
                 MessageBox.Show(My.Resources.Resources.MedianInsertOnQAMessage, CommonVariableDeclaration.APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Common_Functions.ReleaseObject(TempSlideObject)
@@ -220,7 +220,7 @@ Public Class StatisticalObjects
                     _medianObjTop = tempShapeObj.Top - 100.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception1 : ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception1 : ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 ' The Median box sits 100 above the last shape found. ModeObjectText outranks
@@ -231,7 +231,7 @@ Public Class StatisticalObjects
                     _medianObjTop = tempShapeObj.Top - 100.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception2 : ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception2 : ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 Try
@@ -240,7 +240,7 @@ Public Class StatisticalObjects
                     _medianObjTop = tempShapeObj.Top - 100.0F
 
                 Catch ex As Exception
-                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception3 : ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+                    CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception3 : ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
                 End Try
 
                 If TempSlideObject.Tags("ChartType").Equals("Pie") OrElse _
@@ -257,9 +257,9 @@ Public Class StatisticalObjects
                 InsertTextBoxes(TempSlideObject, "Median", _medianObjectLeft, _medianObjTop, _medianObjHeight, _medianObjWidth)
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception4 : ", MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.InsertMedian - Exception4 : ", TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMedian -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.InsertMedian -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -270,7 +270,7 @@ Public Class StatisticalObjects
     Public Sub UpdateValues(ByRef slideObj As Slide)
         Dim ShapeObj As Shape = Nothing
         Try
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.UpdateValues -  Start ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.UpdateValues -  Start ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ShapeObj = ChartHelper.GetShapeObject(slideObj, "MeanObjectValue")
             CalculateMean(slideObj.SlideID)
             If Not ShapeObj Is Nothing Then
@@ -278,7 +278,7 @@ Public Class StatisticalObjects
 
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.UpdateValues Exception : ", MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.UpdateValues Exception : ", TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
 
         Try
@@ -294,7 +294,7 @@ Public Class StatisticalObjects
 
             End If
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.UpdateValues - Exception1 : ", MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.UpdateValues - Exception1 : ", TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
         Try
             ShapeObj = ChartHelper.GetShapeObject(slideObj, "MedianObjectValue")
@@ -305,10 +305,10 @@ Public Class StatisticalObjects
             End If
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.UpdateValues - Exception2 : ", MeridiaEnum.LogType.Errors.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("StatisticalObjects.UpdateValues - Exception2 : ", TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
             Common_Functions.ReleaseObject(ShapeObj)
-            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.UpdateValues -  End ", MeridiaEnum.LogType.Information.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage(" StatisticalObjects.UpdateValues -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         End Try
     End Sub
 
@@ -386,7 +386,7 @@ Public Class StatisticalObjects
             TempSlideObject.Shapes.Range(New String(1) {ObjectName & "ObjectText", ObjectName & "ObjectValue"}).Group().Name = "StatisticsObjectGroup"
 
         Catch ex As Exception
-            CommonVariableDeclaration.Log.WriteMessage("Exception: Insert " & ObjectName, MeridiaEnum.LogType.Enhanced.ToString(), MeridiaEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
+            CommonVariableDeclaration.Log.WriteMessage("Exception: Insert " & ObjectName, TalronoEnum.LogType.Enhanced.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
         Finally
             Common_Functions.ReleaseObject(tta1)
             Common_Functions.ReleaseObject(tta2)

@@ -5,7 +5,7 @@ Imports Microsoft.Office.Core
 Imports Microsoft.Office.Interop.PowerPoint
 
 Public Class TeamScoringSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Private _teamScoringStructureObject() As TeamScoringStructure
     Private _powerpointApplicationObject As PowerPoint.Application

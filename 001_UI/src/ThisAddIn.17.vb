@@ -73,7 +73,7 @@ Partial Public NotInheritable Class ThisAddIn
     ''' In Each release in to new presentation so that it can handle the new functionlity
     ''' </summary>
     ''' <param name="Pres">Current Presentation Object</param>
-    Private Sub PowerPointApplication_AfterPresentationOpen(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PowerPointApplication_AfterPresentationOpen(ByVal Pres As PowerPoint.Presentation) Handles Application.AfterPresentationOpen
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_AfterPresentationOpen - Start: ", [Enum].Parse(GetType(TalronoEnum.LogType), TalronoEnum.LogType.Information.ToString()).ToString(), [Enum].Parse(GetType(TalronoEnum.Target), TalronoEnum.Target.Text.ToString()).ToString(), eventLogging)
 

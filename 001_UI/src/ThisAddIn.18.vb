@@ -259,7 +259,7 @@ Partial Public Class ThisAddIn
     End Sub
 
     'Disable Dataset button after closing last presentation    (defect #590)
-    Private Sub PowerPointApplication_PresentationCloseFinal(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PowerPointApplication_PresentationCloseFinal(ByVal Pres As PowerPoint.Presentation) Handles Application.PresentationCloseFinal
         Try
 
             Log.WriteMessage(" Connect.PowerPointApplication_PresentationCloseFinal - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
@@ -284,7 +284,7 @@ Partial Public Class ThisAddIn
 
 
     'This Function Will do Necessary Steps to Reperorm Saveas operation on Presentation.(Defect # 364)
-    Private Sub PowerPointApplication_PresentationBeforeSave(ByVal Pres As PowerPoint.Presentation, ByRef Cancel As Boolean)
+    Private Sub PowerPointApplication_PresentationBeforeSave(ByVal Pres As PowerPoint.Presentation, ByRef Cancel As Boolean) Handles Application.PresentationBeforeSave
 
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_PresentationBeforeSave - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)

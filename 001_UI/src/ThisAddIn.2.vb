@@ -22,7 +22,7 @@ Partial Public NotInheritable Class ThisAddIn
     ''' Closes the tracked workbooks, quits the tracked Excel instances, and then restores or closes
     ''' whichever Excel is still running.
     ''' </summary>
-    Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shutdown
 
         Log.WriteMessage(" Connect.ThisAddIn_Shutdown - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
         Dim excelApp As Excel.Application = Nothing
@@ -95,22 +95,49 @@ Partial Public NotInheritable Class ThisAddIn
     Public Event GrayOutChartTypes As GrayOutChartTypesEventHandler
 
     Private WithEvents _objAutoRecvryTimer As System.Timers.Timer
-    Private Shared _RecentRecoveredFile As String
-    Private Shared _FilesSavePath As String
+    Private Shared _publicFunctionsObject As PublicFunctions
+    Private _publicFunctionsUpdateAutoSavingObject As PublicFunctions
+    Private _sessionCreatorObject As SessionCreator
+    Private _splashScreenObject As QASplashScreen
+    Private threadAutoUpdate As System.Threading.Thread
+    ' The control-bar setting ("All Slides", "Slides with Objects", "No Slides") of the slide shown.
+    Private _defaultControlBarSetting As String
+    ' True from SlideShowBegin until the first slide of the show has been handled.
+    Private _isFirstSlide As Boolean
+    ' True while the show is on a slide that is not one of the add-in's (no SlideName tag).
+    Private isNonGFSlide As Boolean
 #End Region
 
+    ''' <summary>
+    ''' Gives the splash screen the picture of the licensed edition (GetResourceObject looks for the
+    ''' election edition's own picture first). Without a picture the splash keeps its plain layout.
+    ''' </summary>
+    Private Sub SetSplashScreen(ByVal splashScreen As QASplashScreen)
+        Try
+            Dim splashImage As Image = TryCast(Common_Functions.GetResourceObject("SplashScreen"), Image)
+            If splashImage IsNot Nothing Then
+                splashScreen.MainLayoutPanel.BackgroundImage = splashImage
+            End If
+        Catch ex As Exception
+            Log.WriteMessage(" Connect.SetSplashScreen - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
+        End Try
+    End Sub
+
 #Region "Properties Declarations"
-    Public ReadOnly Property PowerPointApplication() As PowerPoint.Application
+    Public Property PowerPointApplication() As PowerPoint.Application
         Get
             Return _PowerPointApplication
         End Get
+        Set(ByVal value As PowerPoint.Application)
+            _PowerPointApplication = value
+        End Set
     End Property
 #End Region
 
 #Region "Methods Region"
 
 #End Region
-    Private Sub PowerPointApplication_AfterNewPresentation(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PowerPointApplication_AfterNewPresentation(ByVal Pres As PowerPoint.Presentation) Handles Application.AfterNewPresentation
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_AfterNewPresentation - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
 
@@ -122,7 +149,7 @@ Partial Public NotInheritable Class ThisAddIn
         Log.WriteMessage(" Connect.PowerPointApplication_AfterNewPresentation - End: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
 
     End Sub
-    Private Sub pptApplication_NewPresentation(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation)
+    Private Sub pptApplication_NewPresentation(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation) Handles Application.NewPresentation
 
         Try
 
@@ -238,7 +265,7 @@ Partial Public NotInheritable Class ThisAddIn
 
 
     End Sub
-    Private Sub PowerPointApplication_PresentationNewSlide(ByVal Sld As PowerPoint.Slide)
+    Private Sub PowerPointApplication_PresentationNewSlide(ByVal Sld As PowerPoint.Slide) Handles Application.PresentationNewSlide
 
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_PresentationNewSlide - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)

@@ -20,7 +20,7 @@ Partial Public Class ThisAddIn
     ''' slideResponsesDict under "&lt;PresentationID&gt;_&lt;SlideID&gt;", then sets the recovery
     ''' path and triggers autosave.
     ''' </summary>
-    Private Sub PowerPointApplication_PresentationOpen(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation)
+    Private Sub PowerPointApplication_PresentationOpen(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation) Handles Application.PresentationOpen
 
         ' This is set before the Try so the save handler can see it. The save handler resets it
         ' only when the recovery file is saved while this flag is set.
@@ -251,7 +251,7 @@ Partial Public Class ThisAddIn
     ''' a numbered shadow copy, then either asks for a file name or saves the session data and the
     ''' presentation. It deletes the recovery file when recovery is not required.
     ''' </summary>
-    Private Sub PowerPointApplication_PresentationSave(ByVal PresBeingSaved As Microsoft.Office.Interop.PowerPoint.Presentation)
+    Private Sub PowerPointApplication_PresentationSave(ByVal PresBeingSaved As Microsoft.Office.Interop.PowerPoint.Presentation) Handles Application.PresentationSave
         Dim progressBarObject As Progress = New Progress()
         Dim fullFileName As String = String.Empty
         Dim currentPresIDKey As String

@@ -18,7 +18,7 @@ Partial Public Class ThisAddIn
     ''' while loading slide data is logged and the chart refresh is still attempted. An empty
     ''' selection exits before either block, so the Finally below does not run then.
     ''' </summary>
-    Private Sub PowerPointApplication_SlideSelectionChanged(SldRange As PowerPoint.SlideRange)
+    Private Sub PowerPointApplication_SlideSelectionChanged(SldRange As PowerPoint.SlideRange) Handles Application.SlideSelectionChanged
         Dim SlidesCount As Integer = 0
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_SlideSelectionChanged - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)

@@ -17,7 +17,7 @@ Partial Public Class ThisAddIn
     ''' then end without logging and without running its Finally block.
     ''' </summary>
     <HandleProcessCorruptedStateExceptions()>
-    Private Sub PowerPointApplication_SlideShowBegin(ByVal Wn As PowerPoint.SlideShowWindow)
+    Private Sub PowerPointApplication_SlideShowBegin(ByVal Wn As PowerPoint.SlideShowWindow) Handles Application.SlideShowBegin
         Dim pslide As PowerPoint.Slide = Nothing
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_SlideShowBegin - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)

@@ -6,7 +6,7 @@ Partial Public Class ThisAddIn
     ''' <summary>
     ''' This function is responsible to perform the clearing existing settings of Presentation and restart the auto recovery timer.
     ''' </summary>
-    <System.Runtime.ExceptionServices.HandleProcessCorruptedStateExceptions()> Private Sub PowerPointApplication_SlideShowEnd(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation)
+    <System.Runtime.ExceptionServices.HandleProcessCorruptedStateExceptions()> Private Sub PowerPointApplication_SlideShowEnd(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation) Handles Application.SlideShowEnd
         ' Runs in three guarded phases: close any open poll, restore each slide's visibility, then
         ' clean up and export. Each phase runs even if an earlier one threw. The attribute lets
         ' these Catch blocks receive corrupted-state exceptions.

@@ -32,7 +32,7 @@ Partial Public NotInheritable Class ThisAddIn
     ''' to Catch blocks unless this attribute is present. It covers only this method's Catch blocks.
     ''' </summary>
     <System.Runtime.ExceptionServices.HandleProcessCorruptedStateExceptions>
-    Private Sub PowerPointApplication_SlideShowNextSlide(ByVal Wn As SlideShowWindow)
+    Private Sub PowerPointApplication_SlideShowNextSlide(ByVal Wn As SlideShowWindow) Handles Application.SlideShowNextSlide
         BarDrawUnit = 0
         Dim slideIndex As Integer
         Dim presentationSettingsKeyString As String = String.Empty
@@ -156,7 +156,7 @@ Partial Public NotInheritable Class ThisAddIn
                     If PowerPointCurrentSlideObject.Tags.Item("SlideName").Equals("Q&A_QSlide", StringComparison.CurrentCultureIgnoreCase) _
                                 OrElse PowerPointCurrentSlideObject.Tags.Item("SlideName").Equals("FocusSlide", StringComparison.CurrentCultureIgnoreCase) Then
                         If PowerPointCurrentSlideObject.Tags.Item("IsPolled").Equals("No", StringComparison.CurrentCultureIgnoreCase) Then
-                            If PowerPointCurrentSlideObject.Shapes("Q&A_Charts").Visible = Core.MsoTriState.msoTrue Then
+                            If PowerPointCurrentSlideObject.Shapes("Q&A_Charts").Visible = Microsoft.Office.Core.MsoTriState.msoTrue Then
                                 PowerPointCurrentSlideObject.Shapes("Q&A_Charts").Visible = MsoTriState.msoFalse
                             End If
                         End If
@@ -668,7 +668,7 @@ Partial Public NotInheritable Class ThisAddIn
                 ' While polling is open the results chart stays hidden. Errors here, for example
                 ' on a slide without Q&A_Charts, are ignored so the resets below always run.
                 If PollingOpenBoolean Then
-                    If PowerPointCurrentSlideObject.Shapes("Q&A_Charts").Visible = Core.MsoTriState.msoTrue Then
+                    If PowerPointCurrentSlideObject.Shapes("Q&A_Charts").Visible = Microsoft.Office.Core.MsoTriState.msoTrue Then
                         PowerPointCurrentSlideObject.Shapes("Q&A_Charts").Visible = MsoTriState.msoFalse
                     End If
                 End If

@@ -36,7 +36,7 @@ Imports System.Data.OleDb
 Partial Public NotInheritable Class ThisAddIn
     Inherits Microsoft.Office.Tools.AddInBase
 
-    Private Sub PowerPointApplication_WindowBeforeDoubleClick(ByVal Sel As Microsoft.Office.Interop.PowerPoint.Selection, ByRef cancel As Boolean)
+    Private Sub PowerPointApplication_WindowBeforeDoubleClick(ByVal Sel As Microsoft.Office.Interop.PowerPoint.Selection, ByRef cancel As Boolean) Handles Application.WindowBeforeDoubleClick
         Try
             Log.WriteMessage(" Connect.PowerPointApplication_WindowBeforeDoubleClick - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
             ' ShapeRange only applies to shape or text selections, so selections in the slide view
@@ -72,7 +72,7 @@ Partial Public NotInheritable Class ThisAddIn
         Log.WriteMessage(" Connect. - End: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
     End Sub
 
-    Private Sub PowerPointApplication_PresentationClose(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation)
+    Private Sub PowerPointApplication_PresentationClose(ByVal Pres As Microsoft.Office.Interop.PowerPoint.Presentation) Handles Application.PresentationClose
         Dim PresentationID As String = String.Empty
         Dim Result As DialogResult
         Dim waitingIndex As Integer

@@ -6,4 +6,9 @@ Imports Microsoft.VisualStudio.Tools.Applications.Runtime
 Partial Public NotInheritable Class ThisAddIn
     Inherits Global.Microsoft.Office.Tools.AddInBase
 
+    ''' <summary>The ribbons the host loads for this add-in: the designer ribbon Main.</summary>
+    Protected Overrides Function CreateRibbonObjects() As Global.Microsoft.Office.Tools.Ribbon.RibbonBase()
+        Return New Global.Microsoft.Office.Tools.Ribbon.RibbonBase() {New Main()}
+    End Function
+
 End Class

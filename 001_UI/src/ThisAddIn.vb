@@ -23,7 +23,7 @@ Partial Public NotInheritable Class ThisAddIn
 
     '''<summary>Function Implemented for the Start up event of the Connect Add-In for PowerPoint.</summary>
     '''<returns>Nothing.</returns>
-    Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Startup
         ' Each stage has its own Try, so a failure is logged and later stages still run.
         Log.WriteMessage(" Connect.ThisAddIn_Startup - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
         Dim cmdLine As String = Environment.CommandLine

@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Interop
 Public Class TrueFalseSlide
-    Inherits UI.Slide
+    Inherits SlideObject
 
 #Region "Default Properties"
 

@@ -22,7 +22,7 @@ Public Class NewSettings
     Public Function GetCollection() As Dictionary(Of String, String())
         Dim tmpCollection As New Dictionary(Of String, String())
         Try
-            Log.WriteMessage(" NewSettings.GetCollection -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.GetCollection -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
             Dim ExportType() As String = {"None", "Save Powerpoint copy only", "Save Powerpoint copy and export data", "Save and close Powerpoint and export data"}
             tmpCollection.Add("ExportType", ExportType)
@@ -154,9 +154,9 @@ Public Class NewSettings
             tmpCollection.Add("TeamScoreOrderType", TeamScoreOrderType)
 
         Catch ex As Exception
-            Log.WriteMessage(" NewSettings.GetCollection - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.GetCollection - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
-        Log.WriteMessage(" NewSettings.GetCollection -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+        Log.WriteMessage(" NewSettings.GetCollection -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Return tmpCollection
     End Function
 
@@ -174,7 +174,7 @@ Public Class NewSettings
         tmpPresentationSettingsDataTable.TableName = "PresentationSettingsDataTable"
 
         Try
-            Log.WriteMessage(" NewSettings.CreatePresentationSettingsTable -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.CreatePresentationSettingsTable -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
             ColumnArray.Add("PointsToClock")
             ColumnArray.Add("AnswerBulletFormat")
@@ -306,9 +306,9 @@ Public Class NewSettings
             Next
 
         Catch ex As Exception
-            Log.WriteMessage(" NewSettings.CreatePresentationSettingsTable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.CreatePresentationSettingsTable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Finally
-            Log.WriteMessage(" NewSettings.CreatePresentationSettingsTable -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.CreatePresentationSettingsTable -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
         Return tmpPresentationSettingsDataTable
     End Function
@@ -324,7 +324,7 @@ Public Class NewSettings
 
 
         Try
-            Log.WriteMessage(" NewSettings.CreateSlideSettingsTable -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.CreateSlideSettingsTable -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             ' Unlike the presentation table, the name is set inside the Try, after the Start log.
             tmpSlideSettingsDataTable.TableName = "SlideSettingsDataTable"
             ColumnArray.Add("slideID")
@@ -337,9 +337,9 @@ Public Class NewSettings
                 tmpSlideSettingsDataTable.Columns.Add(tmpcolumn)
             Next
         Catch ex As Exception
-            Log.WriteMessage(" NewSettings.CreateSlideSettingsTable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.CreateSlideSettingsTable - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         Finally
-            Log.WriteMessage(" NewSettings.CreateSlideSettingsTable -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.CreateSlideSettingsTable -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
         Return tmpSlideSettingsDataTable
     End Function
@@ -352,7 +352,7 @@ Public Class NewSettings
         Dim tmpsettingscollection As Dictionary(Of String, SettingsDetails) = New Dictionary(Of String, SettingsDetails)
 
         Try
-            Log.WriteMessage(" NewSettings.LoadPresentationSettings -  Start ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.LoadPresentationSettings -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
             Dim dxrow As DataRow
             ' NewRow needs a non-null table with the columns defined; a Nothing table raises an
@@ -373,9 +373,9 @@ Public Class NewSettings
             tempDataTable.Rows.Add(dxrow)
 
         Catch ex As Exception
-            Log.WriteMessage(" NewSettings.LoadPresentationSettings - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, MeridiaEnum.LogType.Errors.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+            Log.WriteMessage(" NewSettings.LoadPresentationSettings - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
         End Try
-        Log.WriteMessage(" NewSettings.LoadPresentationSettings -  End ", MeridiaEnum.LogType.Information.ToString, MeridiaEnum.Target.Text.ToString, eventLogging)
+        Log.WriteMessage(" NewSettings.LoadPresentationSettings -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
     End Sub
 
 End Class

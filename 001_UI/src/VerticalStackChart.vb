@@ -33,9 +33,9 @@ Public Class VerticalStackChart
             ' The text values Numeric and Alpha are replaced by the matching enum values. Any
             ' other value is left as it is.
             If DefaultAnswerBulletFormat.Equals("Numeric", StringComparison.CurrentCultureIgnoreCase) Then
-                DefaultAnswerBulletFormat = DataLabelValueTypeEnum.NumberOnly
+                DefaultAnswerBulletFormat = PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
             ElseIf DefaultAnswerBulletFormat.Equals("Alpha", StringComparison.CurrentCultureIgnoreCase) Then
-                DefaultAnswerBulletFormat = DataLabelValueTypeEnum.AlphabetOnly
+                DefaultAnswerBulletFormat = PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
             End If
 
             powerpointShapeObject = ChartHelper.GetChartShapeObjectFromSlide(powerpointSlideObject)

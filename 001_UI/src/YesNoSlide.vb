@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Pres = Microsoft.Office.Interop.PowerPoint
 Imports CommonFunctions
 Public Class YesNoSlide
-    Inherits Slide
+    Inherits SlideObject
 
     Public Sub New()
         Try

@@ -182,7 +182,7 @@ Public Class BaseControllerSimple
     End Sub
 
     Public Function ConnectEnjoy(deviceType As EnumsSimple.EnjoyDeviceType, ByVal portAddress As String, ByVal minID As Integer, ByVal maxID As Integer) As [Boolean]
-        Return _BaseControllerObj.ConnectEnjoy(TalronoAPI.Enums.EnjoyDeviceType.My, portAddress, minID, maxID)
+        Return _BaseControllerObj.ConnectEnjoy(CType(deviceType, TalronoAPI.Enums.EnjoyDeviceType), portAddress, minID, maxID)
     End Function
 
     Public Sub ConnectAllMyVoteBases()
@@ -210,7 +210,7 @@ Public Class BaseControllerSimple
     End Sub
 
     Public Function EnableBase(portAddress As [String]) As [Boolean]
-        _BaseControllerObj.EnableBase(portAddress)
+        Return _BaseControllerObj.EnableBase(portAddress)
     End Function
 
     Public Sub EnableAllBases()

@@ -1,15 +1,14 @@
-Imports MeridiaAPI
+Imports TalronoAPI
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Exposed to COM through the interface ComClass generates as _BaseSimple. BaseSimpleClassFactory
-''' looks up that name as a string, so renaming the class breaks the factory. The Guid attribute
-''' must stay equal to ClassId.
+''' looks up that name as a string, so renaming the class breaks the factory. ComClass takes the class
+''' GUID from ClassId.
 ''' </summary>
 <ComClass(BaseSimple.ClassId, BaseSimple.InterfaceId, BaseSimple.EventsId), _
 ComVisible(True)> _
-<Guid(BaseSimple.ClassId)> _
 Public Class BaseSimple
     Inherits ReferenceCountedObject
 
@@ -136,9 +135,7 @@ End Class
 ''' 实现COM接口
 ''' </summary>
 ''' <remarks></remarks>
-<Guid("deca9601-6f74-4789-a7d1-9d17543e7675"), _
-    ClassInterface(ClassInterfaceType.None), _
-    ComClass(ConfigSimple.ClassId, ConfigSimple.InterfaceId, ConfigSimple.EventsId), _
+<ComClass(ConfigSimple.ClassId, ConfigSimple.InterfaceId, ConfigSimple.EventsId), _
     ComVisible(True)> _
 Public NotInheritable Class ConfigSimple
     Inherits ReferenceCountedObject
@@ -147,8 +144,8 @@ Public NotInheritable Class ConfigSimple
     ' These  must match what's used in your setup class. 
     Public Const ClassId As String = "deca9601-6f74-4789-a7d1-9d17543e7675"
     ''' <summary>
-    ''' ClassId above is repeated as a literal in the class's Guid attribute. The two must stay
-    ''' equal, or the registered class and the factory's riid check disagree.
+    ''' ComClass takes the class GUID from ClassId above, which the factory's riid check also
+    ''' compares.
     ''' </summary>
     Public Const InterfaceId As String = "6adb7145-ae80-43eb-a395-14e51309e987"
     Public Const EventsId As String = "482c1ea8-c050-49a8-b2d8-5d296d1e5bd0"
@@ -196,15 +193,15 @@ Public NotInheritable Class ConfigSimple
 
     Private Shared _logDirectoryPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
     ''' <summary>
-    ''' Like LogTarget, this goes straight to MeridiaAPI.Config, so the value is shared across the
+    ''' Like LogTarget, this goes straight to TalronoAPI.Config, so the value is shared across the
     ''' whole process.
     ''' </summary>
     Public Shared Property LogDirectoryPath() As String
         Get
-            Return MeridiaAPI.Config.LogDirectoryPath
+            Return TalronoAPI.Config.LogDirectoryPath
         End Get
         Set(ByVal value As String)
-            MeridiaAPI.Config.LogDirectoryPath = value
+            TalronoAPI.Config.LogDirectoryPath = value
         End Set
     End Property
 
@@ -214,8 +211,7 @@ End Class
 ''' 实现COM接口
 ''' </summary>
 ''' <remarks></remarks>
-<ClassInterface(ClassInterfaceType.None), _
-    ComClass(EnumsSimple.ClassId, EnumsSimple.InterfaceId, EnumsSimple.EventsId), _
+<ComClass(EnumsSimple.ClassId, EnumsSimple.InterfaceId, EnumsSimple.EventsId), _
     ComVisible(True)> _
 Public NotInheritable Class EnumsSimple
     Inherits ReferenceCountedObject

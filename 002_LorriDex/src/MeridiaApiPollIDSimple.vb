@@ -1,10 +1,10 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' Declares no public members, so clients can create it but call nothing defined in this class. The
-''' Guid attribute and ClassId must stay equal, and the factory compares ClassId.
+''' Declares no public members, so clients can create it but call nothing defined in this class.
+''' ComClass takes the class GUID from ClassId, and the factory compares ClassId.
 ''' </summary>
-<ComClass(MeridiaApiPollIDSimple.ClassId, MeridiaApiPollIDSimple.InterfaceId, MeridiaApiPollIDSimple.EventsId), ComVisible(True), Guid(MeridiaApiPollIDSimple.ClassId)> _
+<ComClass(MeridiaApiPollIDSimple.ClassId, MeridiaApiPollIDSimple.InterfaceId, MeridiaApiPollIDSimple.EventsId), ComVisible(True)> _
 Public Class MeridiaApiPollIDSimple
     Inherits ReferenceCountedObject
     ' These  must match what's used in your setup class. 

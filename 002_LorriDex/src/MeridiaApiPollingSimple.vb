@@ -6,8 +6,7 @@ Imports System.Runtime.InteropServices
 ''' Has no Guid attribute, so ComClass takes the class GUID from ClassId, which its factory also
 ''' compares. No public members are declared here.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None), _
-    ComClass(MeridiaApiPollingSimple.ClassId, MeridiaApiPollingSimple.InterfaceId, MeridiaApiPollingSimple.EventsId), _
+<ComClass(MeridiaApiPollingSimple.ClassId, MeridiaApiPollingSimple.InterfaceId, MeridiaApiPollingSimple.EventsId), _
     ComVisible(True)> _
 Public Class MeridiaApiPollingSimple
     Inherits ReferenceCountedObject

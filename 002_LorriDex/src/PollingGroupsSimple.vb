@@ -56,7 +56,7 @@ Public Class PollingGroupsSimple
     ''' <summary>
     ''' Transform data into the right format for TalronoAPI
     ''' </summary>
-    Friend Function MarshallDataType() As TalronoAPI.PollingGroup
+    Friend Overloads Function MarshallDataType() As TalronoAPI.PollingGroup
 
         ' Each range flag is copied by name, so the order of these assignments does not matter.
         Dim returnObj As New TalronoAPI.PollingGroup()

@@ -4,14 +4,35 @@ Public NotInheritable Class EnumsSimple
 #Region "Enums to set the Base Type"
 
     ''' <summary>
-    ''' Numbering starts at 1, so a BaseType variable left unset holds 0, which matches no
-    ''' member.
+    ''' A BaseType variable left unset holds 0 (NONE, Unknown: no base). The other names the
+    ''' add-in uses stand on the four families' numbers.
     ''' </summary>
     Public Enum BaseType
         ProVotePort = 1
         Ethernet = 2
         MyVote = 3
         Enjoy = 4
+        NONE = 0
+        Unknown = 0
+        Base = ProVotePort
+        COM = ProVotePort
+        COMPortBase = ProVotePort
+        ProVote = ProVotePort
+        PRO_VOTE = ProVotePort
+        ProVoteSerial = ProVotePort
+        ProVoteUsb = ProVotePort
+        ProVoteClassic = ProVotePort
+        EthernetIP = Ethernet
+        EthernetBase = Ethernet
+        ProVoteEthernet = Ethernet
+        MY_VOTE = MyVote
+        MYVOTE2 = MyVote
+        MyVoteUsb = MyVote
+        WifiKeyPad = MyVote
+        ENJOY_VOTE = Enjoy
+        EnjoyVote = Enjoy
+        EnjoyUsb = Enjoy
+        Ethernet_Enjoy = Enjoy
     End Enum
 
     ''' <summary>
@@ -84,11 +105,18 @@ Public NotInheritable Class EnumsSimple
     Public Enum OptionsMode
         Letter = 0
         Number = 1
+        Numeric = Number
+        Enabled = Number
+        [Default] = Number
     End Enum
     Public Enum LessEnabled
         Allowed = 0
         Disallowed = 1
         Repeated = 2
+        Enabled = Allowed
+        [Default] = Allowed
+        NO = Disallowed
+        Yes_No = Repeated
     End Enum
     Public Enum SignInMode
         PressKey = 0
@@ -112,6 +140,8 @@ Public NotInheritable Class EnumsSimple
     Public Enum SecrecyMode
         Unclassified = 0
         Classified = 1
+        Disabled = Unclassified
+        [Default] = Classified
     End Enum
 
     ''' <summary>
@@ -122,6 +152,9 @@ Public NotInheritable Class EnumsSimple
         Continues = 0
         StartAfresh = 1
         Resubmit = 2
+        Continuous = Continues
+        [Default] = StartAfresh
+        Texting = StartAfresh
     End Enum
 
 
@@ -133,6 +166,8 @@ Public NotInheritable Class EnumsSimple
     Public Enum ModifyMode
         NotModifiable = 0
         Modifiable = 1
+        Enabled = Modifiable
+        [Default] = Modifiable
     End Enum
 
 #End Region
@@ -216,6 +251,7 @@ Public NotInheritable Class EnumsSimple
         RF_FullPower = 1
         RF_MediumPower = 2
         RF_LowPower = 3
+        Off = RF_Default
     End Enum
 
 #End Region

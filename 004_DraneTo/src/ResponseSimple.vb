@@ -15,7 +15,7 @@ Public Class ResponseSimple
         For Each response As LorriDex.ResponseSimple In lstResponse
             rSimple = New ResponseSimple
             rSimple.KeypadID = response.KeypadID
-            rSimple.KeypadSerial = response.KeypadSerial
+            rSimple._keypadSerial = response.KeypadSerial   ' already hex text from the server; the setter would convert it again
             rSimple.ResponseValue = response.ResponseValue
             rSimple.Timestamp = response.Timestamp
             lst.Add(rSimple)

@@ -923,7 +923,7 @@ Public Class Chart
             Log.WriteMessage(" Chart.GetAxesMaximumScale - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             'Check if slide is polled
-            If IsPolledSlide(ppSlide) Then
+            If SlideObject.IsPolledSlide(ppSlide) Then
                 'Check the Slide is electionslide.
                 If ElectionSlideManager.IsElectionSlide(ppSlide) Then
                     'Get value for maximumscale for electionslide

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
-Imports MeridiaAPIComponent
+Imports LorriDex.COMHelper
 
 Namespace QuestionTypes
 '**********************Simple Version Commre Objects********************************************************************'    
@@ -55,8 +55,8 @@ Namespace QuestionTypes
         ''' changes to this object never reach an object already returned. A property that is not
         ''' copied here is never passed to the vendor type.
         ''' </summary>
-        Friend Function MarshallDataType() As MeridiaAPI.QuestionTypes.Number
-            Dim numberType As New MeridiaAPI.QuestionTypes.Number
+        Friend Function MarshallDataType() As TalronoAPI.QuestionTypes.Number
+            Dim numberType As New TalronoAPI.QuestionTypes.Number
             With numberType
                 .DefaultN = Me.DefaultN
                 .Max = Me.Max
@@ -245,8 +245,8 @@ Namespace QuestionTypes
         ''' <summary>
         ''' RushAnswer carries only StartMode. No other setting is passed to the vendor type.
         ''' </summary>
-        Friend Function MarshallDataType() As MeridiaAPI.QuestionTypes.RushAnswer
-            Dim rushAnswerType As New MeridiaAPI.QuestionTypes.RushAnswer
+        Friend Function MarshallDataType() As TalronoAPI.QuestionTypes.RushAnswer
+            Dim rushAnswerType As New TalronoAPI.QuestionTypes.RushAnswer
             With rushAnswerType
                 .StartMode = Me.StartMode
             End With
@@ -348,8 +348,8 @@ Namespace QuestionTypes
         ''' Copies all seven Sequence settings onto a new vendor object on each call. Dropping a
         ''' line here means that setting never reaches the vendor type.
         ''' </summary>
-        Friend Function MarshallDataType() As MeridiaAPI.QuestionTypes.Sequence
-            Dim sequenceType As New MeridiaAPI.QuestionTypes.Sequence
+        Friend Function MarshallDataType() As TalronoAPI.QuestionTypes.Sequence
+            Dim sequenceType As New TalronoAPI.QuestionTypes.Sequence
             With sequenceType
                 .lessEnabled = Me.lessEnabled
                 .ModifyMode = Me.ModifyMode
@@ -526,8 +526,8 @@ Namespace QuestionTypes
         ''' <summary>
         ''' SignIn receives only SignInMode and StartMode.
         ''' </summary>
-        Friend Function MarshallDataType() As MeridiaAPI.QuestionTypes.SignIn
-            Dim signInType As New MeridiaAPI.QuestionTypes.SignIn
+        Friend Function MarshallDataType() As TalronoAPI.QuestionTypes.SignIn
+            Dim signInType As New TalronoAPI.QuestionTypes.SignIn
             With signInType
                 .SignInMode = Me.SignInMode
                 .StartMode = Me.StartMode
@@ -638,8 +638,8 @@ Namespace QuestionTypes
         ''' <summary>
         ''' Copies all four TrueFalse settings onto a new vendor object on each call.
         ''' </summary>
-        Friend Function MarshallDataType() As MeridiaAPI.QuestionTypes.TrueFalse
-            Dim trueFalseType As New MeridiaAPI.QuestionTypes.TrueFalse
+        Friend Function MarshallDataType() As TalronoAPI.QuestionTypes.TrueFalse
+            Dim trueFalseType As New TalronoAPI.QuestionTypes.TrueFalse
             With trueFalseType
                 .ModifyMode = Me.ModifyMode
                 .SecracyMode = Me.SecracyMode

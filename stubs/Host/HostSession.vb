@@ -1,0 +1,69 @@
+' The PowerPoint host's part, as the stand-in host program plays it (stands in for PowerPoint
+' loading the add-in through the VSTO runtime): it creates the PowerPoint Application stand-in,
+' creates and starts the add-in (ThisAddIn) as VSTO would, loads its ribbon, and passes the
+' presenter's commands to the Application stand-in, which raises the Application's events.
+' Public, so tests and scripts can start the add-in through this same path without the window.
+Public Class HostSession
+    Implements IServiceProvider
+
+    Public ReadOnly Property Application As PowerPoint.Application
+    Public ReadOnly Property AddIn As UI.ThisAddIn
+    Public ReadOnly Property Ribbons As RibbonBase()
+
+    Private Sub New()
+        Application = New PowerPoint.Application()
+        AddIn = New UI.ThisAddIn(New Microsoft.Office.Tools.Factory(), Me)
+    End Sub
+
+    ''' <summary>Starts PowerPoint with the add-in: Startup, the ribbon's Load, then a new presentation.</summary>
+    Public Shared Function Start() As HostSession
+        Dim session As New HostSession()
+        session.AddIn.LoadAddIn()
+        session._Ribbons = session.AddIn.CreateRibbons()
+        For Each ribbon As RibbonBase In session.Ribbons
+            ribbon.PerformLoad()
+        Next
+        session.NewPresentation()
+        Return session
+    End Function
+
+    ' The host items the add-in asks for (GetHostItem): the Application.
+    Private Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
+        If serviceType.IsInstanceOfType(Application) Then Return Application
+        Return Nothing
+    End Function
+
+    Public Function NewPresentation() As PowerPoint.Presentation
+        Return Application.NewPresentationFromHost()
+    End Function
+
+    Public Function OpenPresentation(ByVal fileName As String) As PowerPoint.Presentation
+        Return Application.OpenPresentation(fileName)
+    End Function
+
+    ''' <summary>Saves the active presentation; to fileName when given (Save As), else where it was.</summary>
+    Public Sub SavePresentation(Optional ByVal fileName As String = Nothing)
+        Application.SaveActivePresentation(fileName)
+    End Sub
+
+    Public Sub ClosePresentation()
+        Application.CloseActivePresentation()
+    End Sub
+
+    Public Sub SlideShowBegin()
+        Application.BeginSlideShow()
+    End Sub
+
+    Public Sub SlideShowNext()
+        Application.NextSlideShowSlide()
+    End Sub
+
+    Public Sub SlideShowEnd()
+        Application.EndSlideShow()
+    End Sub
+
+    ''' <summary>PowerPoint closing: the add-in's Shutdown.</summary>
+    Public Sub Quit()
+        AddIn.UnloadAddIn()
+    End Sub
+End Class
