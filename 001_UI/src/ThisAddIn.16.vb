@@ -257,6 +257,37 @@ Partial Public NotInheritable Class ThisAddIn
         End Try
         Log.WriteMessage(" Connect.StatisticalModeObject - End: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
     End Sub
+
+    Public Sub StatisticalMedianObject()
+        Dim pptGroupShape As PowerPoint.Shape
+        Try
+            Log.WriteMessage(" Connect.StatisticalMedianObject - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+            If PowerPointWrapper.IsPresentationExist() Then
+                If Not PowerPointWrapper.IsSlideExistInActivePresentation() Then
+                    MessageBox.Show(My.Resources.InsertObjectWithoutAnySlideMessage.Replace("TALRONO", APPLICATION_NAME), APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Log.WriteMessage(" Connect.StatisticalMedianObject - Exit in Middle 1: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+                    Exit Sub
+                End If
+                If PowerPointCurrentSlideObject.Tags("SlideName") <> "Q&A_QSlide" Then
+                    MessageBox.Show(My.Resources.MedianInsertOnQAMessage, APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Log.WriteMessage(" Connect.StatisticalMedianObject - Exit in Middle 2: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+                    Exit Sub
+                End If
+                pptGroupShape = ChartHelper.GetShapeObject(PowerPointCurrentSlideObject, "StatisticsObjectGroup")
+                If Not IsNothing(pptGroupShape) AndAlso pptGroupShape.GroupItems(1).TextFrame.TextRange.Text.Contains("Median") Then
+                    pptGroupShape.Visible = MsoTriState.msoTrue
+                Else
+                    StatisticalObjectsObj = Common_Functions.GetStatisticalObjectsObject()
+                    StatisticalObjectsObj.InsertMedian(PowerPointCurrentSlideObject)
+                End If
+            End If
+        Catch ex As Exception
+            Log.WriteMessage(" Connect.StatisticalMedianObject - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString(), LogType.Errors.ToString(), Target.Text.ToString(), eventLogging)
+        Finally
+            ReleaseObject(pptGroupShape)
+        End Try
+        Log.WriteMessage(" Connect.StatisticalMedianObject - End: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+    End Sub
 #End Region ' Functions
 
 End Class
