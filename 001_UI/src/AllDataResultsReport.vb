@@ -57,7 +57,7 @@ Public Class AllDataResultsReport
                 End If
             Else
                 ' In CSV mode the format dialog is skipped and CSV is preselected.
-                reportFormat.CSVRadioButton.Checked = True
+                ReportFormatObject.CSVRadioButton.Checked = True
             End If
             ShowWaitMessage()
             CreateExcelSheet()
@@ -170,7 +170,7 @@ Public Class AllDataResultsReport
                 Next
                 rowIndexForExcel = rowIndexForExcel + 1
             Next
-            ShowReport()
+            ShowReport(ExportPath)
         Catch ex As Exception
             'Logging
             CommonVariableDeclaration.Log.WriteMessage(" AllDataResultsReport.CreateReport" & _

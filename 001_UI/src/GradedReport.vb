@@ -94,7 +94,7 @@ Public Class GradedReport : Inherits ReportClass
                 End If
             Else
                 'passing the default option as csv
-                rFormat.CSVRadioButton.Checked = True
+                ReportFormatObject.CSVRadioButton.Checked = True
             End If
 
             'Shows the WaitGif
@@ -269,7 +269,7 @@ Public Class GradedReport : Inherits ReportClass
 
             Next
 
-            ShowReport()
+            ShowReport(ExportPath)
         Catch ex As Exception
             Log.WriteMessage(" GradedReport.CreateReport - Exception: " & ex.Message & "   -    Details: " + ex.StackTrace, UI.TalronoEnum.LogType.Errors.ToString, UI.TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 

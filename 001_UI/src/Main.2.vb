@@ -147,7 +147,7 @@ Partial Public Class Main
     ''' Rebuilding the chart does not set lastBtnObjects or the menu image. The last inserted object
     ''' therefore stays as the menu's shown choice.
     ''' </summary>
-    Private Sub btnResuildChart_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnResuildChart_Click(sender As Object, e As RibbonControlEventArgs) Handles btnRebuildChart.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnResuildChart_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
@@ -157,7 +157,7 @@ Partial Public Class Main
         End Try
         CommonVariableDeclaration.Log.WriteMessage(" Main.btnResuildChart_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
     End Sub
-    Private Sub btnClearResponce_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnClearResponce_Click(sender As Object, e As RibbonControlEventArgs) Handles btnClearResponce.Click
         Try
 
             ' Here the Start entry is written inside the Try, so a failure while logging it would
@@ -307,7 +307,7 @@ Partial Public Class Main
     ''' Managing participants sits outside both report regions but keeps the same logging shape.
     ''' Like the reports, it leaves lastBtnObjects and the menu image alone.
     ''' </summary>
-    Private Sub btnManageParticipantList_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnManageParticipantList_Click(sender As Object, e As RibbonControlEventArgs) Handles btnManageParticipantList.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" Main.btnManageParticipantList_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 

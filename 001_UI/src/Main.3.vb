@@ -25,7 +25,7 @@ Partial Public Class Main
     ''' <param name="sender">event sender</param>
     ''' <param name="e">event argument</param>
     ''' <remarks></remarks>
-    Private Sub btnSettings_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnSettings.Click
+    Private Sub btnSettings_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
         Try
             ' Every handler in this class logs Start inside the Try and End after it, with the
             ' same Target and eventLogging arguments, so log entries can be paired per click.
@@ -132,6 +132,7 @@ Partial Public Class Main
     Private Sub btnCheckUpdate_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnCheckUpdate.Click
         Try
             Log.WriteMessage(" Main.btnCheckUpdate_Click - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+            thisAddin.AutoUpdate(False)
 
         Catch ex As Exception
             Log.WriteMessage(" Main.btnCheckUpdate_Click - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString(), LogType.Errors.ToString(), Target.Text.ToString(), eventLogging)
@@ -163,7 +164,7 @@ Partial Public Class Main
     ''' </summary>
     ''' <param name="sender">event sender</param>
     ''' <param name="e">event argument</param>
-    Private Sub btnGFOnline_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnGFOnline.Click
+    Private Sub btnGFOnline_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
         Try
             ' The online help is opened by the add-in. Any failure is logged and swallowed.
             Log.WriteMessage(" Main.btnGFOnline_Click - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)

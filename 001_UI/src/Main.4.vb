@@ -250,7 +250,7 @@ Partial Public Class Main
 
     End Sub
 
-    Private Sub btnKnowledgeBase_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnKnowledgeBase_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnKnowledgeBase.Click
 
         Try
             Log.WriteMessage(" Main.btnKnowledgeBase_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -321,7 +321,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Same launch as btnTrainingVidoes_Click, wired to a second button.
     ''' </summary>
-    Private Sub btnTrainingVideo_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnTrainingVideo_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnTrainingVideo.Click
 
         Try
             Log.WriteMessage(" Main.btnTrainingVideo_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
@@ -337,7 +337,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Opens the support page through the shell. Launch failures are logged only.
     ''' </summary>
-    Private Sub btnOnlineSupport_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs)
+    Private Sub btnOnlineSupport_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles btnOnlineSupport.Click
 
         Try
             Log.WriteMessage(" Main.btnOnlineSupport_Click - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)

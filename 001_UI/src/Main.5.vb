@@ -33,7 +33,7 @@ Partial Public Class Main
     ''' <summary>
     ''' This code will invoke after click on the Email Logs ribbon button.
     ''' </summary>
-    Private Sub btnEmailLogs_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+    Private Sub btnEmailLogs_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnEmailLogs.Click
 
         Try
             Log.WriteMessage(" Main.btnEmailLogs_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
@@ -93,7 +93,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Reset ARS related data from presentation
     ''' </summary>
-    Private Sub btnResetARSData_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+    Private Sub btnResetARSData_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnResetARSData.Click
 
         ' result is only assigned in the prompt branch and is read only there.
         Dim result As DialogResult

@@ -182,7 +182,7 @@ Public MustInherit Class ReportClass
     ''' This function shows the reports
     ''' </summary>
     ''' <remarks></remarks>
-    Protected Sub ShowReport()
+    Protected Sub ShowReport(Optional exportPath As String = "")
         Try
             CommonVariableDeclaration.Log.WriteMessage(" ReportClass.ShowReport -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
             '' End Wait Message
@@ -201,7 +201,7 @@ Public MustInherit Class ReportClass
                 GenerateWordReport()
             ElseIf ReportFormatObject.CSVRadioButton.Checked Then
                 '' generate CSV Report
-                GenerateCSVReport()
+                GenerateCSVReport(If(exportPath, ""))
             End If
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" ReportClass.ShowReport - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)

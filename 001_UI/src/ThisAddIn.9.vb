@@ -85,7 +85,7 @@ Partial Public Class ThisAddIn
                 ConvertedTimeInterval = 5
             End If
 
-            _AutoRecTimeIntrvl = ConvertedTimeInterval * 6
+            _AutoRecTimeIntrvl = ConvertedTimeInterval * 60000
 
 
             _objAutoRecvryTimer = New System.Timers.Timer(CDbl(_AutoRecTimeIntrvl))
