@@ -70,7 +70,7 @@ Partial Public Class BaseManager
             EthernetXMLDocument = New XmlDocument
             ' The settings file is stored encrypted and must be decrypted before LoadXml. A failed
             ' decryption or parse is logged, and an empty description is returned.
-            EthernetFileData = _publicFunctionsObject.EncryptDecryptString(File.ReadAllText(EthernetFilePath), "<ENCRYPTION_PASSWORD>")
+            EthernetFileData = _publicFunctionsObject.EncryptDecryptString(File.ReadAllText(EthernetFilePath), "ENCRYPTION_KEY_PLACEHOLDER")
             EthernetXMLDocument.LoadXml(EthernetFileData)
 
             ProjectNodes = EthernetXMLDocument.SelectNodes("/EthernetList")

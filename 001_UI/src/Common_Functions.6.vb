@@ -271,7 +271,7 @@ Partial Module Common_Functions
 
             ' The file contents go through EncryptDecryptString with the key before parsing. Any
             ' failure to decode, parse or select is logged and gives an empty string.
-            Dim fileContents As String = publicFunctions.EncryptDecryptString(File.ReadAllText(fileLocation), "YOUR_PERSONAL_SETTINGS_KEY")
+            Dim fileContents As String = publicFunctions.EncryptDecryptString(File.ReadAllText(fileLocation), "ENCRYPTION_KEY_PLACEHOLDER")
             xmlDoc.LoadXml(fileContents)
 
             'Getting the value of the setting

@@ -1734,7 +1734,7 @@ Public Class CreateDataTable
                 datarow = GlobalDataSet.Tables(presentationSettingsDataTableName).NewRow()
                 ' The file text passes through EncryptDecryptString before parsing. LoadXml throws
                 ' if the result is not XML, and the row is then never added.
-                decryptedsting = _publicFunctionsObject.EncryptDecryptString(File.ReadAllText(XMLPathString), "YOUR_SETTINGS_KEY")
+                decryptedsting = _publicFunctionsObject.EncryptDecryptString(File.ReadAllText(XMLPathString), "ENCRYPTION_KEY_PLACEHOLDER")
                 doc.LoadXml(decryptedsting)
 
                 datarow("answerBulletFormat") = doc.SelectSingleNode("/Settings/AnswerBulletFormat").InnerText
@@ -1999,7 +1999,7 @@ Public Class CreateDataTable
             Log.WriteMessage(" CreateDataTable.InitializeChartandTeamColors - Start: ", LogType.Enhanced.ToString(), Target.Text.ToString(), eventLogging)
             _publicFunctionsObject = New PublicFunctions()
             If File.Exists(XMLPathString) Then
-                decryptedsting = _publicFunctionsObject.EncryptDecryptString(File.ReadAllText(XMLPathString), "YOUR_SETTINGS_KEY")
+                decryptedsting = _publicFunctionsObject.EncryptDecryptString(File.ReadAllText(XMLPathString), "ENCRYPTION_KEY_PLACEHOLDER")
 
                 doc.LoadXml(decryptedsting)
                 _publicFunctionsObject = New PublicFunctions()

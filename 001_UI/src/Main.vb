@@ -148,7 +148,7 @@ Partial Public Class Main
 
             ' An unknown version always shows "Activation Needed", whatever the base lists hold.
             ' This branch does not touch the progress bar or show the connection warning.
-            If (appVersion = VersionDiscriminator.VS_UNKNOWN_VERSION) Then
+            If (appVersion = VersionType.NoLicense) Then
                 Try
                     btnBaseStatus.Label = "Activation Needed"
                     btnBaseStatus.ScreenTip = "Click here to buy/activate your software."

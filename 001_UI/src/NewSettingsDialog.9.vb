@@ -26,7 +26,7 @@ Partial Public Class NewSettingsDialog
             ' only when the slide has no such row, and that read needs at least one row in the
             ' presentation table.
             If CommonVariableDeclaration.GlobalDataSet.Tables(SlideSettingsTableName).Select("slideID='" & ppSlideObj.Tags("SlideID").ToString & "' and SettingName='ShowResults'").Length > 0 Then
-                showHideResultsStatus = CommonVariableDeclaration.GlobalDataSet.Tables(SlideSettingsTableName).Select("slideID='" & ppSlideObj.Tags("SlideID").ToString & "' and SettingName='ShowResults'").Item(0).Item("SettingValue").ToString()
+                showHideResultsStatus = CommonVariableDeclaration.GlobalDataSet.Tables(SlideSettingsTableName).Select("slideID='" & ppSlideObj.Tags("SlideID").ToString & "' and SettingName='ShowResults'")(0).Item("SettingValue").ToString()
             Else
                 showHideResultsStatus = CStr(CommonVariableDeclaration.GlobalDataSet.Tables(PresentationSettingsTableName).Rows(0).Item("ShowResults"))
             End If

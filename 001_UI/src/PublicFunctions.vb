@@ -89,7 +89,7 @@ Public Class PublicFunctions
             FetchDataTableFromGlobalDataSet(slideSettingsDatatable, CommonVariableDeclaration.GlobalDataSet.Tables(slideSettingsDatatableString))
 
             If slideSettingsDatatable.Select(selectionCriteria & " and SettingName='" & nodeName & "'").Length > 0 Then
-                value = slideSettingsDatatable.Select(selectionCriteria & " and SettingName='" & nodeName & "'").Item(0)("SettingValue").ToString
+                value = slideSettingsDatatable.Select(selectionCriteria & " and SettingName='" & nodeName & "'")(0)("SettingValue").ToString
             Else
                 presentationSettingsDatatableString = PowerPointWrapper.GetActivePresentationID() & "_PresentationSettingsDataTable"
                 FetchDataTableFromGlobalDataSet(PresentationSettingsTable, CommonVariableDeclaration.GlobalDataSet.Tables(presentationSettingsDatatableString))

@@ -61,7 +61,7 @@ Partial Public Class ResponseManager
                 ' as its one argument. This method does not wait for it, so the timer may stop
                 ' before the buttons change. Exceptions on that thread are not caught by the Try
                 ' here.
-                Dim myThread As New Threading.Thread(AddressOf fgslideObj.ChangeButtonEnabledCaption)
+                Dim myThread As New System.Threading.Thread(AddressOf fgslideObj.ChangeButtonEnabledCaption)
                 myThread.Start(PowerPointCurrentSlideObject)
                 If Not KeyboardHookTimertoDrawGraphResults Is Nothing Then
                     If KeyboardHookTimertoDrawGraphResults.Enabled Then

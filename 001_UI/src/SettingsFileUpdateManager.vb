@@ -76,7 +76,7 @@ Public Class SettingsFileUpdateManager
                 Dim meriCrypt As New PublicFunctions
                 ' This must use the same call and key as ReadSettingsFileContent, or the saved
                 ' file cannot be read back.
-                encryptSettings = meriCrypt.EncryptDecryptString(xMLDoc.InnerXml, "<ENCRYPTION-KEY>")
+                encryptSettings = meriCrypt.EncryptDecryptString(xMLDoc.InnerXml, "ENCRYPTION_KEY_PLACEHOLDER")
 
                 objWriter.Write(encryptSettings)
                 objWriter.Flush()
@@ -192,7 +192,7 @@ Public Class SettingsFileUpdateManager
 
             Dim sph As New PublicFunctions
             If File.Exists(settingsFilePath) Then
-                decryptedSettings = sph.EncryptDecryptString(File.ReadAllText(settingsFilePath), "<ENCRYPTION-KEY>")
+                decryptedSettings = sph.EncryptDecryptString(File.ReadAllText(settingsFilePath), "ENCRYPTION_KEY_PLACEHOLDER")
                 ' If decryption or parsing fails, the error is logged and an empty document is
                 ' returned, with the path kept.
                 xMlDocSettings.LoadXml(decryptedSettings)
@@ -206,7 +206,7 @@ Public Class SettingsFileUpdateManager
                 Dim settingsFilepath1 As String = Path.Combine(CommonVariableDeclaration.InstallLocation, "Settings2.mer")
 
                 If File.Exists(settingsFilepath1) Then
-                    decryptedSettings = sph.EncryptDecryptString(File.ReadAllText(settingsFilepath1), "<ENCRYPTION-KEY>")
+                    decryptedSettings = sph.EncryptDecryptString(File.ReadAllText(settingsFilepath1), "ENCRYPTION_KEY_PLACEHOLDER")
                     xMlDocSettings.LoadXml(decryptedSettings)
 
                     settingsFilePath = settingsFilepath1

@@ -330,7 +330,7 @@ Public Class TeamScoringSlide
             TempFilterCriteria = String.Format("slideID='{0}'", TempSlideObject.Tags.Item("SlideID")) + " and SettingName='TeamsScoringDecimalPlaces'"
 
             If dtSlideSetting IsNot Nothing AndAlso dtSlideSetting.Rows.Count <> 0 AndAlso dtSlideSetting.Select(TempFilterCriteria).Length > 0 Then
-                ScoreDecimalPlace = dtSlideSetting.Select(TempFilterCriteria).Item(0).Item("SettingValue")
+                ScoreDecimalPlace = dtSlideSetting.Select(TempFilterCriteria)(0).Item("SettingValue")
                 ' _ChartExist only records that a slide-level setting was found. When it is set,
                 ' the leaderboard and colour settings are not read.
                 _ChartExist = True

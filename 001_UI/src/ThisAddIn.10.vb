@@ -264,7 +264,7 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             Log.WriteMessage(" Connect.GetIndexOfBuiltOption - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
             'Find the specified command bar in the window's CommandBars collection
-            CommandBar = AddInInstanceObject.CommandBars(MenubarNameString)
+            CommandBar = Me.Application.CommandBars(MenubarNameString)
 
             ' Find our option 
             For i As Integer = 1 To CommandBar.Controls.Count

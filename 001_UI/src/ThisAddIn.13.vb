@@ -209,7 +209,7 @@ Partial Public Class ThisAddIn
             SettingsContent = System.IO.File.ReadAllText(SettingsPath)
             ' The settings file is stored encrypted, so it is decrypted before it is parsed as
             ' XML.
-            SettingsContent = _publicFunctionsObject.EncryptDecryptString(SettingsContent, "SETTINGS_KEY_PLACEHOLDER")
+            SettingsContent = _publicFunctionsObject.EncryptDecryptString(SettingsContent, "ENCRYPTION_KEY_PLACEHOLDER")
             XMLDocObj.LoadXml(SettingsContent)
             ' "Errors and Information" maps to "EventLogging" and "Enhanced" stays "Enhanced". Any
             ' other text is used as it stands.

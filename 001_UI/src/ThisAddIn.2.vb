@@ -106,6 +106,8 @@ Partial Public NotInheritable Class ThisAddIn
     Private _isFirstSlide As Boolean
     ' True while the show is on a slide that is not one of the add-in's (no SlideName tag).
     Private isNonGFSlide As Boolean
+    ' The wait form of a report in progress.
+    Private _progressObject As Progress
 #End Region
 
     ''' <summary>

@@ -220,7 +220,7 @@ Partial Public NotInheritable Class ThisAddIn
                                     If (presentationSettingsTable.Select(customFilterString).Count) > 0 Then 'condition altered for multi user functionality.
                                         For index As Integer = 0 To presentationSettingsTable.Select(customFilterString).Count - 1
                                             rowPoint = presentationSettingsTable.Select(customFilterString)(index)
-                                            If rowPoint.ItemArray.Item(1).Equals("PointsToClock") AndAlso rowPoint.ItemArray.Item(2).Equals("Yes") Then
+                                            If rowPoint.ItemArray(1).Equals("PointsToClock") AndAlso rowPoint.ItemArray(2).Equals("Yes") Then
                                                 pointsToClockFlag = True
                                                 Exit For
                                             Else
@@ -244,7 +244,7 @@ Partial Public NotInheritable Class ThisAddIn
                                             ' had before this event.
                                             For Each column As DataColumn In participantInfoTable.Columns
                                                 If column.ColumnName.Equals("pointsToClock", StringComparison.CurrentCultureIgnoreCase) Then ''Checking for the column value of PointsToClock in ParticipantInfoDataTable.
-                                                    If String.IsNullOrEmpty(participantInfoRow.ItemArray.Item(columnIndexInteger).ToString) OrElse participantInfoRow.ItemArray.Item(columnIndexInteger).ToString.Equals("No", StringComparison.CurrentCultureIgnoreCase) Then
+                                                    If String.IsNullOrEmpty(participantInfoRow.ItemArray(columnIndexInteger).ToString) OrElse participantInfoRow.ItemArray(columnIndexInteger).ToString.Equals("No", StringComparison.CurrentCultureIgnoreCase) Then
                                                         pointsToClockFlag = False
                                                         Exit For
                                                     Else

@@ -81,7 +81,7 @@ Partial Public NotInheritable Class ThisAddIn
             Log.WriteMessage(" Connect.PowerPointApplication_PresentationClose - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
             ' This waits at most 10 x 1000 ms for auto recovery before touching the presentation.
             While IsAutoRecoveryRunning And waitingIndex < 10
-                Threading.Thread.Sleep(1000)
+                System.Threading.Thread.Sleep(1000)
                 waitingIndex += 1
             End While
             isExistingPresentation = False

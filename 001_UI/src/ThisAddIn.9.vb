@@ -188,7 +188,7 @@ Partial Public Class ThisAddIn
             Dim RootNodeName As String = "/Settings/"
 
             Dim doc As XmlDocument = New XmlDocument()
-            Dim DecodeString As String = PF.EncryptDecryptString(File.ReadAllText(SettingsFilePath), "SETTINGS_KEY_PLACEHOLDER")
+            Dim DecodeString As String = PF.EncryptDecryptString(File.ReadAllText(SettingsFilePath), "ENCRYPTION_KEY_PLACEHOLDER")
 
             doc.LoadXml(DecodeString)
 

@@ -67,6 +67,8 @@ Partial Public Class ThisAddIn
             Log.WriteMessage(" Connect.GenerateReport - Start: " + className, LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
             If PowerPointWrapper.IsPresentationExist Then
                 _ReportingInProgress = True
+                ' Several reports read publicFunctionObject directly; it is made on first use.
+                Common_Functions.GetPublicFunctionObject()
                 ReportFactory.GetReportObject(className).CreateReport(PowerPointApplication.ActivePresentation.CustomDocumentProperties("PresentationID").value, PowerPointApplication.ActivePresentation.Name)
             End If
         Catch ex As Exception
