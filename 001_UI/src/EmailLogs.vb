@@ -43,7 +43,7 @@ Public Class EmailLogs
         Try
             CommonVariableDeclaration.Log.WriteMessage(" EmailLogs.sendEmailManually -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
-            Dim smtp As New SmtpClient("smtp.gmail.com")
+            Dim smtp As New SmtpClient(My.Settings.SmtpHost)
             Dim msg As New MailMessage
 
             ' The Attachment constructors open the files now, so a missing screenshot or log file
@@ -62,7 +62,7 @@ Public Class EmailLogs
             Dim EzVoteLogs As New Attachment(ezVoteLogFile)
             Dim talronoAPILogs As New Attachment(talronoAPILogFile)
 
-            smtp.Host = "smtp.gmail.com"
+            smtp.Host = My.Settings.SmtpHost
 
             msg = New MailMessage
             msg.From = New MailAddress("reportsender@gmail.com")
@@ -77,7 +77,7 @@ Public Class EmailLogs
             msg.Attachments.Add(EzVoteLogs)
             msg.Attachments.Add(talronoAPILogs)
 
-            smtp.Port = 587
+            smtp.Port = My.Settings.SmtpPort
             smtp.Credentials = New System.Net.NetworkCredential("reportsender@gmail.com", "YOUR_SMTP_PASSWORD")
             ' Port 587 with EnableSsl makes SmtpClient upgrade the connection with STARTTLS.
             smtp.EnableSsl = True

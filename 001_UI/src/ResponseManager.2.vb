@@ -432,6 +432,7 @@ Partial Public Class ResponseManager
                 ' VB ReDim takes an upper bound, so NumberOfValidResponses = 5 gives six elements,
                 ' 0 through 5.
                 ReDim AnswersIntegerArray(NumberOfValidResponses)
+                RemoveHandler ResponseTimer.Elapsed, AddressOf TimerFired
                 AddHandler ResponseTimer.Elapsed, AddressOf TimerFired
                 AddHandler ResponseCounterUpdateTimer.Elapsed, AddressOf ResponseCounterUpdateTimerFired
 
