@@ -282,7 +282,7 @@ Partial Module ChartHelper
                         ' on and written to the MessageDisplayedForBar tag.
                         _isMultilineOptionIsPresent = CBool(FindMultiLineCount(TempSlideObject, SentenceCountInteger, isMultilineOptionIsPresent))
 
-                        isFontSizeCorrect = ISFontSizeCorrect(TempSlideObject, SentenceCountInteger, isMultilineOptionIsPresent, messageDialogResult)
+                        isFontSizeCorrect = ChartHelper.ISFontSizeCorrect(TempSlideObject, SentenceCountInteger, isMultilineOptionIsPresent, messageDialogResult)
                         ' When the presentation-level setting is applied, its stored answer
                         ' replaces whatever the font-size check returned.
                         If CommonVariableDeclaration.IsPresentationLevelSettingApplied = True Then

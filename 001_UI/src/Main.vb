@@ -239,7 +239,7 @@ Partial Public Class Main
     ''' Added on 28-Apr-2014 
     ''' On new slide insertion button click , generates new slides as per the layout selected
     ''' </summary>
-    Private Sub btnInsertSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnInsertSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnNewSlide.Click
         Try
             Log.WriteMessage(" Main.btnInsertSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -256,7 +256,7 @@ Partial Public Class Main
         Log.WriteMessage(" Main.btnInsertSlide_Click - End: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
     End Sub
 
-    Private Sub btnConvertGFSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnConvertGFSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnConvertGFSlide.Click
         Try
             Log.WriteMessage(" Main.btnConvertGFSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -276,7 +276,7 @@ Partial Public Class Main
     ''' Added on 01-Nov-2015 
     ''' On Yes/No Response Slide button click , generates new Yes/No slide
     ''' </summary>
-    Private Sub btnYesNoSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnYesNoSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnYesNoSlide.Click
         Try
             Log.WriteMessage(" Main.btnYesNoSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -293,7 +293,7 @@ Partial Public Class Main
     ''' Added on 01-Nov-2015 
     ''' On T/F Response Slide button click , generates new T/F slide
     ''' </summary>
-    Private Sub btnTFSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnTFSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnTFSlide.Click
         Try
             Log.WriteMessage(" Main.btnTFSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -310,7 +310,7 @@ Partial Public Class Main
     ''' Added on 01-Nov-2015 
     ''' On Like/Dislike Response Slide button click , generates new Like/Dislike slide
     ''' </summary>
-    Private Sub btnLikeArtSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnLikeArtSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnLikeArtSlide.Click
         Try
             Log.WriteMessage(" Main.btnLikeArtSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -331,7 +331,7 @@ Partial Public Class Main
     ''' Added on 28-Apr-2014 
     ''' On Compare slides generated to show report
     ''' </summary>
-    Private Sub btnCompareResSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnCompareResSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnCompareResSlide.Click
         Try
             Log.WriteMessage(" Main.btnCompareResSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             thisAddin.CompareResponcesSlide()
@@ -348,7 +348,7 @@ Partial Public Class Main
     ''' Added on 28-Apr-2014 
     ''' Show new slides with data filtered by presenter
     ''' </summary>
-    Private Sub btnDataFilterSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnDataFilterSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnDataFilterSlide.Click
         Try
             Log.WriteMessage(" Main.btnDataFilterSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             thisAddin.DataFilterSlide()
@@ -362,7 +362,7 @@ Partial Public Class Main
     ''' Added on 28-Apr-2014 
     ''' On fastest responder slides generated
     ''' </summary>
-    Private Sub btnFastRespondSlide_Click(sender As Object, e As RibbonControlEventArgs)
+    Private Sub btnFastRespondSlide_Click(sender As Object, e As RibbonControlEventArgs) Handles btnFastRespondSlide.Click
         Try
             Log.WriteMessage(" Main.btnFastRespondSlide_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             thisAddin.InsertFastestResponderSlide()

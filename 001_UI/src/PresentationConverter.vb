@@ -5,6 +5,8 @@ Imports TalronoClass
 
 Public Class PresentationConverter
 
+    Private thisAddin As ThisAddIn
+
     ''' <summary>
     ''' Counts the values read by GetChartData. It is never reset there, only added to, so each
     ''' caller sets it to 0 before the first read of a chart, and a second read keeps counting from

@@ -274,9 +274,9 @@ Partial Public Class ResponseManager
                 ShowTeamScoreToolStripMenuItem.Visible = False
                 tsmiClearResponse.Visible = False
 
-                ResponsesLabel.Location = New Point(95, 10)
-                ResponseCountLabel.Location = New Point(167, 10)
-                Pollinglabel.Location = New Point(207, 10)
+                ResponsesLabel.Location = New System.Drawing.Point(95, 10)
+                ResponseCountLabel.Location = New System.Drawing.Point(167, 10)
+                Pollinglabel.Location = New System.Drawing.Point(207, 10)
 
                 ' The tooltip quotes F7, which AssignHotKeys binds to this item, so the two must
                 ' change together.
@@ -291,10 +291,10 @@ Partial Public Class ResponseManager
                 ShowTeamScoreToolStripMenuItem.Visible = True
                 tsmiClearResponse.Visible = True
 
-                ResponsesLabel.Location = New Point(261, 10)
-                ResponseCountLabel.Location = New Point(333, 10)
+                ResponsesLabel.Location = New System.Drawing.Point(261, 10)
+                ResponseCountLabel.Location = New System.Drawing.Point(333, 10)
                 ExpandControlBarToolStripMenuItem.ToolTipText = "Collapse Control Bar (F7)"
-                Pollinglabel.Location = New Point(365, 10)
+                Pollinglabel.Location = New System.Drawing.Point(365, 10)
 
                 Size = New Size(450, 34)
             End If

@@ -83,7 +83,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim preSetting As String = presID + "_PresentationSettingsDataTable"
             Dim questionSlide As Microsoft.Office.Interop.PowerPoint.Slide = Nothing
             Try
-                If Object.Equals("Question Slide", StringComparison.CurrentCultureIgnoreCase) Then
+                If GlobalDataSet.Tables(preSetting).Rows(0)("teamIdentificationType").ToString.Equals("Question Slide", StringComparison.CurrentCultureIgnoreCase) Then
                     If Not String.IsNullOrEmpty(GlobalDataSet.Tables(preSetting).Rows(0)("questionSlideID").ToString) Then
                         Dim slideId As Integer = CInt(GlobalDataSet.Tables(preSetting).Rows(0)("questionSlideID").ToString)
                         questionSlide = pres.Slides.FindBySlideID(slideId)

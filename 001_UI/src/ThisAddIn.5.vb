@@ -76,8 +76,8 @@ Partial Public Class ThisAddIn
                         ' This "No" comparison is case-sensitive, while the later IsPolled checks
                         ' ignore case.
                         If (Not String.IsNullOrEmpty(pslide.Tags("slideName"))) AndAlso (pslide.Tags("isPolled").Equals("No")) Then
-                            If pslide.SlideShowTransition.AdvanceOnClick = Office.Core.MsoTriState.msoTrue Then
-                                pslide.SlideShowTransition.AdvanceOnClick = Office.Core.MsoTriState.msoFalse
+                            If pslide.SlideShowTransition.AdvanceOnClick = Office.MsoTriState.msoTrue Then
+                                pslide.SlideShowTransition.AdvanceOnClick = Office.MsoTriState.msoFalse
                             End If
 
                         End If

@@ -2,6 +2,7 @@ Imports System.DateTime
 Imports System.Data.OleDb
 Imports Microsoft.Win32
 Imports Microsoft.Office.Interop.PowerPoint
+Imports Microsoft.Office.Core
 Imports Microsoft.Office.Interop
 Imports System.Drawing.Color
 Imports System.Runtime.InteropServices

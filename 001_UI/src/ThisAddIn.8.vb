@@ -345,7 +345,7 @@ Partial Public NotInheritable Class ThisAddIn
             Log.WriteMessage(" Connect.UpdateTeamSettings - Start: ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
             Dim presName As String = PowerPointApplication.ActivePresentation.CustomDocumentProperties("PresentationID").Value.ToString
             Dim teamSettingsTableName As String = presName & "_PresentationSettingsDataTable"
-            If String.Equals("Question Slide", StringComparison.CurrentCultureIgnoreCase) Then
+            If GlobalDataSet.Tables(teamSettingsTableName).Rows(0)("teamIdentificationType").ToString.Equals("Question Slide", StringComparison.CurrentCultureIgnoreCase) Then
                 ' Only the slide recorded in row 0 as the question slide feeds the team settings.
                 If GlobalDataSet.Tables(teamSettingsTableName).Rows(0)("questionSlideID").ToString.Equals(PowerPointCurrentSlideObject.SlideID.ToString()) Then
                     Dim questionTitle As String = PowerPointCurrentSlideObject.Shapes("Q&A_questions").TextFrame.TextRange.Text

@@ -284,7 +284,7 @@ Public Class VerticalStackChart
                 SetTextBoxDataLabels(powerpointSlideObject, dataLabelValues, optionCount)
                 ChartHelper.AddTextBoxDataLabels(powerpointSlideObject, dataLabelValues, optionCount)
                 ChartHelper.SetWorkSheetObject(charttemp, graphExcelWorkBook, graphExcelWorksheet, False)
-                ChartHelper.SetDataValuesToWorksheet(charttemp, graphExcelWorksheet, optionCount, dataLabelValues)
+                ChartHelper.SetDataValuesToWorksheet(charttemp, graphExcelWorksheet, optionCount, dataLabelValues, False)
             End If
             ChartHelper.SetCorrectAnswerIndicatorOnChartConversion(powerpointSlideObject)
             ChartHelper.HideZeroValueDataLabels(charttemp, optionCount)
