@@ -349,10 +349,10 @@ Partial Module Common_Functions
             ' The value axis minimum is fixed rather than left to automatic scaling.
             graphChartObject.Axes(ppt.XlAxisType.xlValue, ppt.XlAxisGroup.xlPrimary).MinimumScaleIsAuto = False
             'First time it may not set properly. So, give an extra try
-            If Not (graphChartObject(Graph.XlAxisType.xlValue) = True) Then
-                graphChartObject(Graph.XlAxisType.xlValue) = True
+            If Not (graphChartObject.Axes(ppt.XlAxisType.xlValue, ppt.XlAxisGroup.xlPrimary).MinimumScaleIsAuto = True) Then
+                graphChartObject.Axes(ppt.XlAxisType.xlValue, ppt.XlAxisGroup.xlPrimary).MinimumScaleIsAuto = True
             End If
-            graphChartObject(Graph.XlAxisType.xlValue) = False
+            graphChartObject.Axes(ppt.XlAxisType.xlValue, ppt.XlAxisGroup.xlPrimary).MinimumScaleIsAuto = False
         Catch ex As Exception
             Log.WriteMessage(" Common Function.SetMinimumScale - Exception:  " + ex.Message + "     Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         End Try

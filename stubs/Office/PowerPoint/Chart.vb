@@ -166,10 +166,13 @@ Public Class Chart
         Return {Integer.Parse(cell.Substring(i)), col}
     End Function
 
+    ''' <summary>Labels every series (the add-in names the label type both Type and DataLabelsType).</summary>
     Public Sub ApplyDataLabels(Optional ByVal Type As XlDataLabelsType = XlDataLabelsType.xlDataLabelsShowValue, Optional ByVal LegendKey As Object = Nothing,
                                Optional ByVal AutoText As Object = Nothing, Optional ByVal HasLeaderLines As Object = Nothing, Optional ByVal ShowSeriesName As Object = Nothing,
                                Optional ByVal ShowCategoryName As Object = Nothing, Optional ByVal ShowValue As Object = Nothing, Optional ByVal ShowPercentage As Object = Nothing,
-                               Optional ByVal ShowBubbleSize As Object = Nothing, Optional ByVal Separator As Object = Nothing)
+                               Optional ByVal ShowBubbleSize As Object = Nothing, Optional ByVal Separator As Object = Nothing,
+                               Optional ByVal DataLabelsType As Object = Nothing)
+        If DataLabelsType IsNot Nothing Then Type = CType(DataLabelsType, XlDataLabelsType)
         For i = 1 To ReadSeries().Count
             SeriesAt(i).ApplyDataLabels(Type, LegendKey, AutoText, HasLeaderLines, ShowSeriesName, ShowCategoryName, ShowValue, ShowPercentage)
         Next
