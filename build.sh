@@ -16,14 +16,14 @@ projects=(
   "stubs/rf21xAPILib/rf21xAPILib.csproj"
   "005_rf21xapicsharp/src/rf21xapicsharp.csproj"
   "005_rf21xapicsharp/example/example.csproj"
-  "001_UI/src/UI.vbproj optional"
-  "stubs/Host/Host.vbproj optional"
+  "001_UI/src/UI.vbproj"
+  "stubs/Host/Host.vbproj"
 )
 tests=(
   "tests/ConsoleApplication2.Tests/ConsoleApplication2.Tests.csproj"
   "tests/DraneTo.Tests/DraneTo.Tests.vbproj"
   "tests/Rf21x.Tests/Rf21x.Tests.csproj"
-  "tests/UI.Tests/UI.Tests.vbproj optional"
+  "tests/UI.Tests/UI.Tests.vbproj"
 )
 
 status=0

@@ -47,4 +47,51 @@ Partial Public Class BaseSettings
         Log.WriteMessage(" BaseSettings.RequestBaseInfoSendButton_Click -  End ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
     End Sub
 
+    ''' <summary>
+    ''' Enables or disables the action buttons of one base family's panel: "Ethernet" or "COMPort".
+    ''' </summary>
+    Private Sub EnableOrDisableButtons(ByVal value As Boolean, ByVal baseFamily As String)
+        Try
+            Log.WriteMessage(" BaseSettings.EnableOrDisableButtons(" & baseFamily & ") -  Start ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
+            If baseFamily = "Ethernet" Then
+                EnableEthernetButton.Enabled = value
+                DisableEthernetButton.Enabled = value
+                RemoveEthernetButton.Enabled = value
+            ElseIf baseFamily = "COMPort" Then
+                EnableCOMPortButton.Enabled = value
+                DisableCOMPortButton.Enabled = value
+            End If
+        Catch ex As Exception
+            Log.WriteMessage(" BaseSettings.EnableOrDisableButtons - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
+        End Try
+        Log.WriteMessage(" BaseSettings.EnableOrDisableButtons -  End ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
+    End Sub
+
+    ''' <summary>
+    ''' Sends a MyVote base its new ID and address, as the MyVote advanced dialog does: the base is
+    ''' addressed by its old ID (the selected one), its old row is dropped and the MyVote bases
+    ''' are reconnected, so the base reports itself again under the new ID.
+    ''' </summary>
+    Private Sub btnMyVoteKeyPad_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Log.WriteMessage(" BaseSettings.btnMyVoteKeyPad_Click -  Start ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
+            Dim baseId As String = SelectBaseComboBox.SelectedItem.ToString()
+            Dim bID As Long
+            Long.TryParse(SetBaseIDTextBox.Text.Trim(), bID)
+            baseIDUpdated = (baseId <> bID.ToString())
+            If baseIDUpdated AndAlso MessageBox.Show("Base ID has been updated. Do you want to continue? It will refresh the MyVote Base.", APPLICATION_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
+                BaseControllerObject.SetBaseProperties(baseId, bID, SetBaseAddressTextBox.Text, CType(0, EnumsSimple.RFPower))
+                System.Threading.Thread.Sleep(500)
+                For Each oldRow As DataRow In MyVoteBaseSettingsDataTable.Select("BaseID ='" & baseId & "'")
+                    MyVoteBaseSettingsDataTable.Rows.Remove(oldRow)
+                Next
+                btnMyVoteConnect_Click(sender, e)
+                MyVoteBaseSettingsDataTable.AcceptChanges()
+            End If
+        Catch ex As Exception
+            Log.WriteMessage(" BaseSettings.btnMyVoteKeyPad_Click - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, eventLogging)
+        End Try
+        Log.WriteMessage(" BaseSettings.btnMyVoteKeyPad_Click -  End ", LogType.Information.ToString, Target.Text.ToString, eventLogging)
+    End Sub
+
 End Class
