@@ -51,7 +51,7 @@ Partial Public Class ThisAddIn
     End Sub
 
     ''' <summary>
-    ''' Pastes the text copied from an EZVOTE2 text file as question slides: blocks parted by a
+    ''' Pastes the copied text as question slides: blocks parted by a
     ''' blank line, each a question line followed by its answer lines.
     ''' </summary>
     Public Sub PasteSpecialBtn()
