@@ -40,6 +40,7 @@ Partial Public Class ThisAddIn
             _waitingMsgBoxShow = False
             ResponseGridObject = Common_Functions.GetResponseGridObject()
             _inSlideShow = True
+            isPresenterView = (Wn.Presentation.SlideShowSettings.ShowPresenterView = Office.MsoTriState.msoTrue)
             ResponseManagerFormObject = New UI.ResponseManager()
             ResponseManagerFormObject.AddRemoveHandlerForPopUpMenu()
             Dim strTable As String = String.Empty

@@ -50,7 +50,9 @@ Public Class HostSession
         Application.CloseActivePresentation()
     End Sub
 
+    ' The host window is the presenter's console (Presenter View): its Next and End drive the show.
     Public Sub SlideShowBegin()
+        Application.ActivePresentation.SlideShowSettings.ShowPresenterView = Microsoft.Office.Core.MsoTriState.msoTrue
         Application.BeginSlideShow()
     End Sub
 

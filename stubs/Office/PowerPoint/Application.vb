@@ -29,6 +29,8 @@ Public Class Application
 
     Public Sub New()
         _presentations = New Presentations(Me)
+        ' The built-in command 740, which the add-in executes in Presenter View; here the show has no window of its own to act on.
+        CommandBars.Add("Built-in").Controls.Add(Id:=740)
     End Sub
 
     Public ReadOnly Property Presentations As Presentations
