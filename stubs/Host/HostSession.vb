@@ -64,8 +64,11 @@ Public Class HostSession
         Application.EndSlideShow()
     End Sub
 
-    ''' <summary>PowerPoint closing: the add-in's Shutdown.</summary>
+    ''' <summary>PowerPoint closing: the add-in's Shutdown. The add-in's set-once Globals go with it, so Start can load it again.</summary>
     Public Sub Quit()
         AddIn.UnloadAddIn()
+        For Each name As String In {"_factory", "_ThisAddIn", "_ThisRibbonCollection"}
+            AddIn.GetType().Assembly.GetType("UI.Globals").GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        Next
     End Sub
 End Class

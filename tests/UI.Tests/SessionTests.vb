@@ -1,0 +1,59 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' The votes of a show kept with the presentation across Save, Close and Open in the host. A new deck is
+''' closed in between, which drops the first deck's session from memory, so Open has to read it back.
+''' </summary>
+Public Class SessionTests
+
+    ''' <summary>
+    ''' Runs the show and saves the deck (show after the Save: the votes are then only in the MRD file, kept as when
+    ''' PowerPoint stops before the next Save), closes it, then reopens it and saves what the add-in loaded.
+    ''' </summary>
+    Private Shared Sub ReopenAfterShow(ByVal showAfterSave As Boolean)
+        Dim session As Host.HostSession = VotingTests.StartWithKeypads()
+        Try
+            ReopenAfterShow(session, showAfterSave)
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
+    Private Shared Sub ReopenAfterShow(ByVal session As Host.HostSession, ByVal showAfterSave As Boolean)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pptx")
+        Dim mrdFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Talrono", "MrdFiles")
+        VotingTests.AddQuestionSlides(session)
+        If showAfterSave Then TestSupport.WithDialogs(Sub() session.SavePresentation(file))
+        VotingTests.RunShow(session)
+        If Not showAfterSave Then TestSupport.WithDialogs(Sub() session.SavePresentation(file))
+        Dim before = VotingTests.SavedAnswers(session.Application.ActivePresentation)
+        Dim id As String = CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value)
+        Dim mrdFiles = IO.Directory.GetFiles(mrdFolder, id & "_*").Where(Function(f) showAfterSave).ToDictionary(Function(f) f, Function(f) IO.File.ReadAllBytes(f))
+
+        TestSupport.WithDialogs(Sub()
+                                    session.ClosePresentation()
+                                    For Each mrd In mrdFiles
+                                        IO.File.WriteAllBytes(mrd.Key, mrd.Value)
+                                    Next
+                                    session.NewPresentation()
+                                    session.ClosePresentation()
+                                    session.OpenPresentation(file)
+                                    session.SavePresentation()
+                                End Sub, Function(d) DialogResult.No)
+
+        Assert.Equal(2, before.Count)
+        Assert.Equal(before, VotingTests.SavedAnswers(session.Application.ActivePresentation))
+    End Sub
+
+    <Fact>
+    Public Sub VotesComeBackFromTheCustomXmlPartsAfterSaveCloseAndOpen()
+        ReopenAfterShow(False)
+    End Sub
+
+    <Fact>
+    Public Sub VotesComeBackFromTheMrdFileWhenTheDeckWasNotSavedAfterTheShow()
+        ReopenAfterShow(True)
+    End Sub
+
+End Class

@@ -1,0 +1,76 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' A slide show over question slides, with the keypads' answers sent by the keypad stand-in from a
+''' keypads file, run through the host's Slide Show commands as a presenter runs it.
+''' </summary>
+Public Class VotingTests
+
+    ''' <summary>
+    ''' Six keypads on one base: keypad 5 answers 1, then 3; keypad 6 presses 9, outside the three answers.
+    ''' </summary>
+    Friend Shared Function StartWithKeypads() As Host.HostSession
+        Dim keys As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(keys, {"delay 20", "base COM3 ProVotePort 1 10001", "key COM3 1 100001 * 1", "key COM3 2 100002 * 2", "key COM3 3 100003 * 2",
+                                     "key COM3 4 100004 * 3", "key COM3 5 100005 * 1", "key COM3 5 100005 * 3", "key COM3 6 100006 * 9"})
+        Environment.SetEnvironmentVariable("TALRONO_KEYPADS_FILE", keys)
+        Return Host.HostSession.Start()
+    End Function
+
+    ''' <summary>Two question slides with three answers each.</summary>
+    Friend Shared Sub AddQuestionSlides(ByVal session As Host.HostSession)
+        TestSupport.WithDialogs(
+            Sub()
+                TestSupport.Click(session, "btnNewSlide")
+                TestSupport.Click(session, "btnNewSlide")
+            End Sub)
+        For Each slide As PowerPoint.Slide In session.Application.ActivePresentation.Slides
+            slide.Shapes("Q&A_answers").TextFrame.TextRange.Text = "Red" & vbCr & "Green" & vbCr & "Blue"
+        Next
+    End Sub
+
+    ''' <summary>The show polls each slide in turn, then ends.</summary>
+    Friend Shared Sub RunShow(ByVal session As Host.HostSession)
+        TestSupport.WithDialogs(
+            Sub()
+                session.SlideShowBegin()
+                Wait()
+                session.SlideShowNext()
+                Wait()
+                session.SlideShowEnd()
+            End Sub)
+    End Sub
+
+    Private Shared Sub Wait()
+        Dim until As DateTime = DateTime.Now.AddMilliseconds(600)
+        While DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>The session's responses kept in the presentation: slide ID, then keypad serial and answer.</summary>
+    Friend Shared Function SavedAnswers(ByVal pres As PowerPoint.Presentation) As Dictionary(Of String, Dictionary(Of String, String))
+        Dim part As Office.CustomXMLPart = pres.CustomXMLParts.Cast(Of Office.CustomXMLPart)().Single(Function(p) p.XML.StartsWith("<SessionResponseData>"))
+        Return part.SelectSingleNode("//SessionResponseData").Text.Split({"~"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(row) row.Split("|"c)) _
+            .GroupBy(Function(f) f(2)).ToDictionary(Function(g) g.Key, Function(g) g.ToDictionary(Function(f) f(1), Function(f) f(6)))
+    End Function
+
+    <Fact>
+    Public Sub EachSlideKeepsEachKeypadsLastValidAnswer()
+        Dim session As Host.HostSession = StartWithKeypads()
+        AddQuestionSlides(session)
+        RunShow(session)
+
+        Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
+        Dim saved = SavedAnswers(session.Application.ActivePresentation)
+        Assert.Equal(2, saved.Count)
+        For Each slideAnswers In saved.Values
+            Assert.Equal(expected, slideAnswers)
+        Next
+        Assert.All(session.Application.ActivePresentation.Slides.Cast(Of PowerPoint.Slide)(), Sub(s) Assert.Equal("Yes", s.Tags("IsPolled")))
+        session.Quit()
+    End Sub
+
+End Class
