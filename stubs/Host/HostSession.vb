@@ -64,11 +64,14 @@ Public Class HostSession
         Application.EndSlideShow()
     End Sub
 
-    ''' <summary>PowerPoint closing: the add-in's Shutdown. The add-in's set-once Globals go with it, so Start can load it again.</summary>
+    ''' <summary>
+    ''' PowerPoint closing: the add-in's Shutdown. Its process ends, and with it the add-in's set-once Globals and the keypad
+    ''' controller and base manager its Startup builds once a process, so Start can load the add-in again.
+    ''' </summary>
     Public Sub Quit()
         AddIn.UnloadAddIn()
-        For Each name As String In {"_factory", "_ThisAddIn", "_ThisRibbonCollection"}
-            AddIn.GetType().Assembly.GetType("UI.Globals").GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        For Each name As String In {"Globals._factory", "Globals._ThisAddIn", "Globals._ThisRibbonCollection", "Common_Functions.BaseControllerObject", "Common_Functions.baseManagerObj"}
+            AddIn.GetType().Assembly.GetType("UI." & name.Split("."c)(0)).GetField(name.Split("."c)(1), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
         Next
     End Sub
 End Class

@@ -40,6 +40,10 @@ Public Class SessionTests
                                     session.ClosePresentation()
                                     session.OpenPresentation(file)
                                     session.SavePresentation()
+                                    ' A show over the reopened slides redraws the charts the Open marked for it.
+                                    session.SlideShowBegin()
+                                    session.SlideShowNext()
+                                    session.SlideShowEnd()
                                 End Sub, Function(d) DialogResult.No)
 
         Assert.Equal(2, before.Count)

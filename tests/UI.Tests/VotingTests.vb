@@ -60,8 +60,16 @@ Public Class VotingTests
     <Fact>
     Public Sub EachSlideKeepsEachKeypadsLastValidAnswer()
         Dim session As Host.HostSession = StartWithKeypads()
-        AddQuestionSlides(session)
-        RunShow(session)
+        Try
+            AddQuestionSlides(session)
+            RunShow(session)
+            CheckAnswers(session)
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
+    Private Shared Sub CheckAnswers(ByVal session As Host.HostSession)
 
         Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
         Dim saved = SavedAnswers(session.Application.ActivePresentation)
@@ -70,7 +78,6 @@ Public Class VotingTests
             Assert.Equal(expected, slideAnswers)
         Next
         Assert.All(session.Application.ActivePresentation.Slides.Cast(Of PowerPoint.Slide)(), Sub(s) Assert.Equal("Yes", s.Tags("IsPolled")))
-        session.Quit()
     End Sub
 
 End Class
