@@ -246,9 +246,9 @@ Partial Module Common_Functions
             Log.WriteMessage(" Common Functions.LogPlatformSpecification - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
 
             'Read Version from the Version.txt file
-            SupportPathString = Path.GetDirectoryName(Assembly.GetExecutingAssembly().CodeBase)
-            ' CodeBase is a file URI, and GetDirectoryName turns its scheme into a "file:\" prefix
-            ' that must be removed before the path is used on disk.
+            SupportPathString = Path.GetDirectoryName(New Uri(Assembly.GetExecutingAssembly().CodeBase).LocalPath).Replace("/", "\")
+            ' CodeBase is a file URI; its local path's folder is taken with "\" separators (also
+            ' under Mono).
             If SupportPathString.StartsWith("file:\") Then
                 SupportPathString = SupportPathString.Replace("file:\", "")
             End If

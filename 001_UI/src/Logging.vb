@@ -25,6 +25,7 @@ Public Class Logging
                 ChangeLogFileName("EZVoteAppender", CommonVariableDeclaration.GF_LOGFILE)
                 CommonVariableDeclaration.IsConfigLoaded = True
             End If
+            loger.Info(message)
         Catch ex As Exception
         End Try
     End Sub
@@ -138,6 +139,8 @@ Public Class Logging
     Public Sub WriteMessage(ByVal EventMessage As String, ByVal msgType As String, ByVal logTarget As String, _
                                 ByVal EventLogging As String)
         Try
+            ' msgType is a LogType name ("Errors", "Information", ...) or its number; logTarget is always Text.
+            WriteTextLog(EventMessage, If(msgType = LogType.Errors.ToString() OrElse msgType = "0", EventLogEntryType.Error, EventLogEntryType.Information), EventLogging)
         Catch ex As Exception
         End Try
     End Sub

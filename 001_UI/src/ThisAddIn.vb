@@ -120,17 +120,15 @@ Partial Public NotInheritable Class ThisAddIn
 
             Try
                 GetEventLoggingType()
-                ' CodeBase is a URI, and GetDirectoryName turns it into a form like
-                ' "file:\C:\A\B". After the prefix is stripped, Remove drops the last segment,
+                ' CodeBase is a URI; its local path's folder, with "\" separators (also under
+                ' Mono), is like "C:\A\B". Remove drops the last segment,
                 ' giving "C:\A". The result is the parent of the assembly's folder, not the folder
                 ' itself.
-                SupportPathString = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
+                SupportPathString = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath).Replace("/", "\")
 
                 If SupportPathString.StartsWith("file:\") Then
                     SupportPathString = SupportPathString.Replace("file:\", "")
                 End If
-                ' If no "\" is left, LastIndexOf returns -1 and Remove throws. The Catch then
-                ' leaves GF_LOGFILE unset.
                 SupportPathString = SupportPathString.Remove(SupportPathString.LastIndexOf("\"))
 
                 ' Month and day are not zero-padded, so single-digit values give names like

@@ -15,9 +15,18 @@ Public Class HostSession
         AddIn = New UI.ThisAddIn(New Microsoft.Office.Tools.Factory(), Me)
     End Sub
 
-    ''' <summary>Starts PowerPoint with the add-in: Startup, the ribbon's Load, then a new presentation.</summary>
+    Private Shared _started As HostSession
+
+    ''' <summary>Starts PowerPoint with the add-in: Startup, the ribbon's Load, then a new presentation. The add-in
+    ''' loads once a process (its Globals are set once, as in the AppDomain VSTO gives it), so a later Start in
+    ''' the same process (tests) hands back that session with a new presentation.</summary>
     Public Shared Function Start() As HostSession
+        If _started IsNot Nothing Then
+            _started.NewPresentation()
+            Return _started
+        End If
         Dim session As New HostSession()
+        _started = session
         session.AddIn.LoadAddIn()
         session._Ribbons = session.AddIn.CreateRibbons()
         For Each ribbon As RibbonBase In session.Ribbons

@@ -5,18 +5,16 @@ Imports Xunit
 Public Class ResourceTests
 
     ''' <summary>Each form of UI.dll that has a parameterless constructor is created, shown and closed; a
-    ''' missing or misnamed resource throws in InitializeComponent, which the forms' constructors catch and log, so it
-    ''' is seen where it is thrown; an exception in Load goes to ThreadException under Mono.</summary>
+    ''' missing or misnamed resource throws in InitializeComponent, which the forms' constructors catch and log; an
+    ''' exception in Load goes to ThreadException under Mono.</summary>
     <Fact>
     Public Sub EveryFormOpensWithoutAResourceException()
         Dim session As Host.HostSession = Host.HostSession.Start()
         Dim failed As New List(Of String)
         Dim current As String = Nothing
         Dim onError As Threading.ThreadExceptionEventHandler = Sub(sender, e) failed.Add(current & ": " & e.Exception.ToString())
-        Dim onThrow As EventHandler(Of Runtime.ExceptionServices.FirstChanceExceptionEventArgs) =
-            Sub(sender, e) If TypeOf e.Exception Is Resources.MissingManifestResourceException Then failed.Add(current & ": " & e.Exception.Message)
+        Dim logStart As Long = StartupTests.AddInLog().Length
         AddHandler Application.ThreadException, onError
-        AddHandler AppDomain.CurrentDomain.FirstChanceException, onThrow
         For Each formType As Type In GetType(UI.ThisAddIn).Assembly.GetTypes().Where(Function(t) GetType(Form).IsAssignableFrom(t) AndAlso Not t.IsAbstract AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing)
             current = formType.Name
             Try
@@ -31,9 +29,9 @@ Public Class ResourceTests
             End Try
         Next
         RemoveHandler Application.ThreadException, onError
-        RemoveHandler AppDomain.CurrentDomain.FirstChanceException, onThrow
         session.Quit()
         Assert.Empty(failed)
+        Assert.DoesNotContain("System.Resources.", StartupTests.AddInLog().Substring(CInt(logStart)))
     End Sub
 
 End Class
