@@ -82,6 +82,7 @@ Public Class HostForm
                 Next
             Next
         Next
+        _ribbonStrip.PerformLayout()
         RefreshOutline()
     End Sub
 
@@ -134,6 +135,7 @@ Public Class HostForm
     End Sub
 
     Private Shared Sub Describe(ByVal item As ToolStripItem, ByVal control As RibbonControl, ByVal parentVisible As Boolean)
+        item.Image = control.Image
         item.Text = Shown(control.Label, control.Visible, control.Enabled)
         item.Enabled = control.Enabled AndAlso control.Visible AndAlso parentVisible
         item.ToolTipText = control.ScreenTip
