@@ -352,7 +352,7 @@ Partial Public Class ResponseManager
     ''' Reopens polling on the current slide. It hides the result charts and labels, resets the
     ''' flags that gate the next redraw, and shows the Answer Now indicator and response counter.
     ''' </summary>
-    Private Sub ResumePollingButton_Click(sender As Object, e As EventArgs)
+    Private Sub ResumePollingButton_Click(sender As Object, e As EventArgs) Handles ResumeCurrentPolledSlideToolStripMenuItem.Click
 
         Dim pptSlideToResumePolling As Microsoft.Office.Interop.PowerPoint.Slide = Nothing
         Dim pptShape As Microsoft.Office.Interop.PowerPoint.Shape = Nothing
@@ -568,7 +568,7 @@ Partial Public Class ResponseManager
     End Sub
 
 
-    Private Sub QuickSlideToolStripMenuItem_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub QuickSlideToolStripMenuItem_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs) Handles QuickSlideToolStripMenuItem.DropDownClosed
 
         Log.WriteMessage(" ResponseManager.QuickSlideToolStripMenuItem_DropDownClosed - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -580,7 +580,7 @@ Partial Public Class ResponseManager
 
     End Sub
 
-    Private Sub QuickSlideToolStripMenuItem_DropDownOpened(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub QuickSlideToolStripMenuItem_DropDownOpened(ByVal sender As Object, ByVal e As EventArgs) Handles QuickSlideToolStripMenuItem.DropDownOpened
 
         Log.WriteMessage(" ResponseManager.QuickSlideToolStripMenuItem_DropDownOpened - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString, eventLogging)
 
@@ -620,7 +620,7 @@ Partial Public Class ResponseManager
         Log.WriteMessage(" ResponseManager.OpinionToolStripMenuItem_Click - End: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString, eventLogging)
     End Sub
 
-    Private Sub DataFilteringToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DataFilteringToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DataFilteringToolStripMenuItem.Click
 
         'For inserting the Data Filtering slide at Run tIme
         Try

@@ -149,7 +149,7 @@ Partial Public Class ResponseManager
     ''' Flips the stored setting first and then applies it, so HideOrShowControlBar sees the new
     ''' value. The End line is in Finally and is logged even after an exception.
     ''' </summary>
-    Private Sub HideOrShowControlBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HideOrShowControlBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HideOrShowControlBarToolStripMenuItem.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.HideOrShowControlBarToolStripMenuItem_Click - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
             ' Equals is case-sensitive: only exactly "Show" switches to "Hide", and any other

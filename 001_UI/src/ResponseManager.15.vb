@@ -10,7 +10,7 @@ Partial Public Class ResponseManager
     ''' between percentages and absolute counts. The chart's worksheet, the value axis, the bar
     ''' labels and the status label are all kept in step.
     ''' </summary>
-    Private Sub PercentCountToggleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PercentCountToggleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PercentCountToggleToolStripMenuItem.Click
         Try
             CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.PercentCountToggleToolStripMenuItem_Click - Start: ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
             ' Texting slides take this branch and always leave at its Exit Sub. If anything here

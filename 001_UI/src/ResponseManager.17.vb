@@ -465,7 +465,7 @@ Partial Public Class ResponseManager
     ''' - weighted" and "Percentage" swap, "Absolute votes - weighted" goes to "Absolute votes", and
     ''' any other text goes to "Absolute votes - weighted".
     ''' </summary>
-    Private Sub WeightUnWeightToggle_Click(sender As Object, e As EventArgs)
+    Private Sub WeightUnWeightToggle_Click(sender As Object, e As EventArgs) Handles WeightedUnWeightedToggleToolStripMenuItem.Click
         Dim sFlag As Boolean
 
         Try

@@ -35,6 +35,7 @@ Partial Public Class ThisAddIn
 
                     End If
                     ResponseManagerFormObject.ClosePolling()
+                    ResponseManagerFormObject.TimerElapsedDrawGraphResults(Nothing, Nothing)
                 End If
             End If
         Catch ex As Exception

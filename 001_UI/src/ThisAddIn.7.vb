@@ -70,6 +70,9 @@ Partial Public NotInheritable Class ThisAddIn
                             End If
                         End If
                         ResponseManagerFormObject.ClosePolling()
+                        ' The draw timer would fire after the next slide has opened its poll, so the
+                        ' closed slide's chart is drawn here.
+                        ResponseManagerFormObject.TimerElapsedDrawGraphResults(Nothing, Nothing)
                     End If
                 End If
             Catch ex As Exception

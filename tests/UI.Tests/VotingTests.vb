@@ -69,6 +69,22 @@ Public Class VotingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub EachSlidesChartCountsTheVotesPerAnswer()
+        Dim session As Host.HostSession = StartWithKeypads()
+        Try
+            AddQuestionSlides(session)
+            RunShow(session)
+            For Each slide As PowerPoint.Slide In session.Application.ActivePresentation.Slides
+                Dim sheet = slide.Shapes("Q&A_Charts").Chart.ChartData.Workbook.Worksheets(1)
+                ' The default horizontal chart lists the answers bottom up, as percentages of the five voters.
+                Assert.Equal({0.4, 0.4, 0.2}, {sheet.Cells(2, 2).Value, sheet.Cells(3, 2).Value, sheet.Cells(4, 2).Value}.Select(Function(v) CDbl(v)))
+            Next
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
     Private Shared Sub CheckAnswers(ByVal session As Host.HostSession)
 
         Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
