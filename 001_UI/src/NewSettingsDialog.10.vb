@@ -354,6 +354,61 @@ Partial Public Class NewSettingsDialog
     End Sub
 #End Region
 
+#Region "Save and Restore"
+    ''' <summary>
+    ''' Saves the tab's changes, as a Yes in TabChanging does, and closes the dialog. A number out of
+    ''' its range keeps the dialog open with the error shown.
+    ''' </summary>
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
+        Try
+            Log.WriteMessage(" NewSettingsDialog.btnSave_Click -  Start ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+            UpdateLabelChanges()
+            If textBoxConrol.Visible Then
+                Exit Sub
+            End If
+            If IdenticalTeamExits() Then
+                MessageBox.Show("We've detected multiple identical team names. Please change your team assignment slide to only use unique team names (answer choices)", APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            UpdateSettingDictionery()
+            SaveAndApplySettings(_selectedTabIndex)
+            closeResult = True
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+        Catch ex As Exception
+            Log.WriteMessage(" NewSettingsDialog.btnSave_Click - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, LogType.Errors.ToString(), Target.Text.ToString(), eventLogging)
+        End Try
+        Log.WriteMessage(" NewSettingsDialog.btnSave_Click -  End ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+    End Sub
+
+    ''' <summary>
+    ''' Puts the defaults (each label's Tag) back into the labels the tab shows; Save keeps them.
+    ''' </summary>
+    Private Sub btnRestore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRestore.Click
+        Try
+            Log.WriteMessage(" NewSettingsDialog.btnRestore_Click -  Start ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+            err.Clear()
+            cmbControl.Visible = False
+            textBoxConrol.Visible = False
+            If labelControl IsNot Nothing Then
+                labelControl.Visible = True
+            End If
+            For Each valueLabel As Label In GetValueLabels(Me)
+                If valueLabel.Tag IsNot Nothing AndAlso valueLabel.Parent.Visible AndAlso valueLabel.Text <> CStr(valueLabel.Tag) Then
+                    valueLabel.Text = CStr(valueLabel.Tag)
+                    MarkSettingChanged(valueLabel.Name.Substring(3))
+                End If
+            Next
+            For Each key As String In _colorKeyName
+                Dim rgbParts() As String = GetValueLabel(key).Text.Split(","c)
+                GetValueLabel(key).BackColor = Color.FromArgb(CInt(Val(rgbParts(0))), CInt(Val(rgbParts(1))), CInt(Val(rgbParts(2))))
+            Next
+        Catch ex As Exception
+            Log.WriteMessage(" NewSettingsDialog.btnRestore_Click - Exception: " & ex.Message & "    Details: " & ex.StackTrace.ToString, LogType.Errors.ToString(), Target.Text.ToString(), eventLogging)
+        End Try
+        Log.WriteMessage(" NewSettingsDialog.btnRestore_Click -  End ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
+    End Sub
+#End Region
+
 #Region "Apply settings to slides"
     Private Function FindSlide(ByVal SlideIDInteger As Integer) As PowerPoint.Slide
         _powerpointApplicationObject = PowerPointWrapper.GetPowerPointApplicationObject()

@@ -1,0 +1,89 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>The Settings dialog (ribbon btnNewSettings): computer defaults saved to Settings2.mer and read back.</summary>
+Public Class SettingsTests
+
+    ''' <summary>Clicks the dialog's value label of that key, as the user clicks it.</summary>
+    Friend Shared Sub ClickLabel(ByVal dialog As Form, ByVal key As String)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog.Controls.Find("lbl" & key, True)(0), {EventArgs.Empty})
+    End Sub
+
+    Friend Shared Function Find(Of T As Control)(ByVal dialog As Form, ByVal name As String) As T
+        Return CType(dialog.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>A session whose AppData (XDG_CONFIG_HOME) is a new folder; returns the settings file it writes.</summary>
+    Friend Shared Function StartWithOwnAppData(ByRef session As Host.HostSession) As String
+        Dim appData As String = Path.Combine(Path.GetTempPath(), "w11-" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appData)
+        ' The add-in's Globals are set once a process, as in PowerPoint: cleared, so each test starts PowerPoint anew.
+        For Each field As String In {"_factory", "_ThisAddIn", "_ThisRibbonCollection"}
+            GetType(UI.ThisAddIn).Assembly.GetType("UI.Globals").GetField(field, BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
+        Next
+        session = Host.HostSession.Start()
+        Return Path.Combine(appData, "EZ-VOTE", "Settings", "Settings2.mer")
+    End Function
+
+    <Fact>
+    Public Sub SavedDefaultsAreWrittenWithTheKeyShownOnReopenAndRestoreBringsTheDefaultsBack()
+        Dim session As Host.HostSession = Nothing
+        Dim settingsFile As String = StartWithOwnAppData(session)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+            Function(dialog)
+                Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                ClickLabel(dialog, "CountdownSeconds")
+                Find(Of TextBox)(dialog, "textBoxConrol").Text = "25"
+                ClickLabel(dialog, "AnswerNowText")
+                Find(Of TextBox)(dialog, "textBoxConrol").Text = "Vote now"
+                ClickLabel(dialog, "ChartType")
+                Find(Of ComboBox)(dialog, "cmbControl").SelectedItem = "Vertical"
+                Find(Of Button)(dialog, "btnSave").PerformClick()
+                Return DialogResult.OK
+            End Function)
+
+        Dim xml As String = New UI.PublicFunctions().EncryptDecryptString(File.ReadAllText(settingsFile), "ENCRYPTION_KEY_PLACEHOLDER")
+        Assert.Contains("<CountdownSeconds>25</CountdownSeconds>", xml)
+        Assert.Contains("<AnswerNowText>Vote now</AnswerNowText>", xml)
+        Assert.Contains("<ChartType>Vertical</ChartType>", xml)
+
+        Dim shown As New List(Of String)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+            Function(dialog)
+                If Not TypeOf dialog Is UI.NewSettingsDialog Then Return DialogResult.No
+                Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                shown.Add(Find(Of Label)(dialog, "lblCountdownSeconds").Text & "|" & Find(Of Label)(dialog, "lblChartType").Text)
+                Find(Of Button)(dialog, "btnRestore").PerformClick()
+                shown.Add(Find(Of Label)(dialog, "lblCountdownSeconds").Text & "|" & Find(Of Label)(dialog, "lblChartType").Text)
+                Find(Of Button)(dialog, "btnSave").PerformClick()
+                Return DialogResult.OK
+            End Function)
+        Assert.Equal({"25|Vertical", "10|Horizontal"}, shown)
+        Assert.Contains("<CountdownSeconds>10</CountdownSeconds>", New UI.PublicFunctions().EncryptDecryptString(File.ReadAllText(settingsFile), "ENCRYPTION_KEY_PLACEHOLDER"))
+        session.Quit()
+    End Sub
+
+    <Fact>
+    Public Sub ANumberOutOfRangeIsRefusedAndNotSaved()
+        Dim session As Host.HostSession = Nothing
+        Dim settingsFile As String = StartWithOwnAppData(session)
+        Dim stillOpen As Boolean
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+            Function(dialog)
+                If Not TypeOf dialog Is UI.NewSettingsDialog Then Return DialogResult.No
+                Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                ClickLabel(dialog, "CountdownSeconds")
+                Find(Of TextBox)(dialog, "textBoxConrol").Text = "1001"
+                Find(Of Button)(dialog, "btnSave").PerformClick()
+                stillOpen = dialog.Visible AndAlso Find(Of TextBox)(dialog, "textBoxConrol").Visible
+                Find(Of TextBox)(dialog, "textBoxConrol").Text = "10"
+                Return DialogResult.Cancel
+            End Function)
+        Assert.True(stillOpen)
+        Assert.False(File.Exists(settingsFile))
+        session.Quit()
+    End Sub
+
+End Class
