@@ -19,13 +19,22 @@ Public Class SettingsTests
     Friend Shared Function StartWithOwnAppData(ByRef session As Host.HostSession) As String
         Dim appData As String = Path.Combine(Path.GetTempPath(), "w11-" & Guid.NewGuid().ToString("N"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appData)
-        ' The add-in's Globals are set once a process, as in PowerPoint: cleared, so each test starts PowerPoint anew.
-        For Each field As String In {"_factory", "_ThisAddIn", "_ThisRibbonCollection"}
-            GetType(UI.ThisAddIn).Assembly.GetType("UI.Globals").GetField(field, BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
-        Next
+        ClearGlobals()
         session = Host.HostSession.Start()
         Return Path.Combine(appData, "EZ-VOTE", "Settings", "Settings2.mer")
     End Function
+
+    ''' <summary>The add-in's Globals are set once a process, as in PowerPoint: cleared, so each test starts PowerPoint anew.</summary>
+    Private Shared Sub ClearGlobals()
+        For Each field As String In {"_factory", "_ThisAddIn", "_ThisRibbonCollection"}
+            GetType(UI.ThisAddIn).Assembly.GetType("UI.Globals").GetField(field, BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
+        Next
+    End Sub
+
+    Friend Shared Sub Quit(ByVal session As Host.HostSession)
+        session.Quit()
+        ClearGlobals()
+    End Sub
 
     <Fact>
     Public Sub SavedDefaultsAreWrittenWithTheKeyShownOnReopenAndRestoreBringsTheDefaultsBack()
@@ -62,7 +71,7 @@ Public Class SettingsTests
             End Function)
         Assert.Equal({"25|Vertical", "10|Horizontal"}, shown)
         Assert.Contains("<CountdownSeconds>10</CountdownSeconds>", New UI.PublicFunctions().EncryptDecryptString(File.ReadAllText(settingsFile), "ENCRYPTION_KEY_PLACEHOLDER"))
-        session.Quit()
+        Quit(session)
     End Sub
 
     <Fact>
@@ -83,7 +92,7 @@ Public Class SettingsTests
             End Function)
         Assert.True(stillOpen)
         Assert.False(File.Exists(settingsFile))
-        session.Quit()
+        Quit(session)
     End Sub
 
 End Class
