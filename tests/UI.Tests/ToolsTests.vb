@@ -61,4 +61,47 @@ Public Class ToolsTests
         SettingsTests.Quit(session)
     End Sub
 
+    ''' <summary>Each participant-list dialog in turn: the list's next step is clicked once the dialog is up.</summary>
+    Private Shared Function NextStep(ByVal dialog As Form, ByVal action As Action) As DialogResult
+        dialog.BeginInvoke(action)
+        Return DialogResult.None
+    End Function
+
+    <Fact>
+    Public Sub ManageParticipantListsImportsAListFromACsvFile()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "w11-participants.csv")
+        IO.File.WriteAllText(csv, "Keypad Serial,First Name,Last Name" & vbCrLf & "100001,Ann,Lee" & vbCrLf & "100002,Bob,Ray" & vbCrLf)
+        Dim manageShown As Integer = 0
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnManageParticipantList"),
+            Function(dialog)
+                Select Case dialog.Name
+                    Case "ManageParticipantListDialog"
+                        manageShown += 1
+                        If manageShown = 1 Then Return NextStep(dialog, Sub() CType(dialog.GetType().GetField("_ImportListToolStripButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ToolStripButton).PerformClick())
+                    Case "ParticipantListSourceDialog"
+                        Return NextStep(dialog, Sub()
+                                                SettingsTests.Find(Of RadioButton)(dialog, "rdobtnImportFromCSV").Checked = True
+                                                SettingsTests.Find(Of Button)(dialog, "btnNext").PerformClick()
+                                            End Sub)
+                    Case "ImportParticipantListFromCSVFileDialog"
+                        Return NextStep(dialog, Sub()
+                                                SettingsTests.Find(Of TextBox)(dialog, "FileNameTextBox").Text = csv
+                                                SettingsTests.Find(Of Button)(dialog, "NextButton").PerformClick()
+                                            End Sub)
+                    Case "ParticipantListFieldsMappingDialog"
+                        Return NextStep(dialog, Sub() SettingsTests.Find(Of Button)(dialog, "btnNext").PerformClick())
+                    Case "ViewParticipantsFromCSVDialog"
+                        Return NextStep(dialog, Sub() SettingsTests.Find(Of Button)(dialog, "FinishButton").PerformClick())
+                End Select
+                Return DialogResult.Cancel
+            End Function)
+        Dim dataSet As Data.DataSet = GetType(UI.ThisAddIn).Assembly.GetType("UI.CommonVariableDeclaration").GetField("GlobalDataSet").GetValue(Nothing)
+        Dim members As Data.DataTable = dataSet.Tables(CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value) & "_TeamMembersDataTable")
+        Assert.Equal(2, manageShown)
+        Assert.Equal({"100001 Ann", "100002 Bob"}, members.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) v.ToString()).Where(Function(v) v = "100001" OrElse v = "100002" OrElse v = "Ann" OrElse v = "Bob"))))
+        SettingsTests.Quit(session)
+    End Sub
+
 End Class
