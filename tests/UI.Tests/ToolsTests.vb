@@ -104,4 +104,35 @@ Public Class ToolsTests
         SettingsTests.Quit(session)
     End Sub
 
+    ''' <summary>A question slide, made as Paste Special makes it; the current slide.</summary>
+    Private Shared Function QuestionSlide(ByVal session As Host.HostSession) As PowerPoint.Slide
+        Clipboard.SetText("Best colour?" & vbLf & "Red" & vbLf & "Blue")
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnPasteSpecial"))
+        Return session.Application.ActivePresentation.Slides(session.Application.ActivePresentation.Slides.Count)
+    End Function
+
+    <Fact>
+    Public Sub RebuildChartRedrawsTheChartOnceTheWarningIsAnsweredYes()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim slide As PowerPoint.Slide = QuestionSlide(session)
+        Dim shown = TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnRebuildChart"), Function(dialog) DialogResult.Yes)
+        Assert.StartsWith("WARNING!", shown.Single())
+        Assert.Contains("TB_Datalabel", slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name))
+        SettingsTests.Quit(session)
+    End Sub
+
+    <Fact>
+    Public Sub ClearResponsesOfTheCurrentSlideMakesItUnpolled()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim slide As PowerPoint.Slide = QuestionSlide(session)
+        slide.Tags.Add("IsPolled", "Yes")
+        ' Clear Current Slide is the box's Retry button; then Yes to the confirmation.
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnClearResponce"),
+            Function(dialog) If(TypeOf dialog Is UI.CustomMessageBoxForClearResponse, DialogResult.Retry, DialogResult.Yes))
+        Assert.Equal("No", slide.Tags("IsPolled"))
+        SettingsTests.Quit(session)
+    End Sub
+
 End Class
