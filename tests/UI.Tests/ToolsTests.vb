@@ -1,0 +1,138 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>The Tools and Help menus of the ribbon, each job through its ribbon control.</summary>
+Public Class ToolsTests
+
+    Private Shared Function MessageText(ByVal dialog As Form) As String
+        Dim field = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(field Is Nothing, Nothing, CStr(field.GetValue(dialog)))
+    End Function
+
+    <Fact>
+    Public Sub BaseManagerListsTheKeypadBases()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim rows As New List(Of String)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnBaseSettings"),
+            Function(dialog)
+                For Each row As DataGridViewRow In SettingsTests.Find(Of DataGridView)(dialog, "tdgvDetectedBases").Rows
+                    rows.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.FormattedValue)))
+                Next
+                Return DialogResult.Cancel
+            End Function)
+        ' The sample file's MyVote base 12 (serial 20002); the stand-in refuses every licence.
+        Assert.Contains(rows, Function(r) r.StartsWith("12|") AndAlso r.Contains("20002") AndAlso r.EndsWith("Needs Activation"))
+        SettingsTests.Quit(session)
+    End Sub
+
+    <Fact>
+    Public Sub PasteSpecialMakesAQuestionSlideOfEachPastedBlock()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Clipboard.SetText("Best colour?" & vbLf & "Red" & vbLf & "Blue" & vbLf & vbLf & "Best day?" & vbLf & "Monday" & vbLf & "Friday")
+        Dim before As Integer = session.Application.ActivePresentation.Slides.Count
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnPasteSpecial"))
+        Dim slides = session.Application.ActivePresentation.Slides
+        Assert.Equal(before + 2, slides.Count)
+        Assert.Equal("Best day?", slides(slides.Count).Shapes("Q&A_questions").TextFrame.TextRange.Text)
+        SettingsTests.Quit(session)
+    End Sub
+
+    <Fact>
+    Public Sub EmailLogsRefusesToSendWithoutSerialAndScreenshot()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim message As String = Nothing
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnEmailLogs"),
+            Function(dialog)
+                If MessageText(dialog) IsNot Nothing Then
+                    message = MessageText(dialog)
+                    Return DialogResult.OK
+                End If
+                ' Send opens a message box of its own: clicked once this answer has returned.
+                dialog.BeginInvoke(Sub()
+                                       SettingsTests.Find(Of Button)(dialog, "btnSend").PerformClick()
+                                       dialog.Close()
+                                   End Sub)
+                Return DialogResult.None
+            End Function)
+        Assert.Equal("Base Serial Number ,S/N Path  missing", message)
+        SettingsTests.Quit(session)
+    End Sub
+
+    ''' <summary>Each participant-list dialog in turn: the list's next step is clicked once the dialog is up.</summary>
+    Private Shared Function NextStep(ByVal dialog As Form, ByVal action As Action) As DialogResult
+        dialog.BeginInvoke(action)
+        Return DialogResult.None
+    End Function
+
+    <Fact>
+    Public Sub ManageParticipantListsImportsAListFromACsvFile()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "w11-participants.csv")
+        IO.File.WriteAllText(csv, "Keypad Serial,First Name,Last Name" & vbCrLf & "100001,Ann,Lee" & vbCrLf & "100002,Bob,Ray" & vbCrLf)
+        Dim manageShown As Integer = 0
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnManageParticipantList"),
+            Function(dialog)
+                Select Case dialog.Name
+                    Case "ManageParticipantListDialog"
+                        manageShown += 1
+                        If manageShown = 1 Then Return NextStep(dialog, Sub() CType(dialog.GetType().GetField("_ImportListToolStripButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ToolStripButton).PerformClick())
+                    Case "ParticipantListSourceDialog"
+                        Return NextStep(dialog, Sub()
+                                                SettingsTests.Find(Of RadioButton)(dialog, "rdobtnImportFromCSV").Checked = True
+                                                SettingsTests.Find(Of Button)(dialog, "btnNext").PerformClick()
+                                            End Sub)
+                    Case "ImportParticipantListFromCSVFileDialog"
+                        Return NextStep(dialog, Sub()
+                                                SettingsTests.Find(Of TextBox)(dialog, "FileNameTextBox").Text = csv
+                                                SettingsTests.Find(Of Button)(dialog, "NextButton").PerformClick()
+                                            End Sub)
+                    Case "ParticipantListFieldsMappingDialog"
+                        Return NextStep(dialog, Sub() SettingsTests.Find(Of Button)(dialog, "btnNext").PerformClick())
+                    Case "ViewParticipantsFromCSVDialog"
+                        Return NextStep(dialog, Sub() SettingsTests.Find(Of Button)(dialog, "FinishButton").PerformClick())
+                End Select
+                Return DialogResult.Cancel
+            End Function)
+        Dim dataSet As Data.DataSet = GetType(UI.ThisAddIn).Assembly.GetType("UI.CommonVariableDeclaration").GetField("GlobalDataSet").GetValue(Nothing)
+        Dim members As Data.DataTable = dataSet.Tables(CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value) & "_TeamMembersDataTable")
+        Assert.Equal(2, manageShown)
+        Assert.Equal({"100001 Ann", "100002 Bob"}, members.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) v.ToString()).Where(Function(v) v = "100001" OrElse v = "100002" OrElse v = "Ann" OrElse v = "Bob"))))
+        SettingsTests.Quit(session)
+    End Sub
+
+    ''' <summary>A question slide, made as Paste Special makes it; the current slide.</summary>
+    Private Shared Function QuestionSlide(ByVal session As Host.HostSession) As PowerPoint.Slide
+        Clipboard.SetText("Best colour?" & vbLf & "Red" & vbLf & "Blue")
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnPasteSpecial"))
+        Return session.Application.ActivePresentation.Slides(session.Application.ActivePresentation.Slides.Count)
+    End Function
+
+    <Fact>
+    Public Sub RebuildChartRedrawsTheChartOnceTheWarningIsAnsweredYes()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim slide As PowerPoint.Slide = QuestionSlide(session)
+        Dim shown = TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnRebuildChart"), Function(dialog) DialogResult.Yes)
+        Assert.StartsWith("WARNING!", shown.Single())
+        Assert.Contains("TB_Datalabel", slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name))
+        SettingsTests.Quit(session)
+    End Sub
+
+    <Fact>
+    Public Sub ClearResponsesOfTheCurrentSlideMakesItUnpolled()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Dim slide As PowerPoint.Slide = QuestionSlide(session)
+        slide.Tags.Add("IsPolled", "Yes")
+        ' Clear Current Slide is the box's Retry button; then Yes to the confirmation.
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnClearResponce"),
+            Function(dialog) If(TypeOf dialog Is UI.CustomMessageBoxForClearResponse, DialogResult.Retry, DialogResult.Yes))
+        Assert.Equal("No", slide.Tags("IsPolled"))
+        SettingsTests.Quit(session)
+    End Sub
+
+End Class
