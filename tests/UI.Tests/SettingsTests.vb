@@ -19,22 +19,9 @@ Public Class SettingsTests
     Friend Shared Function StartWithOwnAppData(ByRef session As Host.HostSession) As String
         Dim appData As String = Path.Combine(Path.GetTempPath(), "w11-" & Guid.NewGuid().ToString("N"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appData)
-        ClearGlobals()
         session = Host.HostSession.Start()
         Return Path.Combine(appData, "EZ-VOTE", "Settings", "Settings2.mer")
     End Function
-
-    ''' <summary>The add-in's Globals are set once a process, as in PowerPoint: cleared, so each test starts PowerPoint anew.</summary>
-    Private Shared Sub ClearGlobals()
-        For Each field As String In {"_factory", "_ThisAddIn", "_ThisRibbonCollection"}
-            GetType(UI.ThisAddIn).Assembly.GetType("UI.Globals").GetField(field, BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Nothing)
-        Next
-    End Sub
-
-    Friend Shared Sub Quit(ByVal session As Host.HostSession)
-        session.Quit()
-        ClearGlobals()
-    End Sub
 
     <Fact>
     Public Sub SavedDefaultsAreWrittenWithTheKeyShownOnReopenAndRestoreBringsTheDefaultsBack()
@@ -71,7 +58,7 @@ Public Class SettingsTests
             End Function)
         Assert.Equal({"25|Vertical", "10|Horizontal"}, shown)
         Assert.Contains("<CountdownSeconds>10</CountdownSeconds>", New UI.PublicFunctions().EncryptDecryptString(File.ReadAllText(settingsFile), "ENCRYPTION_KEY_PLACEHOLDER"))
-        Quit(session)
+        session.Quit()
     End Sub
 
     <Fact>
@@ -92,7 +79,7 @@ Public Class SettingsTests
             End Function)
         Assert.True(stillOpen)
         Assert.False(File.Exists(settingsFile))
-        Quit(session)
+        session.Quit()
     End Sub
 
 End Class

@@ -12,6 +12,9 @@ Public Class ToolsTests
     <Fact>
     Public Sub BaseManagerListsTheKeypadBases()
         Dim session As Host.HostSession = Nothing
+        Dim keys As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(keys, {"base 12 MyVote 12 20002"})
+        Environment.SetEnvironmentVariable("TALRONO_KEYPADS_FILE", keys)
         SettingsTests.StartWithOwnAppData(session)
         Dim rows As New List(Of String)
         TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnBaseSettings"),
@@ -21,9 +24,9 @@ Public Class ToolsTests
                 Next
                 Return DialogResult.Cancel
             End Function)
-        ' The sample file's MyVote base 12 (serial 20002); the stand-in refuses every licence.
+        ' The file's MyVote base 12 (serial 20002); the stand-in refuses every licence.
         Assert.Contains(rows, Function(r) r.StartsWith("12|") AndAlso r.Contains("20002") AndAlso r.EndsWith("Needs Activation"))
-        SettingsTests.Quit(session)
+        session.Quit()
     End Sub
 
     <Fact>
@@ -36,7 +39,7 @@ Public Class ToolsTests
         Dim slides = session.Application.ActivePresentation.Slides
         Assert.Equal(before + 2, slides.Count)
         Assert.Equal("Best day?", slides(slides.Count).Shapes("Q&A_questions").TextFrame.TextRange.Text)
-        SettingsTests.Quit(session)
+        session.Quit()
     End Sub
 
     <Fact>
@@ -58,7 +61,7 @@ Public Class ToolsTests
                 Return DialogResult.None
             End Function)
         Assert.Equal("Base Serial Number ,S/N Path  missing", message)
-        SettingsTests.Quit(session)
+        session.Quit()
     End Sub
 
     ''' <summary>Each participant-list dialog in turn: the list's next step is clicked once the dialog is up.</summary>
@@ -101,7 +104,7 @@ Public Class ToolsTests
         Dim members As Data.DataTable = dataSet.Tables(CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value) & "_TeamMembersDataTable")
         Assert.Equal(2, manageShown)
         Assert.Equal({"100001 Ann", "100002 Bob"}, members.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) v.ToString()).Where(Function(v) v = "100001" OrElse v = "100002" OrElse v = "Ann" OrElse v = "Bob"))))
-        SettingsTests.Quit(session)
+        session.Quit()
     End Sub
 
     ''' <summary>A question slide, made as Paste Special makes it; the current slide.</summary>
@@ -119,7 +122,7 @@ Public Class ToolsTests
         Dim shown = TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnRebuildChart"), Function(dialog) DialogResult.Yes)
         Assert.StartsWith("WARNING!", shown.Single())
         Assert.Contains("TB_Datalabel", slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name))
-        SettingsTests.Quit(session)
+        session.Quit()
     End Sub
 
     <Fact>
@@ -132,7 +135,7 @@ Public Class ToolsTests
         TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnClearResponce"),
             Function(dialog) If(TypeOf dialog Is UI.CustomMessageBoxForClearResponse, DialogResult.Retry, DialogResult.Yes))
         Assert.Equal("No", slide.Tags("IsPolled"))
-        SettingsTests.Quit(session)
+        session.Quit()
     End Sub
 
 End Class
