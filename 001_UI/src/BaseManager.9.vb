@@ -87,8 +87,13 @@ Partial Public Class BaseManager
                     Dim enjoyAdvancedSettingsObject As New EnjoyAdvancedSettings
                     enjoyAdvancedSettingsObject.ShowDialog()
                 ElseIf selectedBaseType = BaseType.Provote Then
-                    Dim provoteAdvanceSettingsObject As New ProvoteAdvanceSettings
-                    provoteAdvanceSettingsObject.ShowDialog()
+                    ' ProVote bases have the full base settings dialog: USB or Ethernet (add by IP) and its Advanced panel.
+                    If BaseSettingsObj Is Nothing OrElse BaseSettingsObj.IsDisposed Then
+                        BaseSettingsObj = New BaseSettings
+                        BaseSettingsObj.IntialiseDataGrids()
+                    End If
+                    ethernetOrUsb = 2
+                    BaseSettingsObj.ShowDialog()
                 ElseIf selectedBaseType = BaseType.ProvoteClassic Then
                     Dim provoteAdvanceSettingsObject As New ProvoteAdvanceSettings
                     provoteAdvanceSettingsObject.ShowDialog()

@@ -160,7 +160,7 @@ Partial Public Class BaseSettings
             Next
 
             For i As Integer = 1 To Me.dgvEnjoy.Columns.Count - 1
-                Me.dgvEnjoy.Columns.Item("Determines the source of responses.").ReadOnly = True
+                Me.dgvEnjoy.Columns.Item(i).ReadOnly = True
             Next
 
             ' The bound AutoEnable column is hidden. The combo column AutoEnableInDataGrid is

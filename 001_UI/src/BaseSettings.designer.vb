@@ -248,7 +248,7 @@ Partial Class BaseSettings
         Me.pnlEnjoy.Controls.Add(Me.Panel9)
         Me.pnlEnjoy.Controls.Add(Me.lblEnjoy)
         Me.pnlEnjoy.Controls.Add(Me.dgvEnjoy)
-        Me.pnlEnjoy.Controls.Add(Me.pnlEthernet)
+        Me.Panel3.Controls.Add(Me.pnlEthernet)
         Me.pnlEnjoy.Location = New System.Drawing.Point(0, 0)
         Me.pnlEnjoy.Name = "pnlEnjoy"
         Me.pnlEnjoy.Size = New System.Drawing.Size(657, 398)

@@ -80,7 +80,7 @@ Public Class HostSession
     Public Sub Quit()
         AddIn.UnloadAddIn()
         _started = Nothing
-        For Each name As String In {"Globals._factory", "Globals._ThisAddIn", "Globals._ThisRibbonCollection", "Common_Functions.BaseControllerObject", "Common_Functions.baseManagerObj"}
+        For Each name As String In {"Globals._factory", "Globals._ThisAddIn", "Globals._ThisRibbonCollection", "Common_Functions.BaseControllerObject", "Common_Functions.baseManagerObj", "Common_Functions.BaseSettingsObj"}
             AddIn.GetType().Assembly.GetType("UI." & name.Split("."c)(0)).GetField(name.Split("."c)(1), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
         Next
     End Sub

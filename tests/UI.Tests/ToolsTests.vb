@@ -29,6 +29,48 @@ Public Class ToolsTests
         session.Quit()
     End Sub
 
+    ''' <summary>Pumps the dialog's messages while the stand-in's bases answer on their own threads.</summary>
+    Private Shared Sub Wait(ByVal milliseconds As Integer)
+        For i As Integer = 1 To milliseconds \ 50
+            Threading.Thread.Sleep(50)
+            Application.DoEvents()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BaseSettingsFromBaseManagerShowsTheSelectedBasesInformation()
+        Dim session As Host.HostSession = Nothing
+        Dim keys As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(keys, {"base COM3 ProVotePort 4 10004"})
+        Environment.SetEnvironmentVariable("TALRONO_KEYPADS_FILE", keys)
+        SettingsTests.StartWithOwnAppData(session)
+        Dim reply As String = Nothing
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnBaseSettings"),
+            Function(dialog)
+                If dialog.Name = "BaseManager" Then
+                    Return NextStep(dialog, Sub()
+                                                SettingsTests.Find(Of Button)(dialog, "btnProVote").PerformClick()
+                                                SettingsTests.Find(Of Button)(dialog, "btnAdvOption").PerformClick()
+                                                dialog.Close()
+                                            End Sub)
+                ElseIf dialog.Name = "BaseSettings" Then
+                    Return NextStep(dialog, Sub()
+                                                Wait(500)
+                                                SettingsTests.Find(Of Button)(dialog, "btnAdvanced").PerformClick()
+                                                SettingsTests.Find(Of ComboBox)(dialog, "SelectBaseComboBox").SelectedItem = "COM3"
+                                                SettingsTests.Find(Of TextBox)(dialog, "ReplyFromBaseTextBox").Clear()
+                                                SettingsTests.Find(Of Button)(dialog, "RequestBaseInfoSendButton").PerformClick()
+                                                Wait(500)
+                                                reply = SettingsTests.Find(Of TextBox)(dialog, "ReplyFromBaseTextBox").Text
+                                                dialog.Close()
+                                            End Sub)
+                End If
+                Return DialogResult.No
+            End Function)
+        Assert.Contains("Base ID: 4", reply)
+        session.Quit()
+    End Sub
+
     <Fact>
     Public Sub PasteSpecialMakesAQuestionSlideOfEachPastedBlock()
         Dim session As Host.HostSession = Nothing
