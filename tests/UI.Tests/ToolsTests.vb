@@ -72,6 +72,27 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub TestKeypadsLightsTheKeypadsThatAnswer()
+        Dim session As Host.HostSession = Nothing
+        Dim keys As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(keys, {"delay 50", "base 12 MyVote 12 20002", "key 12 3 200003 * 1"})
+        Environment.SetEnvironmentVariable("TALRONO_KEYPADS_FILE", keys)
+        SettingsTests.StartWithOwnAppData(session)
+        Dim colours As New List(Of Drawing.Color)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnBaseSettings"),
+            Function(dialog) NextStep(dialog, Sub()
+                                                  SettingsTests.Find(Of Button)(dialog, "btnTestKeypads").PerformClick()
+                                                  Wait(500)
+                                                  colours.Add(SettingsTests.Find(Of Label)(dialog, "lbl3").BackColor)
+                                                  colours.Add(SettingsTests.Find(Of Label)(dialog, "lbl4").BackColor)
+                                                  dialog.Close()
+                                              End Sub))
+        Assert.Equal(Drawing.Color.GreenYellow, colours(0))
+        Assert.NotEqual(Drawing.Color.GreenYellow, colours(1))
+        session.Quit()
+    End Sub
+
+    <Fact>
     Public Sub PasteSpecialMakesAQuestionSlideOfEachPastedBlock()
         Dim session As Host.HostSession = Nothing
         SettingsTests.StartWithOwnAppData(session)
