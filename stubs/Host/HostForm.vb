@@ -18,6 +18,9 @@ Public Class HostForm
         _session = session
         Text = "PowerPoint host (stand-in)"
         Size = New Size(1100, 700)
+        ' Below the add-in's control bar (at the top left while a show runs), so the Slide Show commands stay visible.
+        StartPosition = FormStartPosition.Manual
+        Location = New Point(0, 80)
         _status.Items.Add(_statusText)
         AddCommand("New", Sub() _session.NewPresentation())
         AddCommand("Open...", AddressOf OpenPresentation)

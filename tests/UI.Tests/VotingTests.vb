@@ -85,6 +85,51 @@ Public Class VotingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheShowsEndExportsEachKeypadsAnswersAndACopyOfTheDeckToTheExportPath()
+        Dim appData As String = IO.Path.Combine(IO.Path.GetTempPath(), "w12c-" & Guid.NewGuid().ToString("N"))
+        Dim export As String = IO.Directory.CreateDirectory(IO.Path.Combine(appData, "export")).FullName
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appData)
+        Dim session As Host.HostSession = StartWithKeypads()
+        Try
+            TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+                Function(dialog)
+                    SettingsTests.Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                    SettingsTests.ClickLabel(dialog, "ExportType")
+                    SettingsTests.Find(Of ComboBox)(dialog, "cmbControl").SelectedItem = "Save Powerpoint copy and export data"
+                    SettingsTests.Find(Of Button)(dialog, "btnSave").PerformClick()
+                    Return DialogResult.OK
+                End Function)
+            ' The folder the Export Path's folder dialog would give, written with the add-in's own key.
+            Dim settingsFile As String = IO.Path.Combine(appData, "EZ-VOTE", "Settings", "Settings2.mer")
+            Dim settings = System.Xml.Linq.XDocument.Parse(New UI.PublicFunctions().EncryptDecryptString(IO.File.ReadAllText(settingsFile), "ENCRYPTION_KEY_PLACEHOLDER"))
+            settings.Root.SetElementValue("ExportPath", export)
+            IO.File.WriteAllText(settingsFile, New UI.PublicFunctions().EncryptDecryptString(settings.ToString(), "ENCRYPTION_KEY_PLACEHOLDER"))
+
+            AddQuestionSlides(session)
+            session.Application.ActivePresentation.Slides.Add(3, PowerPoint.PpSlideLayout.ppLayoutBlank)
+            TestSupport.WithDialogs(
+                Sub()
+                    session.SlideShowBegin()
+                    Wait()
+                    session.SlideShowNext()
+                    Wait()
+                    session.SlideShowNext()
+                    session.SlideShowEnd()
+                    Dim until As DateTime = DateTime.Now.AddSeconds(8)
+                    While IO.Directory.GetFiles(export, "*.pptx").Length = 0 AndAlso DateTime.Now < until
+                        Wait()
+                    End While
+                End Sub)
+            ' The All-Data report as CSV: each keypad's answer on each slide; and the copy of the deck.
+            Dim csv As String = IO.Directory.GetFiles(export, "Presentation1_*.csv").Single()
+            Assert.Equal({"0186A1,1,1", "0186A2,2,2", "0186A3,2,2", "0186A4,3,3", "0186A5,3,3"}, IO.File.ReadAllLines(csv).Skip(7).Select(Function(l) l.Replace("""", "")))
+            Assert.True(IO.File.Exists(IO.Path.ChangeExtension(csv, ".pptx")))
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
     Private Shared Sub CheckAnswers(ByVal session As Host.HostSession)
 
         Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
