@@ -130,6 +130,34 @@ Public Class VotingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SimulatedDataGivesEachSlideItsSimulatedVotes()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        Try
+            AddQuestionSlides(session)
+            TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+                Function(dialog)
+                    SettingsTests.Find(Of Button)(dialog, "btnPresentation").PerformClick()
+                    SettingsTests.ClickLabel(dialog, "InputSource")
+                    SettingsTests.Find(Of ComboBox)(dialog, "cmbControl").SelectedItem = "Simulated Data"
+                    SettingsTests.Find(Of Button)(dialog, "btnSave").PerformClick()
+                    Return DialogResult.OK
+                End Function)
+            RunShow(session)
+            ' Each slide holds the votes the simulation sent while its poll was open, each one of the three answers, and charts them.
+            Dim saved = SavedAnswers(session.Application.ActivePresentation)
+            Assert.Equal(2, saved.Count)
+            Assert.All(saved.Values, Sub(votes) Assert.True(votes.Count > 5 AndAlso votes.Values.All(Function(a) "123".Contains(a))))
+            For Each slide As PowerPoint.Slide In session.Application.ActivePresentation.Slides
+                Dim sheet = slide.Shapes("Q&A_Charts").Chart.ChartData.Workbook.Worksheets(1)
+                Assert.Equal(1.0, {2, 3, 4}.Sum(Function(r) CDbl(sheet.Cells(r, 2).Value)), 2)
+            Next
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
     Private Shared Sub CheckAnswers(ByVal session As Host.HostSession)
 
         Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
