@@ -158,6 +158,69 @@ Public Class VotingTests
         End Try
     End Sub
 
+    ''' <summary>Clicks the dialog's OK button once it is up (its Click does the dialog's work), else answers OK.</summary>
+    Private Shared Function ClickOK(ByVal dialog As Form) As DialogResult
+        Dim ok As Button = AllControls(dialog).OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "OK")
+        If ok Is Nothing OrElse Not TypeOf dialog Is UI.DataSlicingDialog AndAlso Not TypeOf dialog Is UI.ComparingResponsesSlide Then Return DialogResult.OK
+        dialog.BeginInvoke(Sub() ok.PerformClick())
+        Return DialogResult.None
+    End Function
+
+    Private Shared Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        For Each child As Control In parent.Controls
+            Yield child
+            For Each grandChild As Control In AllControls(child)
+                Yield grandChild
+            Next
+        Next
+    End Function
+
+    <Fact>
+    Public Sub ResultSlidesReachedInTheShowShowTheirComputedResults()
+        Dim session As Host.HostSession = StartWithKeypads()
+        Try
+            AddQuestionSlides(session)
+            ' Red is the correct answer of slide 2; keypad 1 alone answers it.
+            session.Application.ActiveWindow.View.GotoSlide(2)
+            TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnAssignCorrctPoints"),
+                Function(dialog)
+                    If Not TypeOf dialog Is UI.SetAnswerDialog Then Return DialogResult.OK
+                    dialog.BeginInvoke(Sub()
+                                           SettingsTests.Find(Of ListBox)(dialog, "AnswersListbox").SelectedIndex = 0
+                                           SettingsTests.Find(Of ComboBox)(dialog, "SetCorrectCombobox").SelectedItem = "Yes"
+                                           SettingsTests.Find(Of Button)(dialog, "SaveButton").PerformClick()
+                                       End Sub)
+                    Return DialogResult.None
+                End Function)
+            ' Slides 3 to 6; Data Filtering keeps its first choices: slide 2's answers of those who answered Red on slide 1.
+            For Each button As String In {"btnFastRespondSlide", "btnLeadingPartSlide", "btnDataFilterSlide", "btnCompareResSlide"}
+                session.Application.ActiveWindow.View.GotoSlide(session.Application.ActivePresentation.Slides.Count)
+                TestSupport.WithDialogs(Sub() TestSupport.Click(session, button), AddressOf ClickOK)
+            Next
+            TestSupport.WithDialogs(
+                Sub()
+                    session.SlideShowBegin()
+                    Wait()
+                    For Each slide As PowerPoint.Slide In session.Application.ActivePresentation.Slides.Cast(Of PowerPoint.Slide)().Skip(1)
+                        session.SlideShowNext()
+                        Wait()
+                    Next
+                    session.SlideShowEnd()
+                End Sub, Function(dialog) DialogResult.OK)
+
+            Dim slides As PowerPoint.Slides = session.Application.ActivePresentation.Slides
+            Dim cell = Function(slide As Integer, shape As String, row As Integer, column As Integer) slides(slide).Shapes(shape).Table.Cell(row, column).Shape.TextFrame.TextRange.Text
+            Dim sheet = Function(slide As Integer, shape As String, column As Integer) {2, 3, 4}.Select(Function(row) CDbl(slides(slide).Shapes(shape).Chart.ChartData.Workbook.Worksheets(1).Cells(row, column).Value))
+            Assert.Equal("1", cell(3, "FastestResponderTable", 2, 1))
+            Assert.Equal({"1 100", "2 0"}, {2, 3}.Select(Function(row) cell(4, "LeadingParticipantsTable", row, 1) & " " & cell(4, "LeadingParticipantsTable", row, 2)))
+            Assert.Equal({0.0, 0.0, 1.0}, sheet(5, "DataFilteringChart", 2))
+            Assert.Equal({0.4, 0.4, 0.2}, sheet(6, "ComparingResponsesChart", 2))
+            Assert.Equal({0.4, 0.4, 0.2}, sheet(6, "ComparingResponsesChart", 3))
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
     Private Shared Sub CheckAnswers(ByVal session As Host.HostSession)
 
         Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
