@@ -8,7 +8,7 @@ Public Class MultiVoteSlide
 
 
             _tagAutoAlignment = "True"
-            _tagSlideName = "Q&A_QSlide"
+            _tagSlideName = "MultiVoteSlide"
 
             _tagIsPolled = "No"
             _tagIsImagesAssociated = "No"

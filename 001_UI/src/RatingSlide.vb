@@ -130,7 +130,7 @@ Public Class RatingSlide : Inherits SlideObject
                     ElseIf count = 1 Then
                         shp.Name = _answerShapeName
                         Dim txt As String()
-                        txt = _answerText.Split(System.Environment.NewLine)
+                        txt = _answerText.Split(vbCr)
                         ' The piece after the last line break is skipped, so every option must
                         ' end with a line break. For example, "A", "B" and "C" each followed
                         ' by a break split into 4 pieces, so len is 3 and indices 0 to 2 are

@@ -313,11 +313,11 @@ Partial Public NotInheritable Class ThisAddIn
             Log.WriteMessage(" Connect.LoadXMLConfiguration - Start: ", LogType.Information.ToString(), Target.Text.ToString(), eventLogging)
             Dim ConfigXML As XmlDataDocument = New XmlDataDocument()
             Dim strInstallLocation As String = String.Empty
-            strInstallLocation = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.CodeBase)
-            ' Drops the last folder, so "file:\C:\Prog\Addin\bin" becomes "file:\C:\Prog\Addin".
+            strInstallLocation = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.CodeBase).LocalPath)
+            ' Drops the last folder, so "C:\Prog\Addin\bin" becomes "C:\Prog\Addin".
             ' The install location is the parent of the assembly's folder. A path with no
-            ' backslash makes Remove throw, and that exception is rethrown.
-            strInstallLocation = strInstallLocation.Remove(strInstallLocation.LastIndexOf("\"))
+            ' separator makes Remove throw, and that exception is rethrown.
+            strInstallLocation = strInstallLocation.Remove(strInstallLocation.LastIndexOf(Path.DirectorySeparatorChar))
             If strInstallLocation.Contains("file:\") Then
                 ' Strips the URI prefix left by GetDirectoryName, so the example ends as
                 ' "C:\Prog\Addin".
@@ -328,7 +328,7 @@ Partial Public NotInheritable Class ThisAddIn
             ImagesPathString = InstallLocation & "\Images"
             ' Settings live under the user's roaming AppData and do not depend on where the add-in
             ' is installed.
-            SettingsFilesPathString = Environ("AppData") & "\EZ-VOTE\Settings"
+            SettingsFilesPathString = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\EZ-VOTE\Settings"
             SupportPathString = InstallLocation
         Catch ex As Exception
             Log.WriteMessage(" Connect.LoadXMLConfiguration - Exception: " + ex.Message + "    Details: " + ex.StackTrace.ToString(), LogType.Errors.ToString(), Target.Text.ToString(), eventLogging)

@@ -175,7 +175,7 @@ Public Class Workbook
 
     Public Sub Close(Optional SaveChanges As Object = Nothing, Optional Filename As Object = Nothing, Optional RouteWorkbook As Object = Nothing) Implements _Workbook.Close
         If _app.RaiseBeforeClose(Me) Then Exit Sub
-        If SaveChanges IsNot Nothing AndAlso CBool(SaveChanges) Then
+        If SaveChanges IsNot Nothing AndAlso Not TypeOf SaveChanges Is System.Reflection.Missing AndAlso CBool(SaveChanges) Then
             If Filename IsNot Nothing Then SaveAs(Filename) Else Save()
         End If
         _app.Workbooks.Remove(Me)

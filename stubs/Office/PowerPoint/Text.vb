@@ -340,7 +340,7 @@ Friend Class PptTextFrame2
             Return _frame.MarginBottom
         End Get
         Set(value As Single)
-            _frame.MarginBottom = value
+            If _frame IsNot Nothing Then _frame.MarginBottom = value
         End Set
     End Property
 
@@ -349,7 +349,7 @@ Friend Class PptTextFrame2
             Return _frame.MarginLeft
         End Get
         Set(value As Single)
-            _frame.MarginLeft = value
+            If _frame IsNot Nothing Then _frame.MarginLeft = value
         End Set
     End Property
 
@@ -358,7 +358,7 @@ Friend Class PptTextFrame2
             Return _frame.MarginRight
         End Get
         Set(value As Single)
-            _frame.MarginRight = value
+            If _frame IsNot Nothing Then _frame.MarginRight = value
         End Set
     End Property
 
@@ -367,7 +367,7 @@ Friend Class PptTextFrame2
             Return _frame.MarginTop
         End Get
         Set(value As Single)
-            _frame.MarginTop = value
+            If _frame IsNot Nothing Then _frame.MarginTop = value
         End Set
     End Property
 
@@ -392,7 +392,7 @@ Friend Class PptTextRange2
             Return _range.Text
         End Get
         Set(value As String)
-            _range.Text = value
+            If _range IsNot Nothing Then _range.Text = value
         End Set
     End Property
 
@@ -433,7 +433,7 @@ Friend Class PptFont2
             Return _font.Size
         End Get
         Set(value As Single)
-            _font.Size = value
+            If _font IsNot Nothing Then _font.Size = value
         End Set
     End Property
 
@@ -442,7 +442,7 @@ Friend Class PptFont2
             Return _font.Bold
         End Get
         Set(value As MsoTriState)
-            _font.Bold = value
+            If _font IsNot Nothing Then _font.Bold = value
         End Set
     End Property
 
@@ -451,7 +451,7 @@ Friend Class PptFont2
             Return _font.Name
         End Get
         Set(value As String)
-            _font.Name = value
+            If _font IsNot Nothing Then _font.Name = value
         End Set
     End Property
 End Class
