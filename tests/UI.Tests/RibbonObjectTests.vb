@@ -81,7 +81,7 @@ Public Class RibbonObjectTests
     Public Sub ObjectsAreRefusedWhereTheCodeSaysTheyDoNotBelong()
         Dim session As Host.HostSession = Host.HostSession.Start()
         Try
-            Assert.Equal({"Please add a slide to the presentation before inserting an EZ-VOTE Pro object."}, Messages(session, "btnCountDownClock"))
+            Assert.Equal({"Please add a slide to the presentation before inserting an object."}, Messages(session, "btnCountDownClock"))
             TestSupport.Click(session, "btnNewSlideSplit")
             TestSupport.Click(session, "btnLeadingPartSlide")
             Assert.Single(Messages(session, "btnCountDownClock"))
