@@ -248,8 +248,30 @@ Partial Public Class NewSettingsDialog
         If labelControl Is Nothing OrElse cmbControl.SelectedItem Is Nothing Then
             Exit Sub
         End If
+        Dim oldValue As String = labelControl.Text
         labelControl.Text = cmbControl.SelectedItem.ToString()
         Dim key As String = labelControl.Name.Substring(3)
+        ' A new team identification type takes its first source (question slide or participant-list
+        ' field) as the item; without one the old type comes back.
+        If key = "TeamIdentificationType" Then
+            GlobalTeamIdentificationType = labelControl.Text
+            If labelControl.Text = "Question Slide" Then CheckAndSetAssignTeamsUsingQASlide(False, oldValue)
+            If labelControl.Text = "Participant List" Then CheckAndSetAssignTeamsUsingCloseEndedDescriptor(False, oldValue)
+            labelControl.Text = GlobalTeamIdentificationType
+        End If
+        ' The item (question slide "n. question", or participant-list field) gives the team names;
+        ' that slide is kept as the question slide that assigns the teams.
+        If key = "TeamIdentificationType" OrElse key = "teamIdentificationItem" Then
+            ClearTeamNames()
+            If GlobalTeamIdentificationType = "Question Slide" AndAlso lblteamIdentificationItem.Text.Contains(".") Then
+                Dim slideNumber As Integer = CInt(lblteamIdentificationItem.Text.Remove(lblteamIdentificationItem.Text.IndexOf(".")))
+                _questionSlideID = _powerpointApplicationObject.ActivePresentation.Slides(slideNumber).SlideID.ToString()
+                FetchAndSetTeamNamesFromQASlide(slideNumber)
+            ElseIf GlobalTeamIdentificationType = "Participant List" Then
+                FetchAndSetTeamNamesFromParticipantList(lblteamIdentificationItem.Text)
+            End If
+            MarkSettingChanged("teamIdentificationItem")
+        End If
         If Not settingDictioneryObject.ContainsKey(key) OrElse settingDictioneryObject(key).Value <> labelControl.Text Then
             MarkSettingChanged(key)
         End If

@@ -113,6 +113,7 @@ Partial Public Class NewSettingsDialog
                 ' The team identification item lists the question slides or descriptors of the
                 ' presentation; every other key lists its fixed choices.
                 If currentControlType = "teamIdentificationItem" Then
+                    GlobalTeamIdentificationType = lblTeamIdentificationType.Text
                     cmbControl.DataSource = GetList()
                 Else
                     cmbControl.DataSource = defaultCollection(currentControlType)

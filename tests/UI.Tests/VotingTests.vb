@@ -221,6 +221,48 @@ Public Class VotingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheTeamScoresSlideShowsTheScoresOfTheTeamsTheFirstQuestionSlideAssigns()
+        Dim session As Host.HostSession = StartWithKeypads()
+        Try
+            AddQuestionSlides(session)
+            ' Slide 1 makes the teams Red (keypad 1), Green (2, 3) and Blue (4, 5); Red is slide 2's correct answer.
+            TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+                Function(dialog)
+                    SettingsTests.ClickLabel(dialog, "TeamIdentificationType")
+                    SettingsTests.Find(Of ComboBox)(dialog, "cmbControl").SelectedItem = "Question Slide"
+                    SettingsTests.Find(Of Button)(dialog, "btnSave").PerformClick()
+                    Return DialogResult.OK
+                End Function)
+            session.Application.ActiveWindow.View.GotoSlide(2)
+            TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnAssignCorrctPoints"),
+                Function(dialog)
+                    If Not TypeOf dialog Is UI.SetAnswerDialog Then Return DialogResult.OK
+                    dialog.BeginInvoke(Sub()
+                                           SettingsTests.Find(Of ListBox)(dialog, "AnswersListbox").SelectedIndex = 0
+                                           SettingsTests.Find(Of ComboBox)(dialog, "SetCorrectCombobox").SelectedItem = "Yes"
+                                           SettingsTests.Find(Of Button)(dialog, "SaveButton").PerformClick()
+                                       End Sub)
+                    Return DialogResult.None
+                End Function)
+            TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnTeamScoreSlide"))
+            TestSupport.WithDialogs(
+                Sub()
+                    session.SlideShowBegin()
+                    Wait()
+                    session.SlideShowNext()
+                    Wait()
+                    session.SlideShowNext()
+                    Wait()
+                    session.SlideShowEnd()
+                End Sub, Function(dialog) DialogResult.OK)
+            Dim sheet = session.Application.ActivePresentation.Slides(3).Shapes("TeamScoreChart").Chart.ChartData.Workbook.Worksheets(1)
+            Assert.Equal({"Red 100", "Green 0", "Blue 0"}, {2, 3, 4}.Select(Function(row) sheet.Cells(row, 1).Value & " " & sheet.Cells(row, 2).Value))
+        Finally
+            session.Quit()
+        End Try
+    End Sub
+
     Private Shared Sub CheckAnswers(ByVal session As Host.HostSession)
 
         Dim expected As New Dictionary(Of String, String) From {{"0186A1", "1"}, {"0186A2", "2"}, {"0186A3", "2"}, {"0186A4", "3"}, {"0186A5", "3"}}
