@@ -80,6 +80,8 @@ Public Class HostSession
     Public Sub Quit()
         AddIn.UnloadAddIn()
         _started = Nothing
+        ' The process end also ends the add-in's auto-recovery timer.
+        CType(AddIn.GetType().GetProperty("_objAutoRecvryTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(AddIn), Timers.Timer)?.Dispose()
         For Each name As String In {"Globals._factory", "Globals._ThisAddIn", "Globals._ThisRibbonCollection", "Common_Functions.BaseControllerObject", "Common_Functions.baseManagerObj", "Common_Functions.BaseSettingsObj"}
             AddIn.GetType().Assembly.GetType("UI." & name.Split("."c)(0)).GetField(name.Split("."c)(1), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
         Next

@@ -60,4 +60,35 @@ Public Class SessionTests
         ReopenAfterShow(True)
     End Sub
 
+    <Fact>
+    Public Sub AutoRecoveryOfAnOpenedDeckRunsAtAFifthOfPowerPointsIntervalAndSavesTheSession()
+        Dim session As Host.HostSession = VotingTests.StartWithKeypads()
+        Dim options As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\16.0\PowerPoint\Options", True)
+        Try
+            ' The user's AutoRecover every 15 minutes: the add-in saves every 3.
+            options.SetValue("FrequencyToSaveAutoRecoveryInfo", 15)
+            Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pptx")
+            VotingTests.AddQuestionSlides(session)
+            VotingTests.RunShow(session)
+            TestSupport.WithDialogs(Sub()
+                                        session.SavePresentation(file)
+                                        session.ClosePresentation()
+                                        session.OpenPresentation(file)
+                                    End Sub, Function(d) DialogResult.No)
+            Dim timer As Timers.Timer = CType(session.AddIn.GetType().GetProperty("_objAutoRecvryTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(session.AddIn), Timers.Timer)
+            Assert.True(timer.Enabled)
+            Assert.Equal(180000.0, timer.Interval)
+
+            ' Its tick writes the session's MRD file again.
+            Dim id As String = CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value)
+            Dim mrdFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Talrono", "MrdFiles")
+            Array.ForEach(IO.Directory.GetFiles(mrdFolder, id & "_*"), AddressOf IO.File.Delete)
+            session.AddIn.GetType().GetMethod("RecoverPresentation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(session.AddIn, {timer, Nothing})
+            Assert.Single(IO.Directory.GetFiles(mrdFolder, id & "_*"))
+        Finally
+            options.DeleteValue("FrequencyToSaveAutoRecoveryInfo")
+            session.Quit()
+        End Try
+    End Sub
+
 End Class

@@ -31,6 +31,11 @@ Public Class Application
         _presentations = New Presentations(Me)
         ' The built-in command 740, which the add-in executes in Presenter View; here the show has no window of its own to act on.
         CommandBars.Add("Built-in").Controls.Add(Id:=740)
+        ' PowerPoint keeps its AutoRecover options in the user's registry, its defaults (on, every 10 minutes) when absent.
+        Using options As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\" & Version & "\PowerPoint\Options")
+            If options.GetValue("SaveAutoRecoveryInfo") Is Nothing Then options.SetValue("SaveAutoRecoveryInfo", 1)
+            If options.GetValue("FrequencyToSaveAutoRecoveryInfo") Is Nothing Then options.SetValue("FrequencyToSaveAutoRecoveryInfo", 10)
+        End Using
     End Sub
 
     Public ReadOnly Property Presentations As Presentations
