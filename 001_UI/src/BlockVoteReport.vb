@@ -322,7 +322,7 @@ Public Class BlockVoteReport
         Finally
             ' Restores Excel screen updating and releases the sheet whether the report finished,
             ' exited early or failed.
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" BlockVoteReport.CreateReport -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)

@@ -453,7 +453,7 @@ Partial Public Class CompareResponsesReport
 
             ' Runs after every Exit Sub and after errors as well. It restores screen updating,
             ' closes the wait message and releases the sheet.
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
 
             Call ReleaseObject(ExcelSheet)

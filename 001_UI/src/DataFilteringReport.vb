@@ -208,7 +208,7 @@ Public Class DataFilteringReport
                                         ' is zero, 0% is written instead of dividing. Counts 2, 3
                                         ' and 5 give a total of 10 and percentages of 20%, 30% and
                                         ' 50%.
-                                        For j As Integer = 0 To ArrTextRange.Length() - 1
+                                        For j As Integer = 0 To i - 1
                                             .Range(ArrTextRange(j)).NumberFormat = DecimalPlacesString
                                             If NumberOfMemberIntegerTotal = 0 Then
                                                 .Range(ArrTextRange(j)).Value = FormatPercent(0, PercentageDecimalPlaces)
@@ -281,7 +281,7 @@ Public Class DataFilteringReport
                                     NumberOfResponsesInteger = 0
                                     i = i + 1
                                 Next
-                                For j As Integer = 0 To ArrTextRange.Length() - 1
+                                For j As Integer = 0 To i - 1
                                     .Range(ArrTextRange(j)).NumberFormat = DecimalPlacesString
                                     If NumberOfMemberIntegerTotal = 0 Then
                                         .Range(ArrTextRange(j)).Value = FormatPercent(0, PercentageDecimalPlaces)
@@ -319,7 +319,7 @@ Public Class DataFilteringReport
         Finally
             ' This restores screen updating and ends the wait message even after an exception or
             ' an early Return.
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             Me.EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" DataFilteringReport.CreateReport -  End ",

@@ -271,7 +271,7 @@ Public Class GameScoresReport
             ' Errors are only logged; the report is not shown when one occurs.
             Log.WriteMessage(" GameScoresReport.CreateReport - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, LogType.Errors.ToString(), Target.Text.ToString(), eventLogging)
         Finally
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage() 'Task #4671
             ReleaseObject(ExcelSheet)
             ReleaseObject(Current_Slide)

@@ -344,7 +344,7 @@ Public Class MultiVoteReport
         Finally
             ' Restores screen updating even when an exception stopped the export partway
             ' through.
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" MultiVoteReport.CreateReport -  End ", LogType.Information.ToString, Target.Text.ToString, CommonVariableDeclaration.eventLogging)

@@ -108,7 +108,7 @@ Public Class ParticipantsListReport
         Catch ex As Exception
             CommonVariableDeclaration.Log.WriteMessage(" ParticipantsListReport.CreateReport - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, LogType.Errors.ToString, Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" ParticipantsListReport.CreateReport -  End ", LogType.Information.ToString, Target.Text.ToString, CommonVariableDeclaration.eventLogging)

@@ -114,7 +114,7 @@ Partial Public Class QuestionListReport
             ' The error is only logged and not rethrown, so ShowReport is not reached.
             CommonVariableDeclaration.Log.WriteMessage(" QuestionListReport.CreateReport" & " - Exception: " & ex.Message + "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" QuestionListReport.CreateReport -  End ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)

@@ -179,7 +179,7 @@ Public Class SignInReport
             ' Errors are only logged; the caller gets no exception and no report.
             CommonVariableDeclaration.Log.WriteMessage(" SignInReport.CreateReport - Exception: " + ex.Message + "   -    Details: " + ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
         Finally
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             CommonVariableDeclaration.Log.WriteMessage(" SignInReport.CreateReport -  Start ", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)

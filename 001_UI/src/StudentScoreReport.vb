@@ -373,7 +373,7 @@ Public Class StudentScoreReport
             Log.WriteMessage(" StudentScoreReport.CreateReport - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString, TalronoEnum.Target.Text.ToString, eventLogging)
 
         Finally
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             ReleaseObject(ExcelSheet)
 

@@ -351,7 +351,7 @@ Public Class TextingReport
             ' Errors are logged only. The user sees no message, and ShowReport is skipped.
             Log.WriteMessage(" TextingReport.CreateReport - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             Log.WriteMessage(" TextingReport.CreateReport -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)

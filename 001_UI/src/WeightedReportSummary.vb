@@ -459,7 +459,7 @@ Public Class WeightedReportSummary
             Log.WriteMessage(" WeightedReportSummary.CreateReport - Exception: " & ex.Message & "   -    Details: " & ex.StackTrace, TalronoEnum.LogType.Errors.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)
         Finally
             'Finally, enable screen updating
-            ExcelSheet.Application.ScreenUpdating = True
+            If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             EndWaitMessage()
             Common_Functions.ReleaseObject(ExcelSheet)
             Log.WriteMessage(" WeightedReportSummary.CreateReport -  End ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), eventLogging)

@@ -143,7 +143,9 @@ Public Class Range
             Else
                 For r = R1 To Math.Min(R2, Math.Max(_sheet.LastRow, R1))
                     For c = C1 To Math.Min(C2, Math.Max(_sheet.LastCol, C1))
-                        _sheet.SetCell(r, c, CellInput(v))
+                        ' A merged area holds its value in its top-left cell only.
+                        Dim m = _sheet.MergeAt(r, c)
+                        If m Is Nothing OrElse (m(0) = r AndAlso m(1) = c) Then _sheet.SetCell(r, c, CellInput(v))
                     Next
                 Next
             End If

@@ -101,7 +101,7 @@ Public Class Worksheet
 
     ''' <summary>The chart collection, or one chart by its 1-based index.</summary>
     Public Function ChartObjects(Optional Index As Object = Nothing) As Object
-        If Index Is Nothing Then Return _charts
+        If Index Is Nothing OrElse TypeOf Index Is System.Reflection.Missing Then Return _charts
         Return _charts.Item(Index)
     End Function
 
@@ -218,11 +218,22 @@ Public Class Worksheet
     Friend Function CellText(r As Integer, c As Integer) As String
         Dim v = GetCell(r, c)
         If v Is Nothing Then Return ""
+        If TypeOf v Is String AndAlso CStr(v).StartsWith("=") Then v = Evaluate(CStr(v))
         Dim fmt = CStr(GetFormat(r, c, "NumberFormat", "General"))
         If (TypeOf v Is Double OrElse TypeOf v Is Integer OrElse TypeOf v Is Decimal) AndAlso fmt <> "General" AndAlso fmt <> "@" Then
             Return CDbl(v).ToString(fmt, CultureInfo.CurrentCulture)
         End If
         Return Convert.ToString(v, CultureInfo.CurrentCulture)
+    End Function
+
+    ''' <summary>The value of the formulas the add-in writes: =SUM(range) and =COUNTIF(range,"text"); other text stays.</summary>
+    Private Function Evaluate(formula As String) As Object
+        Dim m = RegularExpressions.Regex.Match(formula, "^=(SUM|COUNTIF)\(([A-Z]+[0-9]+:[A-Z]+[0-9]+)(?:,""(.*)"")?\)$", RegularExpressions.RegexOptions.IgnoreCase)
+        If Not m.Success Then Return formula
+        Dim a = Range(m.Groups(2).Value)
+        Dim values = (From r In Enumerable.Range(a.R1, a.R2 - a.R1 + 1) From c In Enumerable.Range(a.C1, a.C2 - a.C1 + 1) Select GetCell(r, c)).ToList()
+        If m.Groups(1).Value.ToUpperInvariant() = "SUM" Then Return values.Where(Function(v) TypeOf v Is Double OrElse TypeOf v Is Integer OrElse TypeOf v Is Decimal).Sum(Function(v) CDbl(v))
+        Return CDbl(values.Where(Function(v) String.Equals(Convert.ToString(v), m.Groups(3).Value, StringComparison.OrdinalIgnoreCase)).Count())
     End Function
 
     Friend Function ToCsv() As String
