@@ -250,8 +250,8 @@ Partial Public Class ResponseManager
     End Sub
 
     ''' <summary>
-    ''' Texting answers are saved as raw text with the raw serial number, with no range check and no
-    ''' hex conversion. Only non-duplicates are counted, but the labels and counter are refreshed
+    ''' Texting answers are saved as raw text with the keypad serial in hex, as other slides keep it,
+    ''' with no range check. Only non-duplicates are counted, but the labels and counter are refreshed
     ''' every time.
     ''' </summary>
     Public Sub ProcessResponseTextingSlide(KeypadID As Long, Response As String, TimeStamp As Long, KeypadSerialNumber As Long)
@@ -259,7 +259,7 @@ Partial Public Class ResponseManager
             CommonVariableDeclaration.Log.WriteMessage(" ResponseManager.ProcessResponseTextingSlide - Start: ", TalronoEnum.LogType.Information.ToString(), TalronoEnum.Target.Text.ToString(), CommonVariableDeclaration.eventLogging)
 
             Dim boolFlag As Boolean
-            boolFlag = CreateDataTableObject.SaveDatafromResponseManager(KeypadID, Response, TimeStamp, CurrentPollingPresentationID, KeypadSerialNumber)
+            boolFlag = CreateDataTableObject.SaveDatafromResponseManager(KeypadID, Response, TimeStamp, CurrentPollingPresentationID, Common_Functions.GetKeypadSerialNumberHEX(KeypadSerialNumber))
             shadowCopyDirtyBit = True
 
             If Not boolFlag Then
