@@ -133,6 +133,21 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub EscapeInTheReportsDialogsMakesNoReport()
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Talrono", "Reports")
+        If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        For Each button As String In {"btnResultByQues", "btnAllDataResults"}
+            Dim shown As List(Of String) = TestSupport.WithDialogs(Sub() TestSupport.Click(_session, button),
+                Function(dialog)
+                    dialog.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dialog, {New KeyEventArgs(Keys.Escape)})
+                    Return If(dialog.IsDisposed, DialogResult.None, dialog.DialogResult)
+                End Function)
+            Assert.Equal(1, shown.Count)
+        Next
+        Assert.False(IO.Directory.Exists(folder))
+    End Sub
+
+    <Fact>
     Public Sub ReportsNeedingAParticipantListOrAnElectionSlideSaySo()
         Messages.Clear()
         For Each button As String In {"btnGradedResults", "btnParticipantList", "btnStudentScore", "btnGameScores", "btnWeightedReportSummary"}
