@@ -120,9 +120,8 @@ Public Class StudentScoreReport
                     '' Fetches the responses of student from answerslide object list
                     Dim oResponseList As List(Of ResponseSlide) = GetResponseList(oStudent("keypadserialnumber").ToString, PresentationID)
                     ' Sums the score strings of all this student's responses, giving 0 for an
-                    ' empty list. A non-numeric score throws here and ends the whole report
-                    ' through the outer Catch.
-                    points = oResponseList.Select(Function(n As ResponseSlide) Integer.Parse(n.score)).Sum
+                    ' empty list. A response without a score (texting, sign-in) counts 0.
+                    points = oResponseList.Select(Function(n As ResponseSlide) CInt(Val(n.score))).Sum
 
 
                     '' Shows the total number of points received by a student

@@ -147,14 +147,65 @@ Public Class ReportTests
         Assert.False(IO.Directory.Exists(folder))
     End Sub
 
+End Class
+
+''' <summary>The reports on the participants, before and after a participant list is imported from a CSV file.</summary>
+Public Class ParticipantReportTests
+    Implements IClassFixture(Of PolledPresentation)
+
+    Private ReadOnly _session As Host.HostSession
+
+    Public Sub New(ByVal polled As PolledPresentation)
+        _session = polled.Session
+    End Sub
+
+    Private Function Report(ByVal button As String) As List(Of String)
+        ReportTests.Messages.Clear()
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Talrono", "Reports")
+        If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(_session, button), Function(f) ReportTests.Answer(f, "CSVRadioButton"))
+        If Not IO.Directory.Exists(folder) Then Return ReportTests.Messages.ToList()
+        Return IO.File.ReadAllLines(IO.Directory.GetFiles(folder).Single()).ToList()
+    End Function
+
     <Fact>
-    Public Sub ReportsNeedingAParticipantListOrAnElectionSlideSaySo()
-        Messages.Clear()
-        For Each button As String In {"btnGradedResults", "btnParticipantList", "btnStudentScore", "btnGameScores", "btnWeightedReportSummary"}
-            TestSupport.WithDialogs(Sub() TestSupport.Click(_session, button), Function(f) Answer(f, "CSVRadioButton"))
-        Next
-        Assert.Equal({"Please select a participant list for this presentation first.", "Please select a participant list for this presentation first.",
-                      "Please select a participant list for this presentation first.", "Teams were not assigned", "Please Insert Election Slide"}, Messages)
+    Public Sub ParticipantReportsAskForAListThenListEachParticipantsAnswers()
+        Const NoList As String = "Please select a participant list for this presentation first."
+        Assert.Equal({NoList}, Report("btnGradedResults"))
+        Assert.Equal({NoList}, Report("btnParticipantList"))
+        Assert.Equal({NoList}, Report("btnStudentScore"))
+        Assert.Equal({"Teams were not assigned"}, Report("btnGameScores"))
+        Assert.Equal({"Please Insert Election Slide"}, Report("btnWeightedReportSummary"))
+
+        ' Tools > Manage participant list > Import > from a CSV file > fields > Finish.
+        Dim csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "report-participants.csv")
+        IO.File.WriteAllLines(csv, {"Keypad ID,Name,Team", "0186A1,Ann,Red", "0186A2,Bob,Blue", "0186A3,Cid,Red", "0186A4,Dee,Blue"})
+        Dim manage As Integer = 0
+        TestSupport.WithDialogs(Sub() TestSupport.Click(_session, "btnManageParticipantList"),
+            Function(dialog)
+                Select Case dialog.Name
+                    Case "ManageParticipantListDialog"
+                        manage += 1
+                        If manage = 1 Then CType(dialog.GetType().GetField("_ImportListToolStripButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ToolStripButton).PerformClick()
+                    Case "ParticipantListSourceDialog"
+                        ReportTests.Answer(dialog, "rdobtnImportFromCSV")
+                        CType(dialog.Controls.Find("btnNext", True)(0), Button).PerformClick()
+                    Case "ImportParticipantListFromCSVFileDialog"
+                        dialog.Controls.Find("FileNameTextBox", True)(0).Text = csv
+                        CType(dialog.Controls.Find("NextButton", True)(0), Button).PerformClick()
+                    Case Else
+                        For Each button As Button In dialog.Controls.Find("btnNext", True).Concat(dialog.Controls.Find("FinishButton", True)).Take(1)
+                            button.PerformClick()
+                        Next
+                End Select
+                Return If(dialog.IsDisposed, DialogResult.None, DialogResult.OK)
+            End Function)
+
+        Assert.Equal({"KeypadSerialNumber,Name,Team,1) Best colour?,2) Best pet?,3) Enter your question.....,4) Please sign in,5) Pick fruits,Total answers,% Correct,Points",
+                      """""""0186A1"""""",Ann,Red,1,3,hello there,1234,1,5,0%,0", """""""0186A2"""""",Bob,Blue,2,1,bye,,2,4,0%,0"}, Report("btnGradedResults").Skip(6).Take(3))
+        Assert.Equal({"KeypadSerialNumber,Name,Team", """""""0186A1"""""",Ann,Red"}, Report("btnParticipantList").Skip(6).Take(2))
+        ' Keypad 1's sheet: its picks marked X (Red, Fish, Apple), texting and sign-in scoring nothing.
+        Assert.Equal({"0186A1,,Your Score= 0,", ",,,", ",1) Best colour?,,", ",,X,1. Red", ",,,2. Blue"}, Report("btnStudentScore").Skip(6).Take(5))
     End Sub
 
 End Class
