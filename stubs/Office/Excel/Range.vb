@@ -204,6 +204,7 @@ Public Class Range
         Next
         Dim data As New DataObject()
         data.SetText(sb.ToString(), TextDataFormat.UnicodeText)
+        data.SetText(sb.ToString().Replace(vbTab, ","), TextDataFormat.CommaSeparatedValue)
         Clipboard.SetDataObject(data, True)
         Return True
     End Function

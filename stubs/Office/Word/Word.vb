@@ -181,7 +181,8 @@ Public Class Range
     Public Sub PasteAndFormat(Type As WdRecoveryType)
         Dim text = If(Clipboard.ContainsText(), Clipboard.GetText(), "")
         Dim lines = text.Replace(vbCrLf, vbLf).TrimEnd(ControlChars.Lf).Split(ControlChars.Lf)
-        If text.Contains(vbTab) Then
+        ' Cells copied from Excel (text with a CSV copy) paste as a table, even one column wide.
+        If text.Contains(vbTab) OrElse Clipboard.ContainsData(DataFormats.CommaSeparatedValue) Then
             _doc.TableList.Add(New Table(lines.Select(Function(l) l.Split(ControlChars.Tab).ToList()).ToList()))
         ElseIf text <> "" Then
             _doc.Paragraphs.AddRange(lines)
