@@ -274,6 +274,7 @@ Public Class GradedReport : Inherits ReportClass
             Log.WriteMessage(" GradedReport.CreateReport - Exception: " & ex.Message & "   -    Details: " + ex.StackTrace, UI.TalronoEnum.LogType.Errors.ToString, UI.TalronoEnum.Target.Text.ToString, CommonVariableDeclaration.eventLogging)
 
         Finally
+            ' The early returns above leave no sheet.
             If ExcelSheet IsNot Nothing Then ExcelSheet.Application.ScreenUpdating = True
             ' Hides the Wait Gif Form
             EndWaitMessage()
