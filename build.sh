@@ -56,12 +56,17 @@ for t in "${tests[@]}"; do
   [ -n "${built[$1]:-}" ] || continue
   name=$(basename "${1%.*}")
   dll=$(dirname "$1")/bin/Debug/$name.dll
-  out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow 2>&1)
-  echo "$out" | grep -E "\[FAIL\]|Assert|Exception|Total:" | head -60
-  line=$(echo "$out" | grep -Eo "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n1)
-  if [ -z "$line" ]; then echo "test: $name did not run"; status=1; failed=$((failed+1)); continue; fi
-  read -r total errors fails skipped <<<"$(echo "$line" | grep -Eo '[0-9]+' | tr '\n' ' ')"
-  passed=$((passed + total - fails - skipped)); failed=$((failed + fails + errors))
+  # The add-in loads once a PowerPoint process: each UI test class runs in a process of its own.
+  runs=("")
+  [ "$name" = UI.Tests ] && runs=($(grep -ho '^Public Class [A-Za-z]*Tests' tests/UI.Tests/*.vb | cut -d' ' -f3))
+  for run in "${runs[@]}"; do
+    out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
+    echo "$out" | grep -E "\[FAIL\]|Assert|Exception|Total:" | head -60
+    line=$(echo "$out" | grep -Eo "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n1)
+    if [ -z "$line" ]; then echo "test: $name $run did not run"; status=1; failed=$((failed+1)); continue; fi
+    read -r total errors fails skipped <<<"$(echo "$line" | grep -Eo '[0-9]+' | tr '\n' ' ')"
+    passed=$((passed + total - fails - skipped)); failed=$((failed + fails + errors))
+  done
 done
 [ "$failed" -eq 0 ] || status=1
 echo "$passed passed, $failed failed"
