@@ -172,6 +172,8 @@ Public Class HostForm
                 For Each shape As PowerPoint.Shape In slide.Shapes
                     Dim text As String = String.Empty
                     If shape.HasTextFrame = Microsoft.Office.Core.MsoTriState.msoTrue Then text = ": " & shape.TextFrame.TextRange.Text
+                    ' A chart shows its first series' values, the votes it holds.
+                    If shape.HasChart = Microsoft.Office.Core.MsoTriState.msoTrue Then text = ": chart " & String.Join(" | ", CType(CType(shape.Chart.SeriesCollection(1), PowerPoint.Series).Values, Object()))
                     slideNode.Nodes.Add(shape.Name & text).Tag = shape
                 Next
             Next
