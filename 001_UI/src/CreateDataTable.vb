@@ -138,7 +138,7 @@ Public Class CreateDataTable
             Dim selectedShape As PowerPoint.Shape = Nothing
             Select Case slideName
 
-                Case "Q&A_QSlide"
+                Case "Q&A_QSlide", "MultiVoteSlide"
                     selectedShape = selectedSlide.Shapes("Q&A_answers")
 
                 Case "FocusSlide"
@@ -155,7 +155,7 @@ Public Class CreateDataTable
             End Select
 
             If selectedShape IsNot Nothing Then
-                If slideName = "Q&A_QSlide" OrElse
+                If slideName = "Q&A_QSlide" OrElse slideName = "MultiVoteSlide" OrElse
                     slideName = "FocusSlide" OrElse
                     slideName = "RankingSlide" OrElse
                     slideName = "RatingSlide" Then

@@ -192,7 +192,7 @@ Partial Public NotInheritable Class ThisAddIn
                 If PowerPointCurrentSlideObject.Tags.Item("IsPolled").Equals("No", StringComparison.CurrentCultureIgnoreCase) OrElse String.IsNullOrEmpty(PowerPointCurrentSlideObject.Tags.Item("IsPolled")) Then
                     Dim slideNameTags As String = PowerPointCurrentSlideObject.Tags.Item("SlideName")
                     If slideNameTags.Equals("Q&A_QSlide", StringComparison.CurrentCultureIgnoreCase) OrElse slideNameTags.Equals("FocusSlide", StringComparison.CurrentCultureIgnoreCase) _
-                        OrElse slideNameTags.Equals("RatingSlide", StringComparison.CurrentCultureIgnoreCase) OrElse slideNameTags.Equals("RankingSlide", StringComparison.CurrentCultureIgnoreCase) Then
+                        OrElse slideNameTags.Equals("RatingSlide", StringComparison.CurrentCultureIgnoreCase) OrElse slideNameTags.Equals("RankingSlide", StringComparison.CurrentCultureIgnoreCase) OrElse slideNameTags.Equals("MultiVoteSlide", StringComparison.CurrentCultureIgnoreCase) Then
                         'Hides the previous slides pts-to-clock association icon on next slide polling closed event.
                         CorrectAnswerIndicator.DisplayCorrectAnswerIndicator(PowerPointCurrentSlideObject, MsoTriState.msoFalse)
                         Try
@@ -307,7 +307,7 @@ Partial Public NotInheritable Class ThisAddIn
 
                         CreateDataTableObject.SaveSlideIDQuestionID(PowerPointCurrentSlideObject.SlideID, PowerPointApplication.ActivePresentation.CustomDocumentProperties.Item("PresentationID").value)
                     End If
-                    ' These run for every unpolled slide, not only the four types above. The
+                    ' These run for every unpolled slide, not only the five types above. The
                     ' answer index restarts at 1 because it is one-based.
                     For slideIndexN = 0 To AnswersIntegerArray.Length - 1
                         AnswersIntegerArray(slideIndexN) = 0

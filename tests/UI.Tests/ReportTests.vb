@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' A presentation polled through the add-in's own slide show, votes from the keypad stand-in: two questions,
-''' a texting, a sign-in and a multi-vote slide, each polled in a show started at that slide (poll N is slide N).
+''' a texting, a sign-in and a multi-vote slide, polled in one show as a presenter runs it: each Next closes a slide's
+''' poll and opens the next one's (poll N is slide N).
 ''' </summary>
 Public Class PolledPresentation
     Implements IDisposable
@@ -31,17 +32,16 @@ Public Class PolledPresentation
             slides(CInt(texts(0))).Shapes("Q&A_questions").TextFrame.TextRange.Text = texts(1)
             slides(CInt(texts(0))).Shapes("Q&A_answers").TextFrame.TextRange.Text = String.Join(vbCr, texts.Skip(2))
         Next
-        For i As Integer = 1 To slides.Count
-            Session.Application.ActivePresentation.SlideShowSettings.StartingSlide = i
-            TestSupport.WithDialogs(Sub()
-                                        Session.SlideShowBegin()
+        TestSupport.WithDialogs(Sub()
+                                    Session.SlideShowBegin()
+                                    For i As Integer = 1 To slides.Count
                                         Dim started As DateTime = DateTime.Now
                                         While DateTime.Now < started.AddSeconds(0.6)
                                             Application.DoEvents()
                                         End While
-                                        Session.SlideShowEnd()
-                                    End Sub)
-        Next
+                                        If i < slides.Count Then Session.SlideShowNext() Else Session.SlideShowEnd()
+                                    Next
+                                End Sub)
     End Sub
 End Class
 
