@@ -61,6 +61,11 @@ for t in "${tests[@]}"; do
   [ "$name" = UI.Tests ] && runs=($(grep -ho '^Public Class [A-Za-z]*Tests' tests/UI.Tests/*.vb | cut -d' ' -f3))
   for run in "${runs[@]}"; do
     out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
+    # Mono's WinForms now and then dies natively before the runner prints its summary: that run is made once more.
+    if ! echo "$out" | grep -q "Total: "; then
+      echo "test: $name $run ended without a summary; run again"
+      out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
+    fi
     echo "$out" | grep -E "\[FAIL\]|Assert|Exception|Total:" | head -60
     line=$(echo "$out" | grep -Eo "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n1)
     if [ -z "$line" ]; then echo "test: $name $run did not run"; status=1; failed=$((failed+1)); continue; fi
