@@ -179,7 +179,7 @@ Public Class AllDataResultsReport
                                                         TalronoEnum.Target.Text.ToString(), _
                                                         CommonVariableDeclaration.eventLogging)
         Finally
-            If ReportFormatObject.ExcelRadioButton.Checked Then
+            If ReportFormatObject.ExcelRadioButton.Checked AndAlso ExcelSheet IsNot Nothing Then
                 ExcelSheet.Application.ScreenUpdating = True
             End If
             EndWaitMessage()

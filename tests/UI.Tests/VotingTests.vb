@@ -87,6 +87,28 @@ Public Class VotingTests
 
     <Fact>
     Public Sub TheShowsEndExportsEachKeypadsAnswersAndACopyOfTheDeckToTheExportPath()
+        Dim export As String = ExportAtShowEnd()
+        ' The All-Data report as CSV: each keypad's answer on each slide; and the copy of the deck.
+        Dim csv As String = IO.Directory.GetFiles(export, "Presentation1_*.csv").Single()
+        Assert.Equal({"0186A1,1,1", "0186A2,2,2", "0186A3,2,2", "0186A4,3,3", "0186A5,3,3"}, IO.File.ReadAllLines(csv).Skip(7).Select(Function(l) l.Replace("""", "")))
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(csv, ".pptx")))
+    End Sub
+
+    <Fact>
+    Public Sub TheShowsEndWithAParticipantListExportsEachParticipantsAnswersInTheGradedReport()
+        ' Keypad 5 is no participant: its answers are not kept.
+        Dim export As String = ExportAtShowEnd("Keypad ID,Name", "0186A1,Ann", "0186A2,Bob", "0186A3,Cid", "0186A4,Dee")
+        Dim graded As String = IO.Directory.GetFiles(export, "Presentation1_Graded_*.csv").Single()
+        Dim allData As String = IO.Directory.GetFiles(export, "*.csv").Single(Function(f) f <> graded)
+        Assert.Equal({"0186A1,Ann,1,1,2,0%,0", "0186A2,Bob,2,2,2,0%,0", "0186A3,Cid,2,2,2,0%,0", "0186A4,Dee,3,3,2,0%,0"}, IO.File.ReadAllLines(graded).Skip(7).Select(Function(l) l.Replace("""", "")))
+        Assert.Equal({"0186A1,Ann,1,1", "0186A2,Bob,2,2", "0186A3,Cid,2,2", "0186A4,Dee,3,3"}, IO.File.ReadAllLines(allData).Skip(7).Select(Function(l) l.Replace("""", "")))
+        Assert.True(IO.File.Exists(IO.Path.ChangeExtension(allData, ".pptx")))
+        ' No participant answered: the reports have no responses, the copy of the deck is still written.
+        Assert.Single(IO.Directory.GetFiles(ExportAtShowEnd("Keypad ID,Name", "0186B1,Zed"), "*.pptx"))
+    End Sub
+
+    ''' <summary>A show over the two question slides and a plain slide, exported at its end to a new folder, returned.</summary>
+    Private Shared Function ExportAtShowEnd(ParamArray participants As String()) As String
         Dim appData As String = IO.Path.Combine(IO.Path.GetTempPath(), "w12c-" & Guid.NewGuid().ToString("N"))
         Dim export As String = IO.Directory.CreateDirectory(IO.Path.Combine(appData, "export")).FullName
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appData)
@@ -107,6 +129,7 @@ Public Class VotingTests
             IO.File.WriteAllText(settingsFile, New UI.PublicFunctions().EncryptDecryptString(settings.ToString(), "ENCRYPTION_KEY_PLACEHOLDER"))
 
             AddQuestionSlides(session)
+            If participants.Length > 0 Then ImportParticipants(session, participants)
             session.Application.ActivePresentation.Slides.Add(3, PowerPoint.PpSlideLayout.ppLayoutBlank)
             TestSupport.WithDialogs(
                 Sub()
@@ -121,14 +144,11 @@ Public Class VotingTests
                         Wait()
                     End While
                 End Sub)
-            ' The All-Data report as CSV: each keypad's answer on each slide; and the copy of the deck.
-            Dim csv As String = IO.Directory.GetFiles(export, "Presentation1_*.csv").Single()
-            Assert.Equal({"0186A1,1,1", "0186A2,2,2", "0186A3,2,2", "0186A4,3,3", "0186A5,3,3"}, IO.File.ReadAllLines(csv).Skip(7).Select(Function(l) l.Replace("""", "")))
-            Assert.True(IO.File.Exists(IO.Path.ChangeExtension(csv, ".pptx")))
+            Return export
         Finally
             session.Quit()
         End Try
-    End Sub
+    End Function
 
     <Fact>
     Public Sub SimulatedDataGivesEachSlideItsSimulatedVotes()
@@ -156,6 +176,31 @@ Public Class VotingTests
         Finally
             session.Quit()
         End Try
+    End Sub
+
+    ''' <summary>Tools > Manage participant list > Import > from a CSV file of these lines > fields > Finish.</summary>
+    Private Shared Sub ImportParticipants(ByVal session As Host.HostSession, ByVal lines As String())
+        Dim csv As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(csv, lines)
+        Dim steps As New Dictionary(Of String, String) From {{"ParticipantListSourceDialog", "btnNext"}, {"ImportParticipantListFromCSVFileDialog", "NextButton"},
+                                                            {"ParticipantListFieldsMappingDialog", "btnNext"}, {"ViewParticipantsFromCSVDialog", "FinishButton"}}
+        Dim manage As Integer = 0
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnManageParticipantList"),
+            Function(dialog)
+                If dialog.Name = "ManageParticipantListDialog" Then manage += 1
+                If manage = 1 AndAlso dialog.Name = "ManageParticipantListDialog" Then
+                    dialog.BeginInvoke(Sub() CType(dialog.GetType().GetField("_ImportListToolStripButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ToolStripButton).PerformClick())
+                ElseIf steps.ContainsKey(dialog.Name) Then
+                    dialog.BeginInvoke(Sub()
+                                           If dialog.Name = "ParticipantListSourceDialog" Then SettingsTests.Find(Of RadioButton)(dialog, "rdobtnImportFromCSV").Checked = True
+                                           If dialog.Name = "ImportParticipantListFromCSVFileDialog" Then SettingsTests.Find(Of TextBox)(dialog, "FileNameTextBox").Text = csv
+                                           SettingsTests.Find(Of Button)(dialog, steps(dialog.Name)).PerformClick()
+                                       End Sub)
+                Else
+                    Return DialogResult.Cancel
+                End If
+                Return DialogResult.None
+            End Function)
     End Sub
 
     ''' <summary>Clicks the dialog's OK button once it is up (its Click does the dialog's work), else answers OK.</summary>
