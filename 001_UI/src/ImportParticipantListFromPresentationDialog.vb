@@ -155,43 +155,27 @@ Public Class ImportParticipantListFromPresentationDialog
             End Try
 
             ' The message box offers only OK, so this check always leaves the method. Exit Sub
-            ' still runs the Finally block, which releases the shapes.
-            If IsNothing(participantInfoShapeObject) Then
+            ' still runs the Finally block, which releases the shapes. Each entry is read through
+            ' SavedData, from its shape or else from its custom XML part.
+            If IsNothing(SavedData(participantInfoShapeObject, "ParticipantInfoData")) Then
                 If (MessageBox.Show(My.Resources.ParticipantListNotExistsMessage, CType(GetResourceObject("APPLICATION_NAME"), String), MessageBoxButtons.OK, MessageBoxIcon.Error) = DialogResult.OK) Then
                     Exit Sub
                 End If
             End If
 
-            If IsNothing(presentationParticipantDataShapeObject) Then
+            If IsNothing(SavedData(presentationParticipantDataShapeObject, "SessionParticipantData")) Then
                 If (MessageBox.Show(My.Resources.ParticipantListNotExistsMessage, CType(GetResourceObject("APPLICATION_NAME"), String), MessageBoxButtons.OK, MessageBoxIcon.Warning) = DialogResult.OK) Then
                     Exit Sub
                 End If
             End If
             ' This table feeds the grid of the participant view before the other data strings are
             ' set.
-            ViewExistingParticipantsDialog.DefInstance.ParticipantistDataGridView.DataSource = ImportParticipantData(presentationParticipantDataShapeObject)
-            If (Not IsNothing(participantCustomInfoShapeObject)) Then
-                If (Not participantCustomInfoShapeObject.AlternativeText.Equals(String.Empty)) Then
-                    ViewExistingParticipantsDialog.DefInstance.CustomFieldInfoData = participantCustomInfoShapeObject.AlternativeText
-                Else
-                    ViewExistingParticipantsDialog.DefInstance.CustomFieldInfoData = participantCustomInfoShapeObject.TextFrame.TextRange.Text
-                End If
-            End If
+            ViewExistingParticipantsDialog.DefInstance.ParticipantistDataGridView.DataSource = ImportParticipantData(SavedData(presentationParticipantDataShapeObject, "SessionParticipantData"))
+            ViewExistingParticipantsDialog.DefInstance.CustomFieldInfoData = SavedData(participantCustomInfoShapeObject, "CustomFieldInfoData")
 
-            ' Here participantInfoShapeObject is not Nothing, because that case already returned
-            ' above.
-            If (Not participantInfoShapeObject.AlternativeText.Equals(String.Empty)) Then
-                ViewExistingParticipantsDialog.DefInstance.ParticipantInfoData = participantInfoShapeObject.AlternativeText
-            Else
-                ViewExistingParticipantsDialog.DefInstance.ParticipantInfoData = participantInfoShapeObject.TextFrame.TextRange.Text
-            End If
-            If sessionCloseEndedDescriptorsShapeObject IsNot Nothing Then
-                If (Not sessionCloseEndedDescriptorsShapeObject.AlternativeText.Equals(String.Empty)) Then
-                    ViewExistingParticipantsDialog.DefInstance.DescriptorsData = sessionCloseEndedDescriptorsShapeObject.AlternativeText
-                Else
-                    ViewExistingParticipantsDialog.DefInstance.DescriptorsData = sessionCloseEndedDescriptorsShapeObject.TextFrame.TextRange.Text
-                End If
-            End If
+            ' The participant info is there, because its absence already returned above.
+            ViewExistingParticipantsDialog.DefInstance.ParticipantInfoData = SavedData(participantInfoShapeObject, "ParticipantInfoData")
+            ViewExistingParticipantsDialog.DefInstance.DescriptorsData = If(SavedData(sessionCloseEndedDescriptorsShapeObject, "SessionCloseEndedDescriptorsData"), String.Empty)
 
 
             ' Next screen is signalled by setting a flag and then disposing. Back, Escape and the
@@ -250,7 +234,25 @@ Public Class ImportParticipantListFromPresentationDialog
         End Try
         log.WriteMessage(" ImportParticipantListFromPresentationDialog.GetFilePath -  End", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
     End Function
-    Private Function ImportParticipantData(ByRef PowerpointShapeObject As PowerPoint.Shape) As DataTable
+    ''' <summary>
+    ''' The entry of that name in the opened presentation: the slide-1 shape's alternative text, or
+    ''' its text when that is empty (older presentations); else the content of the custom XML part
+    ''' of that name, where the add-in saves its data (CustomXmlFileHandlingClass.SaveCustomXml).
+    ''' Nothing when neither is there.
+    ''' </summary>
+    Private Function SavedData(ByVal shape As PowerPoint.Shape, ByVal name As String) As String
+        If shape IsNot Nothing Then Return If(shape.AlternativeText.Equals(String.Empty), shape.TextFrame.TextRange.Text, shape.AlternativeText)
+        For Each part As Microsoft.Office.Core.CustomXMLPart In _powerpointApplicationObject.Presentations(_powerpointApplicationObject.Presentations.Count).CustomXMLParts
+            If part.XML.StartsWith("<" & name & ">") Then
+                Dim partXml As New XmlDocument
+                partXml.LoadXml(part.XML)
+                Return partXml.DocumentElement.InnerXml
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    Private Function ImportParticipantData(ByVal ParticipantXml As String) As DataTable
         Dim descriptorCountInt As Integer
         Dim xmlParticipantDocumentObject As New XmlDocument
         Dim xmlParticipantNodeList As XmlNodeList
@@ -262,14 +264,8 @@ Public Class ImportParticipantListFromPresentationDialog
         Dim ParticipantXmlLoopStartIndex As Integer
         Try
             log.WriteMessage(" ImportParticipantListFromPresentationDialog.ImportParticipantData -  Start", TalronoEnum.LogType.Information.ToString, TalronoEnum.Target.Text.ToString(), eventLogging)
-            ' The XML is read from the shape's alternative text first. The visible text frame is
-            ' used only when the alternative text is empty. The same rule applies to every data
-            ' shape in btnNext_Click.
-            If Not PowerpointShapeObject.AlternativeText.Equals(String.Empty) Then
-                xmlParticipantDocumentObject.InnerXml = (PowerpointShapeObject.AlternativeText)
-            Else
-                xmlParticipantDocumentObject.InnerXml = (PowerpointShapeObject.TextFrame.TextRange.Text)
-            End If
+            ' The XML is the entry SavedData read, as for every data entry in btnNext_Click.
+            xmlParticipantDocumentObject.InnerXml = ParticipantXml
             ' SelectSingleNode returns Nothing when there is no Participant element. The resulting
             ' exception is caught below, and an empty table is returned.
             xmlChildNodeList = xmlParticipantDocumentObject.SelectSingleNode("/AllParticipant/Participant").ChildNodes

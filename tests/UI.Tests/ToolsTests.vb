@@ -133,40 +133,81 @@ Public Class ToolsTests
         Return DialogResult.None
     End Function
 
+    ''' <summary>The dialog's tool-strip button of that name, clicked.</summary>
+    Private Shared Sub ClickTool(ByVal dialog As Form, ByVal name As String)
+        CType(dialog.GetType().GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ToolStripButton).PerformClick()
+    End Sub
+
+    ''' <summary>Manage Participant Lists from the ribbon: the first Manage dialog gets firstStep, each later dialog of a name in answers its answer.</summary>
+    Private Shared Function ManageLists(ByVal session As Host.HostSession, ByVal firstStep As Action(Of Form), ByVal answers As Dictionary(Of String, Action(Of Form))) As Integer
+        Dim manageShown As Integer = 0
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnManageParticipantList"),
+            Function(dialog)
+                If dialog.Name = "ManageParticipantListDialog" Then
+                    manageShown += 1
+                    If manageShown = 1 Then Return NextStep(dialog, Sub() firstStep(dialog))
+                ElseIf answers.ContainsKey(dialog.Name) Then
+                    Return NextStep(dialog, Sub() answers(dialog.Name)(dialog))
+                End If
+                Return DialogResult.Cancel
+            End Function)
+        Return manageShown
+    End Function
+
+    ''' <summary>Imports a list of two participants from a CSV file, through Manage Participant Lists.</summary>
+    Private Shared Function ImportCsvList(ByVal session As Host.HostSession) As Integer
+        Dim csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "w11-participants.csv")
+        IO.File.WriteAllText(csv, "Keypad Serial,First Name,Last Name" & vbCrLf & "100001,Ann,Lee" & vbCrLf & "100002,Bob,Ray" & vbCrLf)
+        Return ManageLists(session, Sub(d) ClickTool(d, "ImportListToolStripButton"), New Dictionary(Of String, Action(Of Form)) From {
+            {"ParticipantListSourceDialog", Sub(d)
+                                                SettingsTests.Find(Of RadioButton)(d, "rdobtnImportFromCSV").Checked = True
+                                                SettingsTests.Find(Of Button)(d, "btnNext").PerformClick()
+                                            End Sub},
+            {"ImportParticipantListFromCSVFileDialog", Sub(d)
+                                                           SettingsTests.Find(Of TextBox)(d, "FileNameTextBox").Text = csv
+                                                           SettingsTests.Find(Of Button)(d, "NextButton").PerformClick()
+                                                       End Sub},
+            {"ParticipantListFieldsMappingDialog", Sub(d) SettingsTests.Find(Of Button)(d, "btnNext").PerformClick()},
+            {"ViewParticipantsFromCSVDialog", Sub(d) SettingsTests.Find(Of Button)(d, "FinishButton").PerformClick()}})
+    End Function
+
+    ''' <summary>Keypad serials and first names of the active presentation's participant list.</summary>
+    Private Shared Function Members(ByVal session As Host.HostSession) As String()
+        Dim dataSet As Data.DataSet = GetType(UI.ThisAddIn).Assembly.GetType("UI.CommonVariableDeclaration").GetField("GlobalDataSet").GetValue(Nothing)
+        Dim table As Data.DataTable = dataSet.Tables(CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value) & "_TeamMembersDataTable")
+        If table Is Nothing Then Return {}
+        Return table.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) v.ToString()).Where(Function(v) v = "100001" OrElse v = "100002" OrElse v = "Ann" OrElse v = "Bob"))).ToArray()
+    End Function
+
     <Fact>
     Public Sub ManageParticipantListsImportsAListFromACsvFile()
         Dim session As Host.HostSession = Nothing
         SettingsTests.StartWithOwnAppData(session)
-        Dim csv As String = IO.Path.Combine(IO.Path.GetTempPath(), "w11-participants.csv")
-        IO.File.WriteAllText(csv, "Keypad Serial,First Name,Last Name" & vbCrLf & "100001,Ann,Lee" & vbCrLf & "100002,Bob,Ray" & vbCrLf)
-        Dim manageShown As Integer = 0
-        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnManageParticipantList"),
-            Function(dialog)
-                Select Case dialog.Name
-                    Case "ManageParticipantListDialog"
-                        manageShown += 1
-                        If manageShown = 1 Then Return NextStep(dialog, Sub() CType(dialog.GetType().GetField("_ImportListToolStripButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog), ToolStripButton).PerformClick())
-                    Case "ParticipantListSourceDialog"
-                        Return NextStep(dialog, Sub()
-                                                SettingsTests.Find(Of RadioButton)(dialog, "rdobtnImportFromCSV").Checked = True
-                                                SettingsTests.Find(Of Button)(dialog, "btnNext").PerformClick()
-                                            End Sub)
-                    Case "ImportParticipantListFromCSVFileDialog"
-                        Return NextStep(dialog, Sub()
-                                                SettingsTests.Find(Of TextBox)(dialog, "FileNameTextBox").Text = csv
-                                                SettingsTests.Find(Of Button)(dialog, "NextButton").PerformClick()
-                                            End Sub)
-                    Case "ParticipantListFieldsMappingDialog"
-                        Return NextStep(dialog, Sub() SettingsTests.Find(Of Button)(dialog, "btnNext").PerformClick())
-                    Case "ViewParticipantsFromCSVDialog"
-                        Return NextStep(dialog, Sub() SettingsTests.Find(Of Button)(dialog, "FinishButton").PerformClick())
-                End Select
-                Return DialogResult.Cancel
-            End Function)
-        Dim dataSet As Data.DataSet = GetType(UI.ThisAddIn).Assembly.GetType("UI.CommonVariableDeclaration").GetField("GlobalDataSet").GetValue(Nothing)
-        Dim members As Data.DataTable = dataSet.Tables(CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value) & "_TeamMembersDataTable")
-        Assert.Equal(2, manageShown)
-        Assert.Equal({"100001 Ann", "100002 Bob"}, members.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) v.ToString()).Where(Function(v) v = "100001" OrElse v = "100002" OrElse v = "Ann" OrElse v = "Bob"))))
+        Assert.Equal(2, ImportCsvList(session))
+        Assert.Equal({"100001 Ann", "100002 Bob"}, Members(session))
+        session.Quit()
+    End Sub
+
+    <Fact>
+    Public Sub ManageParticipantListsImportsTheListOfAnotherPresentation()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        ImportCsvList(session)
+        Dim saved As String = IO.Path.Combine(IO.Path.GetTempPath(), "w11-" & Guid.NewGuid().ToString("N") & ".pptx")
+        session.Application.SaveActivePresentation(saved)
+        session.Application.NewPresentationFromHost()
+        Assert.Empty(Members(session))
+        ManageLists(session, Sub(d) ClickTool(d, "ImportListToolStripButton"), New Dictionary(Of String, Action(Of Form)) From {
+            {"ParticipantListSourceDialog", Sub(d)
+                                                SettingsTests.Find(Of RadioButton)(d, "rdobtnImportFromQA").Checked = True
+                                                SettingsTests.Find(Of Button)(d, "btnNext").PerformClick()
+                                            End Sub},
+            {"ImportParticipantListFromPresentationDialog", Sub(d)
+                                                                SettingsTests.Find(Of TextBox)(d, "txtFileName").Text = saved
+                                                                SettingsTests.Find(Of Button)(d, "btnNext").PerformClick()
+                                                            End Sub},
+            {"ViewExistingParticipantsDialog", Sub(d) SettingsTests.Find(Of Button)(d, "btnFinish").PerformClick()}})
+        Assert.Equal({"100001 Ann", "100002 Bob"}, Members(session))
         session.Quit()
     End Sub
 
