@@ -211,6 +211,50 @@ Public Class ToolsTests
         session.Quit()
     End Sub
 
+    ''' <summary>The dialog's Activated, which fills the list's labels: a window system raises it when the dialog comes up; none does under Xvfb.</summary>
+    Private Shared Sub Activated(ByVal dialog As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dialog, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub ManageParticipantListsRenamesViewsAndDeletesTheList()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        ImportCsvList(session)
+        Dim seen As New List(Of String)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnManageParticipantList"),
+            Function(dialog)
+                Select Case dialog.Name
+                    Case "ManageParticipantListDialog"
+                        ' Rename opens over this dialog; View once it is closed; the second time, Delete.
+                        If seen.Count = 0 Then Return NextStep(dialog, Sub()
+                                                                           Activated(dialog)
+                                                                           seen.Add(SettingsTests.Find(Of Label)(dialog, "LblListName").Text)
+                                                                           ClickTool(dialog, "RenameListToolStripButton")
+                                                                           ClickTool(dialog, "ViewParticipantsToolStripButton")
+                                                                       End Sub)
+                        Return NextStep(dialog, Sub()
+                                                    Activated(dialog)
+                                                    seen.Add(SettingsTests.Find(Of Label)(dialog, "LblListName").Text)
+                                                    ClickTool(dialog, "DeleteListToolStripButton")
+                                                    seen.Add(SettingsTests.Find(Of Label)(dialog, "lbNoList").Visible.ToString())
+                                                    dialog.Close()
+                                                End Sub)
+                    Case "RenameParticipantListDialog"
+                        Return NextStep(dialog, Sub()
+                                                    SettingsTests.Find(Of TextBox)(dialog, "txtListName").Text = "Staff"
+                                                    SettingsTests.Find(Of Button)(dialog, "OKButton").PerformClick()
+                                                End Sub)
+                    Case "ViewEditParticipantDialog"
+                        seen.Add(SettingsTests.Find(Of DataGridView)(dialog, "dgvParticipants").Rows.Count.ToString())
+                End Select
+                Return DialogResult.Yes
+            End Function)
+        Assert.Equal({"w11-participants", "2", "Staff", "True"}, seen)
+        Assert.Empty(Members(session))
+        session.Quit()
+    End Sub
+
     ''' <summary>A question slide, made as Paste Special makes it; the current slide.</summary>
     Private Shared Function QuestionSlide(ByVal session As Host.HostSession) As PowerPoint.Slide
         Clipboard.SetText("Best colour?" & vbLf & "Red" & vbLf & "Blue")
