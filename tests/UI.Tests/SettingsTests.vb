@@ -82,4 +82,50 @@ Public Class SettingsTests
         session.Quit()
     End Sub
 
+    ''' <summary>
+    ''' The colour or file dialog (a CommonDialog's form) the add-in opened: the colour or the file name is chosen
+    ''' in it, as the user picks one, and it closes with OK (Open or Save). Nothing for another dialog.
+    ''' </summary>
+    Friend Shared Function ChooseInCommonDialog(ByVal form As Form, ByVal colour As Drawing.Color, ByVal fileName As String) As DialogResult?
+        Dim owner = form.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).FirstOrDefault(Function(f) GetType(CommonDialog).IsAssignableFrom(f.FieldType))
+        If owner Is Nothing Then Return Nothing
+        Dim dialog As Object = owner.GetValue(form)
+        If TypeOf dialog Is ColorDialog Then
+            CType(dialog, ColorDialog).Color = colour
+            Return DialogResult.OK
+        End If
+        ' A file dialog (Mono's): the name typed in its name box, then its Open or Save button.
+        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), Control).Text = fileName
+        form.BeginInvoke(Sub() CType(form.AcceptButton, Button).PerformClick())
+        Return DialogResult.None
+    End Function
+
+    <Fact>
+    Public Sub AColourAndASoundFileChosenInTheirDialogsAreSavedAndShownOnReopen()
+        Dim session As Host.HostSession = Nothing
+        StartWithOwnAppData(session)
+        Dim sound As String = Path.Combine(Path.GetTempPath(), "w11-beep.wav")
+        File.WriteAllBytes(sound, {})
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+            Function(dialog)
+                If Not TypeOf dialog Is UI.NewSettingsDialog Then Return ChooseInCommonDialog(dialog, Drawing.Color.FromArgb(10, 20, 30), sound).GetValueOrDefault(DialogResult.Cancel)
+                dialog.BeginInvoke(Sub()
+                                       Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                                       ClickLabel(dialog, "GridColor")
+                                       ClickLabel(dialog, "CountdownSound")
+                                       Find(Of Button)(dialog, "btnSave").PerformClick()
+                                   End Sub)
+                Return DialogResult.None
+            End Function)
+        Dim shown As String = Nothing
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+            Function(dialog)
+                Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                shown = Find(Of Label)(dialog, "lblGridColor").Text & "|" & Find(Of Label)(dialog, "lblCountdownSound").Text
+                Return DialogResult.Cancel
+            End Function)
+        Assert.Equal("10,20,30|w11-beep.wav", shown)
+        session.Quit()
+    End Sub
+
 End Class
