@@ -286,4 +286,22 @@ Public Class ToolsTests
         session.Quit()
     End Sub
 
+    <Fact>
+    Public Sub ResetArsDataSavesThePresentationUnderTheNameChosenInTheSaveDialog()
+        Dim session As Host.HostSession = Nothing
+        SettingsTests.StartWithOwnAppData(session)
+        QuestionSlide(session)
+        Dim saved As String = IO.Path.Combine(IO.Path.GetTempPath(), "w11-reset-" & Guid.NewGuid().ToString("N") & ".pptx")
+        Dim messages As New List(Of String)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnResetARSData"),
+            Function(dialog)
+                messages.Add(MessageText(dialog))
+                Return SettingsTests.ChooseInCommonDialog(dialog, Nothing, saved).GetValueOrDefault(DialogResult.Yes)
+            End Function)
+        Assert.Equal(saved, session.Application.ActivePresentation.FullName)
+        Assert.True(IO.File.Exists(saved))
+        Assert.Contains("removed some unrepairable data", messages.Last())
+        session.Quit()
+    End Sub
+
 End Class
