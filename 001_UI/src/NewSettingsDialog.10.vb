@@ -275,6 +275,19 @@ Partial Public Class NewSettingsDialog
         If Not settingDictioneryObject.ContainsKey(key) OrElse settingDictioneryObject(key).Value <> labelControl.Text Then
             MarkSettingChanged(key)
         End If
+        ' "User Defined" chart or team colours are picked in their own dialog, at the shown tab's level.
+        If labelControl.Text = "User Defined" AndAlso (key = "ChartColor" OrElse key = "TeamColor") Then
+            Dim level As String = {"PersonalDefaultSettings", "PresentationLevelSettings", "SlideLevelSettings"}(_selectedTabIndex)
+            ' At the computer level the colour dialogs read and write the user's Settings2.mer: a user
+            ' without one starts from the install copy this dialog loaded (_xmlPathString).
+            Dim userSettings As String = IO.Path.Combine(SettingsFilesPathString, "Settings2.mer")
+            If _selectedTabIndex = 0 AndAlso Not IO.File.Exists(userSettings) AndAlso IO.File.Exists(_xmlPathString) Then
+                IO.Directory.CreateDirectory(SettingsFilesPathString)
+                IO.File.Copy(_xmlPathString, userSettings)
+                _xmlPathString = userSettings
+            End If
+            If key = "ChartColor" Then Call New ChartColorDialog(level).ShowDialog() Else Call New TeamColorDialog(level).ShowDialog()
+        End If
     End Sub
 
     ''' <summary>

@@ -128,4 +128,34 @@ Public Class SettingsTests
         session.Quit()
     End Sub
 
+    <Fact>
+    Public Sub UserDefinedChartColoursArePickedInTheChartColourDialogAndSaved()
+        Dim session As Host.HostSession = Nothing
+        Dim settingsFile As String = StartWithOwnAppData(session)
+        TestSupport.WithDialogs(Sub() TestSupport.Click(session, "btnNewSettings"),
+            Function(dialog)
+                If TypeOf dialog Is UI.NewSettingsDialog Then
+                    dialog.BeginInvoke(Sub()
+                                           Find(Of Button)(dialog, "btnComputerDefault").PerformClick()
+                                           ClickLabel(dialog, "ChartColor")
+                                           Find(Of ComboBox)(dialog, "cmbControl").SelectedItem = "User Defined"
+                                           Find(Of Button)(dialog, "btnSave").PerformClick()
+                                       End Sub)
+                ElseIf dialog.Name = "ChartColorDialog" Then
+                    ' The first swatch opens a colour dialog; then Save.
+                    dialog.BeginInvoke(Sub()
+                                           GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Find(Of PictureBox)(dialog, "ChartColorPictureBox1"), {EventArgs.Empty})
+                                           Find(Of Button)(dialog, "SaveButton").PerformClick()
+                                       End Sub)
+                Else
+                    Return ChooseInCommonDialog(dialog, Drawing.Color.FromArgb(10, 20, 30), Nothing).GetValueOrDefault(DialogResult.OK)
+                End If
+                Return DialogResult.None
+            End Function)
+        Dim xml As String = New UI.PublicFunctions().EncryptDecryptString(File.ReadAllText(settingsFile), "ENCRYPTION_KEY_PLACEHOLDER")
+        Assert.Contains("<ChartColor>User Defined</ChartColor>", xml)
+        Assert.Contains("<ChartColors1>10,20,30</ChartColors1>", xml)
+        session.Quit()
+    End Sub
+
 End Class
