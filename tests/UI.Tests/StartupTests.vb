@@ -14,6 +14,8 @@ Public Class StartupTests
         Dim helpMenu As RibbonMenu = session.Ribbons.SelectMany(Function(r) r.Tabs).SelectMany(Function(t) t.Groups) _
             .SelectMany(Function(g) g.Items).OfType(Of RibbonMenu)().Single(Function(m) m.Name = "menuHelp")
         Assert.True(helpMenu.Items.Single(Function(c) c.Name = "btnCheckUpdate").Visible)
+        ' The keypad API refuses every licence: start-up maps that to no licence, shown on the base-status button.
+        Assert.Equal("Activation Needed", TestSupport.FindControl(session, "btnBaseStatus").Label)
         ' NewPresentation reached its handler, which gives the presentation its PresentationID.
         Assert.False(String.IsNullOrEmpty(CStr(session.Application.ActivePresentation.CustomDocumentProperties("PresentationID").Value)))
         session.Quit()
