@@ -51,6 +51,7 @@ for p in "${projects[@]}"; do build $p; done
 for t in "${tests[@]}"; do build $t; done
 
 passed=0; failed=0
+real_home=$HOME
 for t in "${tests[@]}"; do
   set -- $t
   [ -n "${built[$1]:-}" ] || continue
@@ -60,11 +61,14 @@ for t in "${tests[@]}"; do
   runs=("")
   [ "$name" = UI.Tests ] && runs=($(grep -ho '^Public Class [A-Za-z]*Tests' tests/UI.Tests/*.vb | cut -d' ' -f3))
   for run in "${runs[@]}"; do
-    out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
+    # A home of its own: what the add-in and Mono keep there (logs, settings, the file dialog's last folder)
+    # comes from this run alone.
+    export HOME=$(mktemp -d)
+    out=$(timeout 300 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
     # Mono's WinForms now and then dies natively before the runner prints its summary: that run is made once more.
     if ! echo "$out" | grep -q "Total: "; then
       echo "test: $name $run ended without a summary; run again"
-      out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
+      out=$(timeout 300 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow ${run:+-class UI.Tests.$run} 2>&1)
     fi
     echo "$out" | grep -E "\[FAIL\]|Assert|Exception|Total:" | head -60
     line=$(echo "$out" | grep -Eo "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n1)
@@ -73,6 +77,7 @@ for t in "${tests[@]}"; do
     passed=$((passed + total - fails - skipped)); failed=$((failed + fails + errors))
   done
 done
+export HOME=$real_home
 [ "$failed" -eq 0 ] || status=1
 echo "$passed passed, $failed failed"
 exit $status

@@ -94,9 +94,19 @@ Public Class SettingsTests
             CType(dialog, ColorDialog).Color = colour
             Return DialogResult.OK
         End If
-        ' A file dialog (Mono's): the name typed in its name box, then its Open or Save button.
-        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), Control).Text = fileName
-        form.BeginInvoke(Sub() CType(form.AcceptButton, Button).PerformClick())
+        ' A file dialog (Mono's): the name typed in its name box, then its Open or Save button, again until the
+        ' dialog, still filling itself in when first shown, takes it and closes.
+        Dim nameBox As Control = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), Control)
+        Dim press As New Timer With {.Interval = 300}
+        AddHandler press.Tick, Sub()
+                                   If form.IsDisposed OrElse Not form.Visible Then
+                                       press.Dispose()
+                                   Else
+                                       nameBox.Text = fileName
+                                       CType(form.AcceptButton, Button).PerformClick()
+                                   End If
+                               End Sub
+        press.Start()
         Return DialogResult.None
     End Function
 
